@@ -200,7 +200,7 @@ Partial Public Class frmMain
     End Sub
 
     '特性曲線ファイル選択
-    Private Sub OnOpenCurveFileClick(sender As Object, e As EventArgs) Handles OpenCurveFileButton.Click
+    Private Sub OnOpenCurveFileClick(sender As Object, e As EventArgs) Handles TargetDataFileSelectionButton.Click
 
         Dim ofd As New OpenFileDialog
         Try
@@ -296,7 +296,7 @@ Partial Public Class frmMain
     End Sub
 
     'PREDICTモデルファイル選択
-    Private Sub OnOpenModelFileClick(sender As Object, e As EventArgs) Handles OpenModelFileButton.Click
+    Private Sub OnOpenModelFileClick(sender As Object, e As EventArgs) Handles PredictModelFileSelectionButton.Click
 
         Dim ofd As New OpenFileDialog
         Try

@@ -535,7 +535,7 @@ Partial Public Class frmMain
         End Try
     End Sub
 
-    Private Sub ConfirmSaveOnExit(ByVal sender As Object, ByVal e As EventArgs) Handles ExitButton.Click
+    Private Sub ConfirmSaveOnExit(ByVal sender As Object, ByVal e As EventArgs) Handles GaSearchEndButton.Click
         ' AndAlso means SaveSettings runs only on Yes. A failed save keeps the form open; No
         ' closes it without saving.
         If MessageBox.Show("画面上の設定を保存しますか？", "初期設定ファイルへの保存", MessageBoxButtons.YesNo) = DialogResult.Yes AndAlso Not SaveSettings() Then

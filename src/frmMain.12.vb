@@ -29,7 +29,7 @@ Partial Public Class frmMain
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
     ''' <remarks></remarks>
-    Private Sub OnFullRangeSelected(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FullRangeRadioButton.CheckedChanged
+    Private Sub OnFullRangeSelected(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ValueRadioButton.CheckedChanged
         TargetDataFileSelectionButton.Enabled = False
 
         SettingTargetValueGroupBox.Enabled = True
@@ -43,7 +43,7 @@ Partial Public Class frmMain
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
     ''' <remarks></remarks>
-    Private Sub OnReducedRangeSelected(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ReducedRangeRadioButton.CheckedChanged
+    Private Sub OnReducedRangeSelected(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CurveRadioButton.CheckedChanged
         TargetDataFileSelectionButton.Enabled = True
 
         SettingTargetValueGroupBox.Enabled = False
@@ -276,6 +276,15 @@ Partial Public Class frmMain
     End Sub
 
     ''' <summary>
+    ''' 選択中の試料の設定を読み直し、一括設定タブの内容を各タブに反映する
+    ''' (Text を選択中の試料名にしても SelectedIndexChanged は起きないため、明示的に読み直す)
+    ''' </summary>
+    Private Sub RefreshSampleSettings(ByVal sender As Object, ByVal e As EventArgs, Optional ByVal confirm As Boolean = True)
+        ReadParameterSettings(AppHelpers.GetSampleDirectory(CboSampleName.Text) & "\MIPHA_settings.config")
+        ApplyBatchSettingsToTabs(sender, e, confirm)
+    End Sub
+
+    ''' <summary>
     ''' 解析結果表示のクリア
     ''' </summary>
     ''' <remarks></remarks>
@@ -295,7 +304,7 @@ Partial Public Class frmMain
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
     ''' <remarks></remarks>
-    Private Sub OnAddSampleClicked(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnAddSample.Click
+    Private Sub OnAddSampleClicked(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnNewSample.Click
         Dim input_sample_name As String
         Dim frm As New frmSampleAdd
         frm.ExistingSampleLabel.Text = ""
@@ -567,7 +576,7 @@ Partial Public Class frmMain
         End Try
     End Sub
 
-    Private Sub OnBatchProcessClicked(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnBatchProcess.Click
+    Private Sub OnBatchProcessClicked(ByVal sender As System.Object, ByVal e As System.EventArgs)
 
         Dim frmSelect As New frmMultiAllSelect
         Dim sampleItems As ComboBox.ObjectCollection = CboSampleName.Items

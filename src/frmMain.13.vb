@@ -13,11 +13,11 @@ Partial Public Class frmMain
 #Region "イベント"
 
     ''' <summary>
-    ''' Handles the button click and forwards it to the three-argument overload with True as the
-    ''' extra argument, which a Handles method cannot take directly.
+    ''' Handles the button click and forwards it to OnBatchProcessClicked, the multi-sample batch,
+    ''' which has no Handles clause of its own, so one click runs it once.
     ''' </summary>
-    Private Sub ForwardMultiAllClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnMultiAll.Click
-        btnMultiAll_Click(sender, e, True)
+    Private Sub ForwardMultiAllClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DoMultiAllButton.Click
+        OnBatchProcessClicked(sender, e)
     End Sub
 
 #End Region

@@ -91,6 +91,11 @@ Partial Public Class frmMain
         If Not System.IO.Directory.Exists(analyzeFolder) Then
             System.IO.Directory.CreateDirectory(analyzeFolder)
         End If
+        ' The filter and classifier lists are read from these folders on load, and the macros and
+        ' scripts are written under WorkingDir.
+        System.IO.Directory.CreateDirectory(AppHelpers.AppPath & "\filter")
+        System.IO.Directory.CreateDirectory(AppHelpers.AppPath & "\classifier")
+        System.IO.Directory.CreateDirectory(AppHelpers.AppPath & "\WorkingDir\total")
 
     End Sub
 
@@ -101,7 +106,7 @@ Partial Public Class frmMain
     ''' <summary>
     ''' select input folder
     ''' </summary>
-    Private Sub OnInputFolderBrowse(ByVal sender As Object, ByVal e As EventArgs) Handles BtnInputFolderDialog.Click
+    Private Sub OnInputFolderBrowse(ByVal sender As Object, ByVal e As EventArgs) Handles InputBrowseButton.Click
 
         ' An empty box starts the dialog at the default input folder.
         If InputFolderBox.Text = "" Then InputFolderBox.Text = DefaultInputFolder
@@ -352,7 +357,9 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub OnCommandCompleted()
-
+        ' フィルタ終了: 進捗の監視を止めて出力フォルダの画像を表示する
+        StopProgressTimer()
+        LoadPreviewFolder(CurrentInputPath)
     End Sub
 
     ''' <summary>execute command and wait</summary>
@@ -378,7 +385,9 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub OnBackgroundIdle()
-
+        ' フィルタ実行中、出力フォルダのファイル数を 0.5 秒ごとに進捗バーへ反映する
+        PrgExec.Maximum = ImageFileList.Count
+        _analysisTimer = New System.Threading.Timer(AddressOf UpdateProgressFromFolder, Nothing, 0, 500)
     End Sub
 
     Private Sub StopProgressTimer()
@@ -452,7 +461,7 @@ Partial Public Class frmMain
         LblImageSize.Text = "Width: " & IscIn.getImageWidth() & Space(2) & "Height: " & IscIn.getImageHeight()
 
         '-- button enable
-        TxtOriginalVoxelSizeZ.Enabled = True
+        OriginalVoxelSizeXTextBox.Enabled = True
         TxtOriginalVoxelSizeY.Enabled = True
         TxtOriginalVoxelSizeX.Enabled = True
 
@@ -465,6 +474,9 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub OnFolderLoaded(ByVal folderPath As String, ByVal flag As Boolean)
+        ' プレビュー: 選択中のフィルタを入力フォルダに実行し、表示中の画像と同じ名前の出力画像を表示する
+        RunCommandAndWait(CboFilter2.SelectedValue, """" & InputFolderBox.Text & """")
+        ShowSingleImage(InputFolderBox.Text & "_out\" & IO.Path.GetFileName(folderPath))
     End Sub
 
     ''' <summary>image show(sample folder)</summary>
@@ -742,7 +754,7 @@ Partial Public Class frmMain
         Dim summaryCsvPath As String = ""
         Dim resultCsvPath As String = ""
 
-        If RbnDefault.Checked Then
+        If CraftItRadioButton.Checked Then
 
             ' In default mode this click only switches to the TWS option; no analysis runs until
             ' the next click.

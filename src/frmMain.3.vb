@@ -481,7 +481,7 @@ Partial Public Class frmMain
         End If
     End Sub
 
-    Private Sub OnOutputFolderChanged(sender As Object, e As EventArgs) Handles BtnOutputFolderDialog2.Click
+    Private Sub OnOutputFolderChanged(sender As Object, e As EventArgs) Handles BtnOutDialog2.Click
 
         If TxtOutputFolder2.Text = "" Then
             TxtOutputFolder2.Text = DefaultCraftItOutput2
@@ -587,7 +587,7 @@ Partial Public Class frmMain
         Dim fijiProcess As System.Diagnostics.Process
 
         startInfo.Arguments = " -macro " + macroName
-        startInfo.FileName = ".\\fiji-win64\Fiji.app\ImageJ-win64.exe"
+        startInfo.FileName = "./fiji-win64/Fiji.app/ImageJ-win64.exe"
         startInfo.UseShellExecute = False
 
 
@@ -611,7 +611,7 @@ Partial Public Class frmMain
         Dim fijiProcess As System.Diagnostics.Process
 
         startInfo.Arguments = " -macro " + macroName
-        startInfo.FileName = ".\\fiji-win64\Fiji.app\ImageJ-win64.exe"
+        startInfo.FileName = "./fiji-win64/Fiji.app/ImageJ-win64.exe"
         startInfo.UseShellExecute = False
 
 
@@ -676,7 +676,7 @@ Partial Public Class frmMain
     End Sub
 
 
-    Private Sub OnFukusoResultsTimerTick(sender As Object, e As EventArgs) Handles FukusoResultsTimer.Tick
+    Private Sub OnFukusoResultsTimerTick(sender As Object, e As EventArgs) Handles AnalyzeOverlapTimer.Tick
 
         ' This timer is never stopped here. While the flag stays set, a missing or busy file is
         ' retried on every tick.
@@ -708,7 +708,7 @@ Partial Public Class frmMain
         End If
     End Sub
 
-    Private Sub OnLaunchFijiClick(sender As Object, e As EventArgs) Handles BtnLaunchFiji.Click
+    Private Sub OnLaunchFijiClick(sender As Object, e As EventArgs) Handles RunFijiButton2.Click
 
         Dim startInfo As New System.Diagnostics.ProcessStartInfo
 

@@ -25,7 +25,7 @@ Partial Public Class frmMain
     ''' <summary>
     ''' 留意点　2次元画像生成(TWS 領域抽出)
     ''' </summary>
-    Private Sub RunButton_Click(ByVal sender As Object, ByVal e As EventArgs) Handles BtnTwsExtract.Click
+    Private Sub RunButton_Click(ByVal sender As Object, ByVal e As EventArgs) Handles RunTwsClassifyButton2.Click
         Try
 
             If Not AppHelpers.IsValidFolder(InputFolderBox.Text) Then
@@ -97,7 +97,7 @@ Partial Public Class frmMain
             StatusMessageLabel.Text = ""
 
             ' Checking TwsRadioButton2 fires OnCheckedChangedPanel, which enables ClassComboBox2
-            ' and shows PnlOptions.
+            ' and shows GridPanel2.
             TwsRadioButton2.Checked = True
             TwsRadio3d.Checked = True
 
@@ -205,16 +205,16 @@ Partial Public Class frmMain
     End Sub
 
     ''' <summary>
-    ''' This keys off TwsRadioButton2, not RbnCraftit, so a change of the CraftIt choice recomputes
+    ''' This keys off TwsRadioButton2, not CraftItRadioButton, so a change of the CraftIt choice recomputes
     ''' the TWS state.
     ''' </summary>
-    Private Sub OnCheckedChangedAnalysis(ByVal sender As Object, ByVal e As EventArgs) Handles RbnCraftit.CheckedChanged
+    Private Sub OnCheckedChangedAnalysis(ByVal sender As Object, ByVal e As EventArgs) Handles CraftItRadioButton.CheckedChanged
         ClassComboBox2.Enabled = TwsRadioButton2.Checked
         SetPanelVisible(TwsRadioButton2.Checked)
     End Sub
 
     ''' <summary>
-    ''' PnlOptions is also set by the two handlers above. Whichever CheckedChanged event fires last
+    ''' GridPanel2 is also set by the two handlers above. Whichever CheckedChanged event fires last
     ''' decides its visibility.
     ''' </summary>
     Private Sub OnCheckedChangedOptions(ByVal sender As Object, ByVal e As EventArgs) Handles RbnPreprocess.CheckedChanged
@@ -223,9 +223,9 @@ Partial Public Class frmMain
 
     Private Sub SetPanelVisible(ByVal isVisible As Boolean)
         If isVisible Then
-            PnlOptions.Visible = True
+            GridPanel2.Visible = True
         Else
-            PnlOptions.Visible = False
+            GridPanel2.Visible = False
         End If
     End Sub
 
@@ -238,6 +238,7 @@ Partial Public Class frmMain
     ''' 設定値の保存　閉じるを押下時
     ''' </summary>
     Private Sub ConfirmSaveOnClose(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
+        StopAllTimers()
 
         ' When no sample name is entered, nothing is saved or reset.
         If Trim(CboSampleName.Text).Length > 0 Then
@@ -279,7 +280,7 @@ Partial Public Class frmMain
                 End If
 
                 ''InputVoxelSizeX
-                .InputVoxelSizeX = TxtInputVoxelSizeX.Text
+                .InputVoxelSizeX = OriginalVoxelSizeXTextBox.Text
 
                 ''InputVoxelSizeY
                 .InputVoxelSizeY = TxtOriginalVoxelSizeY.Text
@@ -332,7 +333,7 @@ Partial Public Class frmMain
                 .TargetPreprocess = RbnPreprocess.Checked
 
                 ''TargetCraftIT
-                .TargetCraftIT = RbnCraftit.Checked
+                .TargetCraftIT = CraftItRadioButton.Checked
 
                 ''TargetTWS
                 .TargetTWS = TwsRadioButton2.Checked
@@ -422,7 +423,7 @@ Partial Public Class frmMain
                 'PreprocessedWidth
                 .PreprocessedWidth = TxtPreprocessedWidth.Text
                 'AvizoAmiraPath
-                .AvizoAmiraPath = TxtAvizoAmiraPath.Text
+                .AvizoAmiraPath = AvizoAmiraPathTextBox.Text
                 'ExcelPath
                 .ExcelPath = TxtExcelExe.Text
                 'ExcelDataPath
@@ -627,8 +628,156 @@ Partial Public Class frmMain
         End Try
     End Sub
 
-    Private Sub MainForm_Load(sender As Object, e As EventArgs) Handles TimAnalyzeSum.Tick
+    ''' <summary>
+    ''' The reverse of SaveParameterSettings: every value goes back into the control it was read from.
+    ''' A missing file is normal (a sample created without copying), so the clsSettings defaults are
+    ''' used without a message. Any other exception is shown, as in SaveParameterSettings.
+    ''' </summary>
+    Public Sub ReadParameterSettings(ByVal filepath As String)
+        Try
+            Dim data As New clsSettings()
+            If File.Exists(filepath) Then
+                Dim serializer As New XmlSerializer(GetType(clsSettings))
+                Dim fs As New System.IO.StreamReader(filepath, New System.Text.UTF8Encoding(False))
+                data = CType(serializer.Deserialize(fs), clsSettings)
+                fs.Close()
+            End If
 
+            With data
+                InputFolderBox.Text = .InputFolder
+                OriginalVoxelSizeXTextBox.Text = .InputVoxelSizeX
+                TxtOriginalVoxelSizeY.Text = .InputVoxelSizeY
+                TxtOriginalVoxelSizeX.Text = .InputVoxelSizeZ
+                TxtUri.Text = .DigitsURL
+                TxtOutputFolder2.Text = .CraftItOutput2
+                CboFilter2.Text = .CraftItOutFilter2
+                CboAllFilter.Text = .AllCraftItOutFilter1
+                CboAllFilter2.Text = .AllCraftItOutFilter2
+                TwsOutputFolderBox.Text = .TWSOutput
+                ClassifierComboBox2.Text = .TWSClassifier
+                CboAllClassifier.Text = .AllTWSClassifier
+                TxtPreprocess.Text = .PreprocessMacro
+                TxtOutputFolderPreprocess.Text = .PreprocessOutput
+                RbnPreprocess.Checked = .TargetPreprocess
+                CraftItRadioButton.Checked = .TargetCraftIT
+                TwsRadioButton2.Checked = .TargetTWS
+                RbnAllPreprocess.Checked = .AllTargetPreprocess
+                RbnAllCraftit.Checked = .AllTargetCraftIT
+                RbnAllTws.Checked = .AllTargetTWS
+                ChkExcludeEdges.Checked = .ExcludeEdges
+                ChkIncludeHoles.Checked = .IncludeHoles
+                TxtRangeMin.Text = .RangeAreaMin
+                TxtRangeMax.Text = .RangeAreaMax
+                TxtRangeVolMin.Text = .RangeVolumeMin
+                TxtRangeVolMax.Text = .RangeVolumeMax
+                Chk2dAverage.Checked = .Out2dAverage
+                Chk2dStandardDeviation.Checked = .Out2dStandardDeviation
+                Chk2dCount.Checked = .Out2dCount
+                Chk2dShape.Checked = .Out2dShape
+                Chk2dEllipse.Checked = .Out2dEllipse
+                Chk2dFeret.Checked = .Out2dFeret
+                Chk2dAverage.Checked = .AllOut2dAverage
+                ChkAll2dStandardDeviation.Checked = .AllOut2dStandardDeviation
+                ChkAll2dCount.Checked = .AllOut2dCount
+                ChkAll2dShape.Checked = .AllOut2dShape
+                ChkAll2dEllipse.Checked = .AllOut2dEllipse
+                ChkAll2dFeret.Checked = .AllOut2dFeret
+                VoxelSizeXBox.Text = .VoxelSizeX
+                VoxelSizeYBox.Text = .VoxelSizeY
+                VoxelSizeZBox.Text = .VoxelSizeZ
+                TxtAllVoxelSizeX.Text = .AllVoxelSizeX
+                TxtAllVoxelSizeY.Text = .AllVoxelSizeY
+                TxtAllVoxelSizeZ.Text = .AllVoxelSizeZ
+                TxtAllPreprocessedWidth.Text = .AllPreprocessedWidth
+                TxtPreprocessedWidth.Text = .PreprocessedWidth
+                AvizoAmiraPathTextBox.Text = .AvizoAmiraPath
+                TxtExcelExe.Text = .ExcelPath
+                TxtExcelData.Text = .ExcelDataPath
+                TxtInverseAnalysisExe.Text = .InverseAnalysisPath
+                TxtAnalyzeCsvOutputFolder.Text = .AnalyzeCsvOutputFolder
+                ChkUseAvizo92.Checked = .UseAvizo92
+                ChkFuta.Checked = .Futa
+                ChkNonSmoothing.Checked = .NonSmoothing
+                ChkNotDisplayAnalyzeResult.Checked = .NotDisplayAnalyzeResult
+                ChkNotGenerateSurf.Checked = .NotGenerateSurface
+                Chk3dEuler.Checked = .Out3dEuler
+                Chk3dGenus.Checked = .Out3dGenus
+                Chk3dStandardDeviation.Checked = .Out3dStandardDeviation
+                NudClassNumber.Value = .ClassNumber3d
+                Chk3dBranchAnalysis.Checked = .SkeletonGen
+                NudSkelClassNumber.Value = .SkeletonClass
+                TxtSpatialGraphFilepath.Text = .SkeletonPath
+                TxtMergeDist.Text = .MergeDist
+                ChkAllBranchAnalysis.Checked = .AllSkeletonGen
+                Chk3dFeret.Checked = .OutFeret
+                ChkAllFeret.Checked = .AllOutFeret
+                FractaCheck.Checked = .Out3dFracta
+                AllFractaCheck.Checked = .AllOut3dFracta
+                CurvatureCheck.Checked = .Out3dCurvature
+                ChkAll3dCurvature.Checked = .AllOut3dCurvature
+                TxtAllURI.Text = .AllDigitsURL
+                TxtAllOutputFolderPreprocess.Text = .AllPreprocessOutput
+                TxtAllOutputFolder.Text = .AllCraftItOutput1
+                TxtAllOutputFolder2.Text = .AllCraftItOutput2
+                TxtAllOutputFolderTws.Text = .AllTWSOutput
+                ChkAllUseAvizo92.Checked = .AllUseAvizo92
+                TxtAllAvizoAmiraPath.Text = .AllAvizoAmiraPath
+                TxtAllAnalyzeCsvOutputFolder.Text = .AllAnalyzeCsvOutputFolder
+                TxtAllAnalyzeFolder.Text = .AllAnalyzeFolder
+                TxtAllOrganizationDataFilePath.Text = .AllOrganizationDataFilePath
+                TxtAllPredictionModelFilePath.Text = .AllPredictionModelFilePath
+                TxtAllInverseAnalysisExe.Text = .AllInverseAnalysisPath
+                TxtAllPreprocess.Text = .AllPreprocessMacro
+                ChkAllExcludeEdges.Checked = .AllExcludeEdges
+                ChkAllIncludeHoles.Checked = .AllIncludeHoles
+                TxtAllRangeMin.Text = .AllRangeAreaMin
+                TxtAllRangeMax.Text = .AllRangeAreaMax
+                TxtAllRangeVolMin.Text = .AllRangeVolumeMin
+                TxtAllRangeVolMax.Text = .AllRangeVolumeMax
+                ChkAllFuta.Checked = .AllFuta
+                ChkAllNonSmoothing.Checked = .AllNonSmoothing
+                ChkAllNotDisplayAnalyzeResult.Checked = .AllNotDisplayAnalyzeResult
+                ChkAllNotGenerateSurf.Checked = .AllNotGenerateSurface
+                NudAllClassNumber.Value = .AllclassNumber3d
+                ChkAllOprnAfterProcess.Checked = .AllOutAfterProcess
+                ChkAllOpenAfterAnalyse.Checked = .AllOutAfterAnalysis
+                TxtAllTargetDataFilePath.Text = .AllTargetDataFilePath
+                TxtAllPredictModelFilePath.Text = .AllPredictModelFilePath
+                ChkAll3dEuler.Checked = .AllOut3dEuler
+                ChkAll3dGenus.Checked = .AllOut3dGenus
+                ChkAll3dStandardDeviation.Checked = .allOut3dStandardDeviation
+                ChkAllProcess.Checked = .ChkAllProcess
+                ChkAll2dAnalysis.Checked = .ChkAll2dAnalysis
+                ChkAll3dAnalysis.Checked = .ChkAll3dAnalysis
+            End With
+        Catch ex As Exception
+            MsgBox(ex.Message)
+        End Try
+    End Sub
+
+    Private Sub MainForm_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+        EnsureTempFolders()
+        ResetControls()
+        PopulateFilterCombos()
+        LoadClassifierModels()
+
+        '各種パスの既定値
+        DefaultInputFolder = AppHelpers.CdefInputImageFolder
+        DefaultPreprocessOutput = AppHelpers.AppDirectory & "\" & TempAnalyzeFolder
+        ClassifierFilePath = AppHelpers.AppDirectory & "\temp\" & AnalyzeImageFolder
+        DefaultCraftItOutput1 = AppHelpers.AppDirectory & "\temp\" & AnalyzeFukusoImageFolder
+        DefaultCraftItOutput2 = DefaultCraftItOutput1
+        DefaultPreprocessMacro = ""
+
+        '試料一覧を作り、最初の試料の設定を読み込む(一覧の作成中は設定の保存・読込をしない)
+        Me._isDebugMode = True
+        PopulateFolderCombo()
+        If CboSampleName.Items.Count > 0 Then CboSampleName.SelectedIndex = 0
+        Me._isDebugMode = False
+        If CboSampleName.Items.Count > 0 Then OnSampleChanged(Nothing, Nothing)
+        Me._isRunning = True
+
+        LoadInitialSettings()
     End Sub
 
     ''' <summary>
@@ -660,9 +809,8 @@ Partial Public Class frmMain
 
                     ' cmd's cd does not switch drives, so the drive is changed first using its
                     ' bare letter. For example, "D:\Tools\WorkingDir" gives "D:". This takes the
-                    ' first two characters of the path root, so AppFolder must be on a lettered
-                    ' drive.
-                    Dim myDriveRoot As String = System.IO.Path.GetPathRoot(AppHelpers.AppFolder & "\WorkingDir").Substring(0, 2)
+                    ' path root without its trailing backslash.
+                    Dim myDriveRoot As String = System.IO.Path.GetPathRoot(AppHelpers.AppFolder & "\WorkingDir").TrimEnd("\"c)
                     ' The paths are not quoted, so AppFolder must contain no spaces. type with a
                     ' wildcard writes each matching part file in turn into one output, in the
                     ' order cmd lists them. The total folder must already exist, or the redirect
@@ -707,7 +855,7 @@ Partial Public Class frmMain
                     myProcess.StartInfo.RedirectStandardInput = False
                     myProcess.StartInfo.CreateNoWindow = True
 
-                    Dim myDriveRoot As String = System.IO.Path.GetPathRoot(AppHelpers.AppFolder & "\WorkingDir").Substring(0, 2)
+                    Dim myDriveRoot As String = System.IO.Path.GetPathRoot(AppHelpers.AppFolder & "\WorkingDir").TrimEnd("\"c)
                     Dim dest As String = myDriveRoot &
                     "&& cd " & AppHelpers.AppFolder & "\WorkingDir" &
                     "&& type *_sumpart.csv_out > " & AppHelpers.AppFolder & "\WorkingDir\total\allsum2d.csv"
@@ -762,7 +910,7 @@ Partial Public Class frmMain
                     myProcess.StartInfo.RedirectStandardInput = False
                     myProcess.StartInfo.CreateNoWindow = True
 
-                    Dim myDriveRoot As String = System.IO.Path.GetPathRoot(AppHelpers.AppFolder & "\WorkingDir").Substring(0, 2)
+                    Dim myDriveRoot As String = System.IO.Path.GetPathRoot(AppHelpers.AppFolder & "\WorkingDir").TrimEnd("\"c)
                     Dim dest As String = myDriveRoot &
                     "&& cd " & AppHelpers.AppFolder & "\WorkingDir" &
                     "&& type *_respart.csv > " & AppHelpers.AppFolder & "\WorkingDir\total\allres.csv"
@@ -803,7 +951,7 @@ Partial Public Class frmMain
                     myProcess.StartInfo.RedirectStandardInput = False
                     myProcess.StartInfo.CreateNoWindow = True
 
-                    Dim myDriveRoot As String = System.IO.Path.GetPathRoot(AppHelpers.AppFolder & "\WorkingDir").Substring(0, 2)
+                    Dim myDriveRoot As String = System.IO.Path.GetPathRoot(AppHelpers.AppFolder & "\WorkingDir").TrimEnd("\"c)
                     Dim dest As String = myDriveRoot &
                     "&& cd " & AppHelpers.AppFolder & "\WorkingDir" &
                     "&& type *_sumpart.csv_out > " & AppHelpers.AppFolder & "\WorkingDir\total\allsum2d.csv"

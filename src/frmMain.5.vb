@@ -430,7 +430,7 @@ Partial Public Class frmMain
     ''' Checks run in order (input folder, output folder, width) and each failure returns before any
     ''' preprocessing or status change.
     ''' </summary>
-    Private Sub RunFijiProcessingClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles RunFijiButton.Click
+    Private Sub RunFijiProcessingClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnDoPreprocess.Click
         '入力画像画像フォルダ指定確認
         If AppHelpers.FolderExists(InputFolderBox.Text) = False Then
             MsgBox("入力画像フォルダを指定してください。", MsgBoxStyle.Critical, "エラー")
@@ -442,7 +442,7 @@ Partial Public Class frmMain
             Exit Sub
         End If
         '解析パラメータ確認
-        If AppHelpers.ValidateNumber(TxtPreprocessedWidth.Text, "前処理後のWidth") = False Then
+        If ValidateNumericValue(TxtPreprocessedWidth.Text, "前処理後のWidth") = False Then
             Exit Sub
         End If
         RecalculateScaledSizesShort(sender, e)
@@ -468,7 +468,7 @@ Partial Public Class frmMain
         PreprocessRadio3d.Checked = True
     End Sub
 
-    Private Sub ShowPreviousImageClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles ImageTrackBar.Scroll
+    Private Sub ShowPreviousImageClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles OverlayTrackBar.Scroll
         ' The guard keeps the 1-based trackbar value within the list size before it is turned into
         ' a 0-based index.
         If ClassFilePaths.Count >= ImageTrackBar2.Value Then
@@ -481,13 +481,13 @@ Partial Public Class frmMain
     ''' actually chosen, so cancelling keeps the previous value.
     ''' </summary>
     Private Sub BrowseAvizoExecutableClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles AvizoAmiraDialogButton.Click
-        If TxtAvizoPath.Text = "" Then
-            TxtAvizoPath.Text = "C:\Program Files"
+        If AvizoAmiraPathTextBox.Text = "" Then
+            AvizoAmiraPathTextBox.Text = "C:\Program Files"
         End If
         Dim selectedPath As String
         selectedPath = AppHelpers.SelectFile(Me, AvizoAmiraDialogButton.Text, "Avizo.exe", "EXEファイル(*.exe)|*.exe", 2, "C:\")
         If selectedPath.Length > 0 Then
-            TxtAvizoPath.Text = selectedPath
+            AvizoAmiraPathTextBox.Text = selectedPath
         End If
     End Sub
 

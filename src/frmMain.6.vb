@@ -26,7 +26,7 @@ Partial Public Class frmMain
         Dim inputFolder As String = TxtAnalyze3DFolder.Text
         Dim sizeX As Double, sizeY As Double, sizeZ As Double
         ' If neither mode is selected, all three sizes stay 0 when passed to the script.
-        If ForcedPreprocessRadio3d.Checked Then
+        If PreprocessRadio3d.Checked Then
 
             ' Extent runs from the first to the last voxel centre, so it is (count - 1) × spacing:
             ' 512 pixels at 0.5 gives 255.5. The text boxes are converted implicitly, and
@@ -35,7 +35,7 @@ Partial Public Class frmMain
             sizeY = (IscOutForcedPreprocess.getImageHeight() - 1) * VoxelSizeYBox.Text
             sizeZ = (BranchResultList.Count - 1) * VoxelSizeZBox.Text
 
-        ElseIf Not ForcedPreprocessRadio3d.Checked AndAlso TwsRadio3d.Checked Then
+        ElseIf Not PreprocessRadio3d.Checked AndAlso TwsRadio3d.Checked Then
 
             If inputFolder.Length > 0 Then
                 ' This refills ClassFilePaths, which the Z extent below depends on.
@@ -66,7 +66,7 @@ Partial Public Class frmMain
                            TxtRangeVolMin.Text, TxtRangeVolMax.Text,
                            Chk3dEuler.CheckState, Chk3dBranchAnalysis.CheckState, Chk3dFeret.CheckState, FractaCheck.CheckState, CurvatureCheck.CheckState)
 
-        StartFijiProcess(scriptPath, TxtAvizoPath.Text, ProcessWindowStyle.Normal)
+        StartFijiProcess(scriptPath, AvizoAmiraPathTextBox.Text, ProcessWindowStyle.Normal)
         TimAnalyze3d.Start()
 
         If ChkOpenAfterAnalyse.Checked Then

@@ -79,4 +79,7 @@ Partial Class frmMain
     Friend WithEvents ChkAll3dGenus As System.Windows.Forms.CheckBox
     Friend WithEvents ChkAll3dArea As System.Windows.Forms.CheckBox
     Friend WithEvents ChkAll3dCurvature As System.Windows.Forms.CheckBox
+    Friend WithEvents ExitMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents InfoLabel As System.Windows.Forms.Label
+    Friend WithEvents CraftItTabPage As System.Windows.Forms.TabPage
 End Class

@@ -27,12 +27,6 @@ Partial Public Class frmMain
         End If
     End Function
 
-    Private Declare Function lopen Lib "kernel32" Alias "_lopen" _
-(ByVal lpPathName As String, ByVal iReadWrite As Long) As Long
-
-    Private Declare Function lclose Lib "kernel32" Alias "_lclose" _
-(ByVal hFile As Long) As Long
-
     ''' <summary>
     ''' Returns the index of the first line that, after trimming, starts with the trimmed prefix.
     ''' Returns -1 when no line matches or the array is empty.
@@ -52,7 +46,7 @@ Partial Public Class frmMain
         Next
     End Function
 
-    Private Sub OpenSliceFromCounter(ByVal sender As Object, ByVal e As System.EventArgs) Handles OverlayRadioButton1.CheckedChanged
+    Private Sub OpenSliceFromCounter(ByVal sender As Object, ByVal e As System.EventArgs) Handles RbnOverrayPreprocess.CheckedChanged
         ' The trackbar value is 1-based. When it exceeds the number of class files, nothing is
         ' shown. For example, value 3 shows item 2.
         If ClassFilePaths.Count < ImageTrackBar2.Value Then
@@ -61,7 +55,7 @@ Partial Public Class frmMain
         End If
     End Sub
 
-    Private Sub OpenSliceFromButton(ByVal sender As Object, ByVal e As System.EventArgs) Handles OverlayRadioButton2.CheckedChanged
+    Private Sub OpenSliceFromButton(ByVal sender As Object, ByVal e As System.EventArgs) Handles RbnOverrayOriginal.CheckedChanged
         ' Same 1-based guard as OpenSliceFromCounter.
         If ClassFilePaths.Count < ImageTrackBar2.Value Then
         Else
@@ -84,8 +78,8 @@ Partial Public Class frmMain
         End If
     End Sub
 
-    Private Sub ApplyDefaultTempPath(ByVal sender As Object, ByVal e As System.EventArgs) Handles CraftItRadio3d.CheckedChanged
-        If CraftItRadio3d.Checked Then
+    Private Sub ApplyDefaultTempPath(ByVal sender As Object, ByVal e As System.EventArgs) Handles CraftIt3dRadioButton.CheckedChanged
+        If CraftIt3dRadioButton.Checked Then
             TxtAnalyze3DFolder.Text = DefaultCraftItOutput1
         End If
     End Sub
@@ -151,7 +145,7 @@ Partial Public Class frmMain
         End If
     End Sub
 
-    Private Sub BrowseCsvFile(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnExcelDataDialog.Click
+    Private Sub BrowseCsvFile(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnExcelDatalDialog.Click
         If TxtExcelData.Text = "" Then
             Dim folder As String
 
@@ -216,7 +210,7 @@ Partial Public Class frmMain
         TxtAnalyzeCsvOutputFolder.Text = TxtAnalyzeCsvOutputFolder3d.Text
     End Sub
 
-    Private Sub OpenManual(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnManual.Click
+    Private Sub OpenManual(ByVal sender As Object, ByVal e As System.EventArgs) Handles ToolStripMenuItemManual.Click
         Try
             System.Diagnostics.Process.Start("http://manual.example/MIPHA_manual.pdf")
         Catch ex As Exception
@@ -225,14 +219,14 @@ Partial Public Class frmMain
 
     End Sub
 
-    Private Sub OpenForumLink(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnForum.Click
+    Private Sub OpenForumLink(ByVal sender As Object, ByVal e As System.EventArgs) Handles ToolStripMenuItemBbs.Click
         System.Diagnostics.Process.Start("http://forum.example/board/")
     End Sub
 
     ''' <summary>
     ''' Settings are saved under the application folder by default.
     ''' </summary>
-    Private Sub SaveSettingsFile(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnSaveSettings.Click
+    Private Sub SaveSettingsFile(ByVal sender As Object, ByVal e As System.EventArgs) Handles SaveSettingsToolStripMenuItem.Click
         Dim selected As String = AppHelpers.SelectSaveFile(Me, AppHelpers.AppDirectory, "", "設定ファイル(*.config)|*.config|すべてのファイル(*.*)|*.*", 1)
         If selected.Length > 0 Then
             SaveParameterSettings(selected, False, "")
@@ -240,7 +234,7 @@ Partial Public Class frmMain
 
     End Sub
 
-    Private Sub LoadSettingsFile(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnLoadSettings.Click
+    Private Sub LoadSettingsFile(ByVal sender As Object, ByVal e As System.EventArgs) Handles ReadSettingsToolStripMenuItem.Click
         Dim selected As String = AppHelpers.SelectOpenFile(Me, AppHelpers.AppDirectory, "", "設定ファイル(*.config)|*.config|すべてのファイル(*.*)|*.*", 1, "C:\")
         If selected.Length > 0 Then
             ReadParameterSettings(selected)
@@ -249,7 +243,7 @@ Partial Public Class frmMain
 
     End Sub
 
-    Private Sub LaunchWithWorkingDirectory(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnExecInverseAnalysis.Click
+    Private Sub LaunchWithWorkingDirectory(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnInverseAnalysis.Click
         Try
             ' The tool runs from its own folder, so it can find files relative to its executable.
             System.Diagnostics.Process.Start(New System.Diagnostics.ProcessStartInfo() With {
@@ -311,7 +305,7 @@ Partial Public Class frmMain
                 Exit Try
             End If
 
-            If Not AppHelpers.IsNumericInput(TxtAllPreprocessedWidth.Text, "前処理後のWidth") Then
+            If Not ValidateNumericValue(TxtAllPreprocessedWidth.Text, "前処理後のWidth") Then
                 progress.Close()
                 Exit Try
             End If
@@ -387,7 +381,7 @@ Partial Public Class frmMain
                     Exit Try
                 End If
                 ' No 2D measurement runs when the CraftIt source is selected.
-                If CraftItRadioButton2.Checked Then
+                If CraftItRadioButton.Checked Then
 
                 Else
                     If TwsRadioButton2.Checked Then
@@ -605,7 +599,7 @@ Partial Public Class frmMain
                     statisticsFile = TxtAllAnalyzeCsvOutputFolder.Text & "\Classified-image0000.MaterialStatistics.csv"
                 Loop While Not System.IO.File.Exists(statisticsFile) OrElse IsFileAlreadyOpen(statisticsFile)
 
-                LoadStatisticsResults(TxtAllAnalyzeCsvOutputFolder.Text)
+                ProcessMaterialStatistics(TxtAllAnalyzeCsvOutputFolder.Text)
             End If
 
             ' Process.Start on a folder path opens it in Explorer.
@@ -628,7 +622,7 @@ Partial Public Class frmMain
     End Function
 
     '全部の工程を一度に実行
-    Private Sub OnBatchRunClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnBatchRun.Click
+    Private Sub OnBatchRunClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles DoAll.Click
         Dim answer As DialogResult = System.Windows.Forms.MessageBox.Show("画像処理、2D画像解析、3D画像解析の一括処理を実行します。" & vbCrLf & "また、一括設定タブの設定が各タブに反映されます。", "確認", MessageBoxButtons.OKCancel, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1)
         If answer = DialogResult.Cancel Then
             Exit Sub
@@ -658,7 +652,7 @@ Partial Public Class frmMain
 
         ' The batch tab settings are copied to the other tabs before the run, as the confirmation
         ' message says.
-        ApplyBatchSettings(sender, e, False)
+        ApplyBatchSettingsToTabs(sender, e, False)
         ' False covers both errors and cancellation. A cancel has already closed the window
         ' through CancelClose, so the error message is shown only when Cancel is not set.
         If RunAllProcessingSteps(prg, 0) = False Then

@@ -66,7 +66,7 @@ Partial Public Class frmMain
         End Try
     End Sub
 
-    Private Sub BrowseInverseAnalysisExe(ByVal sender As Object, ByVal e As EventArgs) Handles BtnInverseAnalysisExeDialog.Click
+    Private Sub BrowseInverseAnalysisExe(ByVal sender As Object, ByVal e As EventArgs) Handles BtnInverseAnalysisDialog.Click
         ' An empty box is seeded with Program Files so the dialog opens somewhere useful. An empty
         ' selection leaves the box unchanged.
         If Me.TxtInverseAnalysisExe.Text = String.Empty Then
@@ -94,7 +94,7 @@ Partial Public Class frmMain
     ''' OKCancel box also returns Cancel. One batch radio button drives both the 2D and 3D radios.
     ''' The batch voxel sizes and the CSV folder fill both the 2D and 3D boxes.
     ''' </summary>
-    Private Sub ApplyBatchSettingsToTabs(ByVal sender As Object, ByVal e As EventArgs, Optional ByVal confirm As Boolean = True)
+    Private Sub ApplyBatchSettingsToTabs(ByVal sender As Object, ByVal e As EventArgs, Optional ByVal confirm As Boolean = True) Handles BtnDoAllSettings.Click
         If Not confirm OrElse MessageBox.Show("一括設定タブの内容を各タブに上書きします。", "確認",
        MessageBoxButtons.OKCancel, MessageBoxIcon.Exclamation,
        MessageBoxDefaultButton.Button1) <> DialogResult.Cancel Then
@@ -122,14 +122,14 @@ Partial Public Class frmMain
             ClassComboBox2.SelectedIndex = CboAllClass.SelectedIndex
             RbnPreprocess.Checked = RbnAllPreprocess.Checked
             PreprocessRadio3d.Checked = RbnAllPreprocess.Checked
-            CraftitRadioButton2.Checked = RbnAllCraftit.Checked
-            CraftitRadio3d.Checked = RbnAllCraftit.Checked
+            CraftItRadioButton.Checked = RbnAllCraftit.Checked
+            CraftIt3dRadioButton.Checked = RbnAllCraftit.Checked
             TwsRadioButton2.Checked = RbnAllTws.Checked
             TwsRadio3d.Checked = RbnAllTws.Checked
             TxtVoxelSize3dX.Text = TxtAllVoxelSizeX.Text
             TxtVoxelSize3dY.Text = TxtAllVoxelSizeY.Text
             TxtVoxelSize3dZ.Text = TxtAllVoxelSizeZ.Text
-            TxtAvizoAmiraPath.Text = TxtAllAvizoAmiraPath.Text
+            AvizoAmiraPathTextBox.Text = TxtAllAvizoAmiraPath.Text
             TxtAnalyzeCsvOutputFolder3d.Text = TxtAllAnalyzeCsvOutputFolder.Text
             NudClassNumber.Value = NudAllClassNumber.Value
             ChkUseAvizo92.Checked = ChkAllUseAvizo92.Checked
@@ -222,10 +222,10 @@ Partial Public Class frmMain
             ' example, 0.5 × (2048 ÷ 1024) gives 1. The "0.####" format keeps at most four
             ' decimals, the same limit ValidateNumericValue enforces. Only X and Y are scaled. Z
             ' does not depend on image width.
-            Me.TxtAllVoxelSizeX.Text = Format((CDbl(Me.OriginalVoxelSizeXBox.Text) * (Me.IscIn.getImageWidth / CDbl(Me.TxtAllPreprocessedWidth.Text))), "0.####")
+            Me.TxtAllVoxelSizeX.Text = Format((CDbl(Me.OriginalVoxelSizeXTextBox.Text) * (Me.IscIn.getImageWidth / CDbl(Me.TxtAllPreprocessedWidth.Text))), "0.####")
             Me.TxtAllVoxelSizeY.Text = Format((CDbl(Me.TxtOriginalVoxelSizeY.Text) * (Me.IscIn.getImageWidth / CDbl(Me.TxtAllPreprocessedWidth.Text))), "0.####")
         Catch ex As Exception
-            Me.TxtAllVoxelSizeX.Text = Me.OriginalVoxelSizeXBox.Text
+            Me.TxtAllVoxelSizeX.Text = Me.OriginalVoxelSizeXTextBox.Text
             Me.TxtAllVoxelSizeY.Text = Me.TxtOriginalVoxelSizeY.Text
             Me.TxtAllVoxelSizeZ.Text = Me.TxtOriginalVoxelSizeX.Text
         End Try
@@ -237,22 +237,22 @@ Partial Public Class frmMain
     ''' TxtPreprocessedWidth therefore still sends the batch boxes back to the originals in the
     ''' catch, even though their own width was valid.
     ''' </summary>
-    Private Sub UpdateAllScaledSizes(ByVal sender As Object, ByVal e As EventArgs) Handles OriginalVoxelSizeXBox.LostFocus
+    Private Sub UpdateAllScaledSizes(ByVal sender As Object, ByVal e As EventArgs) Handles OriginalVoxelSizeXTextBox.LostFocus
         Try
-            Me.TxtAllVoxelSizeX.Text = Format((CDbl(Me.OriginalVoxelSizeXBox.Text) * (Me.IscIn.getImageWidth / CDbl(Me.TxtAllPreprocessedWidth.Text))), "0.####")
+            Me.TxtAllVoxelSizeX.Text = Format((CDbl(Me.OriginalVoxelSizeXTextBox.Text) * (Me.IscIn.getImageWidth / CDbl(Me.TxtAllPreprocessedWidth.Text))), "0.####")
             Me.TxtAllVoxelSizeY.Text = Format((CDbl(Me.TxtOriginalVoxelSizeY.Text) * (Me.IscIn.getImageWidth / CDbl(Me.TxtAllPreprocessedWidth.Text))), "0.####")
 
-            Me.VoxelSizeXBox.Text = Format((CDbl(Me.OriginalVoxelSizeXBox.Text) * (Me.IscIn.getImageWidth / CDbl(Me.TxtPreprocessedWidth.Text))), "0.####")
+            Me.VoxelSizeXBox.Text = Format((CDbl(Me.OriginalVoxelSizeXTextBox.Text) * (Me.IscIn.getImageWidth / CDbl(Me.TxtPreprocessedWidth.Text))), "0.####")
             Me.VoxelSizeYBox.Text = Format((CDbl(Me.TxtOriginalVoxelSizeY.Text) * (Me.IscIn.getImageWidth / CDbl(Me.TxtPreprocessedWidth.Text))), "0.####")
 
-            Me.TxtVoxelSize3dX.Text = Format((CDbl(Me.OriginalVoxelSizeXBox.Text) * (Me.IscIn.getImageWidth / CDbl(Me.TxtPreprocessedWidth.Text))), "0.####")
+            Me.TxtVoxelSize3dX.Text = Format((CDbl(Me.OriginalVoxelSizeXTextBox.Text) * (Me.IscIn.getImageWidth / CDbl(Me.TxtPreprocessedWidth.Text))), "0.####")
             Me.TxtVoxelSize3dY.Text = Format((CDbl(Me.TxtOriginalVoxelSizeY.Text) * (Me.IscIn.getImageWidth / CDbl(Me.TxtPreprocessedWidth.Text))), "0.####")
         Catch ex As Exception
-            Me.TxtAllVoxelSizeX.Text = Me.OriginalVoxelSizeXBox.Text
+            Me.TxtAllVoxelSizeX.Text = Me.OriginalVoxelSizeXTextBox.Text
             Me.TxtAllVoxelSizeY.Text = Me.TxtOriginalVoxelSizeY.Text
             Me.TxtAllVoxelSizeZ.Text = Me.TxtOriginalVoxelSizeX.Text
 
-            Me.VoxelSizeXBox.Text = Me.OriginalVoxelSizeXBox.Text
+            Me.VoxelSizeXBox.Text = Me.OriginalVoxelSizeXTextBox.Text
             Me.VoxelSizeYBox.Text = Me.TxtOriginalVoxelSizeY.Text
             Me.VoxelSizeZBox.Text = Me.TxtOriginalVoxelSizeX.Text
         End Try
@@ -260,20 +260,20 @@ Partial Public Class frmMain
 
     Private Sub UpdateScaledSizesWithCopy(ByVal sender As Object, ByVal e As EventArgs) Handles TxtOriginalVoxelSizeY.LostFocus
         Try
-            Me.TxtAllVoxelSizeX.Text = Format((CDbl(Me.OriginalVoxelSizeXBox.Text) * (Me.IscIn.getImageWidth / CDbl(Me.TxtAllPreprocessedWidth.Text))), "0.####")
+            Me.TxtAllVoxelSizeX.Text = Format((CDbl(Me.OriginalVoxelSizeXTextBox.Text) * (Me.IscIn.getImageWidth / CDbl(Me.TxtAllPreprocessedWidth.Text))), "0.####")
             Me.TxtAllVoxelSizeY.Text = Format((CDbl(Me.TxtOriginalVoxelSizeY.Text) * (Me.IscIn.getImageWidth / CDbl(Me.TxtAllPreprocessedWidth.Text))), "0.####")
 
-            Me.VoxelSizeXBox.Text = Format((CDbl(Me.OriginalVoxelSizeXBox.Text) * (Me.IscIn.getImageWidth / CDbl(Me.TxtPreprocessedWidth.Text))), "0.####")
+            Me.VoxelSizeXBox.Text = Format((CDbl(Me.OriginalVoxelSizeXTextBox.Text) * (Me.IscIn.getImageWidth / CDbl(Me.TxtPreprocessedWidth.Text))), "0.####")
             Me.VoxelSizeYBox.Text = Format((CDbl(Me.TxtOriginalVoxelSizeY.Text) * (Me.IscIn.getImageWidth / CDbl(Me.TxtPreprocessedWidth.Text))), "0.####")
 
-            Me.TxtVoxelSize3dX.Text = Format((CDbl(Me.OriginalVoxelSizeXBox.Text) * (Me.IscIn.getImageWidth / CDbl(Me.TxtPreprocessedWidth.Text))), "0.####")
+            Me.TxtVoxelSize3dX.Text = Format((CDbl(Me.OriginalVoxelSizeXTextBox.Text) * (Me.IscIn.getImageWidth / CDbl(Me.TxtPreprocessedWidth.Text))), "0.####")
             Me.TxtVoxelSize3dY.Text = Format((CDbl(Me.TxtOriginalVoxelSizeY.Text) * (Me.IscIn.getImageWidth / CDbl(Me.TxtPreprocessedWidth.Text))), "0.####")
         Catch ex As Exception
-            Me.TxtAllVoxelSizeX.Text = Me.OriginalVoxelSizeXBox.Text
+            Me.TxtAllVoxelSizeX.Text = Me.OriginalVoxelSizeXTextBox.Text
             Me.TxtAllVoxelSizeY.Text = Me.TxtOriginalVoxelSizeY.Text
             Me.TxtAllVoxelSizeZ.Text = Me.TxtOriginalVoxelSizeX.Text
 
-            Me.VoxelSizeXBox.Text = Me.OriginalVoxelSizeXBox.Text
+            Me.VoxelSizeXBox.Text = Me.OriginalVoxelSizeXTextBox.Text
             Me.VoxelSizeYBox.Text = Me.TxtOriginalVoxelSizeY.Text
             Me.VoxelSizeZBox.Text = Me.TxtOriginalVoxelSizeX.Text
         End Try
@@ -284,23 +284,23 @@ Partial Public Class frmMain
     ''' </summary>
     Private Sub UpdateScaledSizesPartial(ByVal sender As Object, ByVal e As EventArgs) Handles TxtOriginalVoxelSizeX.LostFocus
         Try
-            Me.TxtAllVoxelSizeX.Text = Format((CDbl(Me.OriginalVoxelSizeXBox.Text) * (Me.IscIn.getImageWidth / CDbl(Me.TxtAllPreprocessedWidth.Text))), "0.####")
+            Me.TxtAllVoxelSizeX.Text = Format((CDbl(Me.OriginalVoxelSizeXTextBox.Text) * (Me.IscIn.getImageWidth / CDbl(Me.TxtAllPreprocessedWidth.Text))), "0.####")
             Me.TxtAllVoxelSizeY.Text = Format((CDbl(Me.TxtOriginalVoxelSizeY.Text) * (Me.IscIn.getImageWidth / CDbl(Me.TxtAllPreprocessedWidth.Text))), "0.####")
             Me.TxtAllVoxelSizeZ.Text = Me.TxtOriginalVoxelSizeX.Text
 
-            Me.VoxelSizeXBox.Text = Format((CDbl(Me.OriginalVoxelSizeXBox.Text) * (Me.IscIn.getImageWidth / CDbl(Me.TxtPreprocessedWidth.Text))), "0.####")
+            Me.VoxelSizeXBox.Text = Format((CDbl(Me.OriginalVoxelSizeXTextBox.Text) * (Me.IscIn.getImageWidth / CDbl(Me.TxtPreprocessedWidth.Text))), "0.####")
             Me.VoxelSizeYBox.Text = Format((CDbl(Me.TxtOriginalVoxelSizeY.Text) * (Me.IscIn.getImageWidth / CDbl(Me.TxtPreprocessedWidth.Text))), "0.####")
             Me.VoxelSizeZBox.Text = Me.TxtOriginalVoxelSizeX.Text
 
-            Me.TxtVoxelSize3dX.Text = Format((CDbl(Me.OriginalVoxelSizeXBox.Text) * (Me.IscIn.getImageWidth / CDbl(Me.TxtPreprocessedWidth.Text))), "0.####")
+            Me.TxtVoxelSize3dX.Text = Format((CDbl(Me.OriginalVoxelSizeXTextBox.Text) * (Me.IscIn.getImageWidth / CDbl(Me.TxtPreprocessedWidth.Text))), "0.####")
             Me.TxtVoxelSize3dY.Text = Format((CDbl(Me.TxtOriginalVoxelSizeY.Text) * (Me.IscIn.getImageWidth / CDbl(Me.TxtPreprocessedWidth.Text))), "0.####")
             Me.TxtVoxelSize3dZ.Text = Me.TxtOriginalVoxelSizeX.Text
         Catch ex As Exception
-            Me.TxtAllVoxelSizeX.Text = Me.OriginalVoxelSizeXBox.Text
+            Me.TxtAllVoxelSizeX.Text = Me.OriginalVoxelSizeXTextBox.Text
             Me.TxtAllVoxelSizeY.Text = Me.TxtOriginalVoxelSizeY.Text
             Me.TxtAllVoxelSizeZ.Text = Me.TxtOriginalVoxelSizeX.Text
 
-            Me.VoxelSizeXBox.Text = Me.OriginalVoxelSizeXBox.Text
+            Me.VoxelSizeXBox.Text = Me.OriginalVoxelSizeXTextBox.Text
             Me.VoxelSizeYBox.Text = Me.TxtOriginalVoxelSizeY.Text
             Me.VoxelSizeZBox.Text = Me.TxtOriginalVoxelSizeX.Text
         End Try
@@ -316,19 +316,19 @@ Partial Public Class frmMain
     ''' </summary>
     Private Sub UpdateScaledSizesShort()
         Try
-            Me.VoxelSizeXBox.Text = Format((CDbl(Me.OriginalVoxelSizeXBox.Text) * (Me.IscIn.getImageWidth / CDbl(Me.TxtPreprocessedWidth.Text))), "0.####")
+            Me.VoxelSizeXBox.Text = Format((CDbl(Me.OriginalVoxelSizeXTextBox.Text) * (Me.IscIn.getImageWidth / CDbl(Me.TxtPreprocessedWidth.Text))), "0.####")
             Me.VoxelSizeYBox.Text = Format((CDbl(Me.TxtOriginalVoxelSizeY.Text) * (Me.IscIn.getImageWidth / CDbl(Me.TxtPreprocessedWidth.Text))), "0.####")
             Me.VoxelSizeZBox.Text = Me.TxtOriginalVoxelSizeX.Text
 
-            Me.TxtVoxelSize3dX.Text = Format((CDbl(Me.OriginalVoxelSizeXBox.Text) * (Me.IscIn.getImageWidth / CDbl(Me.TxtPreprocessedWidth.Text))), "0.####")
+            Me.TxtVoxelSize3dX.Text = Format((CDbl(Me.OriginalVoxelSizeXTextBox.Text) * (Me.IscIn.getImageWidth / CDbl(Me.TxtPreprocessedWidth.Text))), "0.####")
             Me.TxtVoxelSize3dY.Text = Format((CDbl(Me.TxtOriginalVoxelSizeY.Text) * (Me.IscIn.getImageWidth / CDbl(Me.TxtPreprocessedWidth.Text))), "0.####")
             Me.TxtVoxelSize3dZ.Text = Me.TxtOriginalVoxelSizeX.Text
         Catch ex As Exception
-            Me.VoxelSizeXBox.Text = Me.OriginalVoxelSizeXBox.Text
+            Me.VoxelSizeXBox.Text = Me.OriginalVoxelSizeXTextBox.Text
             Me.VoxelSizeYBox.Text = Me.TxtOriginalVoxelSizeY.Text
             Me.VoxelSizeZBox.Text = Me.TxtOriginalVoxelSizeX.Text
 
-            Me.TxtVoxelSize3dX.Text = Me.OriginalVoxelSizeXBox.Text
+            Me.TxtVoxelSize3dX.Text = Me.OriginalVoxelSizeXTextBox.Text
             Me.TxtVoxelSize3dY.Text = Me.TxtOriginalVoxelSizeY.Text
             Me.TxtVoxelSize3dZ.Text = Me.TxtOriginalVoxelSizeX.Text
         End Try
@@ -336,13 +336,13 @@ Partial Public Class frmMain
 
     ''' <summary>
     ''' TxtOriginalVoxelSizeX is checked under the label "Voxel Size Z", and the catch blocks above
-    ''' copy it into every Z box. It is the Z source, and OriginalVoxelSizeXBox is the X source.
+    ''' copy it into every Z box. It is the Z source, and OriginalVoxelSizeXTextBox is the X source.
     ''' Empty boxes pass. Checking stops at the first failure, so at most one message is shown.
     ''' </summary>
     Private Function ValidateVoxelSizes() As Boolean
         Dim result As Boolean = True
-        If Me.OriginalVoxelSizeXBox.Text.Length > 0 Then
-            If Not ValidateNumericValue(Me.OriginalVoxelSizeXBox.Text, "Voxel Size X") Then
+        If Me.OriginalVoxelSizeXTextBox.Text.Length > 0 Then
+            If Not ValidateNumericValue(Me.OriginalVoxelSizeXTextBox.Text, "Voxel Size X") Then
                 result = False
             End If
         End If
@@ -400,7 +400,7 @@ Partial Public Class frmMain
     ''' <summary>
     ''' Answering No keeps the debug group hidden.
     ''' </summary>
-    Private Sub ToggleDebugPanel(ByVal sender As Object, ByVal e As EventArgs) Handles DebugToggleLabel.Click
+    Private Sub ToggleDebugPanel(ByVal sender As Object, ByVal e As EventArgs) Handles DebugDMenuItem.Click
         If Me._debugPrompted = False Then
             If MsgBox("デバッグ用項目を表示させますか?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
                 Me.GrpDebug.Visible = True
@@ -412,7 +412,7 @@ Partial Public Class frmMain
         End If
     End Sub
 
-    Private Sub ClearWorkingDirectories(ByVal sender As Object, ByVal e As EventArgs) Handles BtnClearWorkingDir.Click
+    Private Sub ClearWorkingDirectories(ByVal sender As Object, ByVal e As EventArgs) Handles BtnWorkingDir.Click
         ' Both the working folder and its total subfolder are cleared.
         AppHelpers.DeleteFiles("WorkingDir\", "*.*", DateTime.MinValue)
         AppHelpers.DeleteFiles("WorkingDir\total", "*.*", DateTime.MinValue)
@@ -452,7 +452,7 @@ Partial Public Class frmMain
         End If
     End Sub
 
-    Private Sub OpenProjectWebsite(ByVal sender As Object, ByVal e As EventArgs) Handles WebsiteLinkLabel.Click
+    Private Sub OpenProjectWebsite(ByVal sender As Object, ByVal e As EventArgs) Handles CheckUpdateMenuItem.Click
         System.Diagnostics.Process.Start("http://www.lab.example/3DAI/MIPHA/index.html")
     End Sub
 
@@ -462,7 +462,69 @@ Partial Public Class frmMain
     Private Sub OnEmptyStatusMessage(ByVal message As String)
     End Sub
 
-    Private Sub RunPrediction(ByVal sender As Object, ByVal e As EventArgs) Handles BtnPredictionExecute.Click
+    ''' <summary>
+    ''' 推定モデル作成の入力チェック。最初の不備でメッセージを表示して False を返す
+    ''' (数値は呼出し側で CSng / CInt される)
+    ''' </summary>
+    Private Function ValidateCharacteristicsInputs(ByVal dataFile As String, ByVal modelName As String, ByVal hiddenDecay As String, ByVal outputDecay As String,
+                                                   ByVal hiddenNoise As String, ByVal outputNoise As String, ByVal maxHiddenNodes As String) As Boolean
+        If dataFile = "" OrElse Not File.Exists(dataFile) Then
+            MessageBox.Show("指定した組織特性データファイルが存在しません。", "エラー", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Return False
+        End If
+        If modelName = "" Then
+            MessageBox.Show("推定モデル名を入力してください。", "エラー", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Return False
+        End If
+        Dim rates As String() = {hiddenDecay, outputDecay, hiddenNoise, outputNoise}
+        Dim names As String() = {"重み減衰率(隠れ層)", "重み減衰率(出力層)", "雑音(カルマン)隠れ層", "雑音(カルマン)出力層"}
+        Dim rate As Single
+        For i As Integer = 0 To 3
+            If Not Single.TryParse(rates(i), rate) Then
+                MessageBox.Show("入力された値が数値ではありません。 [" & names(i) & "]", "エラー", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                Return False
+            End If
+        Next
+        Dim nodes As Integer
+        If Not Integer.TryParse(maxHiddenNodes, nodes) OrElse nodes <= 0 Then
+            MessageBox.Show("隠れ層構造-最大ノード数には1以上の整数を入力してください。", "エラー", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Return False
+        End If
+        Return True
+    End Function
+
+    ''' <summary>
+    ''' 特性推定の入力チェック(組織データファイルと推定モデルファイルが存在すること)
+    ''' </summary>
+    Private Function ValidateInputFiles(ByVal dataFile As String, ByVal modelFile As String) As Boolean
+        If dataFile = "" OrElse Not File.Exists(dataFile) Then
+            MessageBox.Show("指定した組織データファイルが存在しません。", "エラー", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Return False
+        End If
+        If modelFile = "" OrElse Not File.Exists(modelFile) Then
+            MessageBox.Show("指定したモデルファイルが存在しません。", "エラー", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Return False
+        End If
+        Return True
+    End Function
+
+    ''' <summary>
+    ''' PREDICT の結果ファイル(BranchCsvPath)を関連付けられたアプリケーションで開く。
+    ''' 失敗した実行の後にも呼ばれるため、ファイルが無いときは何もしない
+    ''' </summary>
+    Private Sub OpenResultCsv() Handles ResultOutPutButton.Click
+        If File.Exists(BranchCsvPath) Then
+            Dim proc As New System.Diagnostics.Process()
+            Try
+                proc.StartInfo.FileName = BranchCsvPath
+                proc.Start()
+            Catch ex As Exception
+                MessageBox.Show(ex.Message)
+            End Try
+        End If
+    End Sub
+
+    Private Sub RunPrediction(ByVal sender As Object, ByVal e As EventArgs) Handles ExecutionButton.Click
         ' Both the 64-bit and the x86 Program Files locations are checked. The run stops only when
         ' neither has predictctl.exe.
         If Not File.Exists("C:\Program Files\NeuralWare\NeuralWorks\Predict\predictcl.exe") Then
@@ -478,7 +540,7 @@ Partial Public Class frmMain
                 '作成の場合
                 '戻り値の設定
                 Me.SkeletonClassNumber = 1                                                              '予期せぬエラー
-                Me.ResultTextBox.Text = String.Empty
+                Me.ResultOutputTextBox.Text = String.Empty
                 Me.InverseAnalysisExePath = String.Empty
 
                 Me.FolderPathCache = Me.OrganizationCharacteristicsDataFilePathTextBox.Text.Trim()       '組織データ
@@ -526,52 +588,52 @@ Partial Public Class frmMain
                     Loop
                     '閉じる
                     reader.Close()
-                    Me.ResultTextBox.Text = Me.InverseAnalysisExePath
+                    Me.ResultOutputTextBox.Text = Me.InverseAnalysisExePath
                     Me.ResultOutPutButton.Enabled = True
                 ElseIf Me.SkeletonClassNumber = 1 Then
                     '予期せぬエラー
-                    Me.ResultTextBox.Text = "モデル作成エラー"
+                    Me.ResultOutputTextBox.Text = "モデル作成エラー"
                 ElseIf Me.SkeletonClassNumber = 2 Then
                     'モデル名称が不正
-                    Me.ResultTextBox.Text = "モデル名称が不正"
+                    Me.ResultOutputTextBox.Text = "モデル名称が不正"
                 ElseIf Me.SkeletonClassNumber = 3 Then
                     '雑音設定が不正
-                    Me.ResultTextBox.Text = "雑音設定が不正"
+                    Me.ResultOutputTextBox.Text = "雑音設定が不正"
                 ElseIf Me.SkeletonClassNumber = 4 Then
                     'データ変換設定が不正
-                    Me.ResultTextBox.Text = "データ変換設定が不正"
+                    Me.ResultOutputTextBox.Text = "データ変換設定が不正"
                 ElseIf Me.SkeletonClassNumber = 5 Then
                     '変数選択設定が不正
-                    Me.ResultTextBox.Text = "変数選択設定が不正"
+                    Me.ResultOutputTextBox.Text = "変数選択設定が不正"
                 ElseIf Me.SkeletonClassNumber = 6 Then
                     'ネットワーク探索設定が不正
-                    Me.ResultTextBox.Text = "ネットワーク探索設定が不正"
+                    Me.ResultOutputTextBox.Text = "ネットワーク探索設定が不正"
                 ElseIf Me.SkeletonClassNumber = 7 Then
                     '隠れ層構造-最大ノード数が不正
-                    Me.ResultTextBox.Text = "隠れ層構造-最大ノード数が不正"
+                    Me.ResultOutputTextBox.Text = "隠れ層構造-最大ノード数が不正"
                 ElseIf Me.SkeletonClassNumber = 8 Then
                     '出力層の伝達関数が不正
-                    Me.ResultTextBox.Text = "出力層の伝達関数が不正"
+                    Me.ResultOutputTextBox.Text = "出力層の伝達関数が不正"
                 ElseIf Me.SkeletonClassNumber = 9 Then
                     '重み減衰率(隠れ層)が不正
-                    Me.ResultTextBox.Text = "重み減衰率(隠れ層)が不正"
+                    Me.ResultOutputTextBox.Text = "重み減衰率(隠れ層)が不正"
                 ElseIf Me.SkeletonClassNumber = 10 Then
                     '重み減衰率(出力層)が不正
-                    Me.ResultTextBox.Text = "重み減衰率(出力層)が不正"
+                    Me.ResultOutputTextBox.Text = "重み減衰率(出力層)が不正"
                 ElseIf Me.SkeletonClassNumber = 11 Then
                     '雑音(カルマン)隠れ層が不正
-                    Me.ResultTextBox.Text = "雑音(カルマン)隠れ層が不正"
+                    Me.ResultOutputTextBox.Text = "雑音(カルマン)隠れ層が不正"
                 ElseIf Me.SkeletonClassNumber = 12 Then
                     '雑音(カルマン)出力層が不正
-                    Me.ResultTextBox.Text = "雑音(カルマン)出力層が不正"
+                    Me.ResultOutputTextBox.Text = "雑音(カルマン)出力層が不正"
                 ElseIf Me.SkeletonClassNumber = 13 Then
                     '外れ値非検出フラグが不正
-                    Me.ResultTextBox.Text = "外れ値非検出フラグが不正"
+                    Me.ResultOutputTextBox.Text = "外れ値非検出フラグが不正"
                 ElseIf Me.SkeletonClassNumber = 14 Then
                     '出力数の設定エラー
-                    Me.ResultTextBox.Text = "出力数の設定エラー"
+                    Me.ResultOutputTextBox.Text = "出力数の設定エラー"
                 Else
-                    Me.ResultTextBox.Text = "予期せぬエラー"
+                    Me.ResultOutputTextBox.Text = "予期せぬエラー"
                 End If
             Else
                 '特性推定の場合
@@ -587,17 +649,17 @@ Partial Public Class frmMain
                 If Me.SkeletonClassNumber = 0 Then
                     '作成完了の場合
                     Me.AllOutputPath = Me.BranchCsvPath
-                    Me.ResultTextBox.Text = "以下のファイルが作成されました。" & Environment.NewLine & Me.AllOutputPath
+                    Me.ResultOutputTextBox.Text = "以下のファイルが作成されました。" & Environment.NewLine & Me.AllOutputPath
                     Me.ResultOutPutButton.Enabled = True
                 ElseIf Me.SkeletonClassNumber = 1 Then
                     '特性推定エラー
-                    Me.ResultTextBox.Text = "特性推定エラー"
+                    Me.ResultOutputTextBox.Text = "特性推定エラー"
                 ElseIf Me.SkeletonClassNumber = 2 Then
                     '組織データが不正
-                    Me.ResultTextBox.Text = "組織データが不正"
-                ElseIf Me.SkeletonClassNumber = 2 Then
+                    Me.ResultOutputTextBox.Text = "組織データが不正"
+                ElseIf Me.SkeletonClassNumber = 3 Then
                     '推定モデルが不正
-                    Me.ResultTextBox.Text = "推定モデルが不正"
+                    Me.ResultOutputTextBox.Text = "推定モデルが不正"
                 End If
             End If
 

@@ -8,6 +8,12 @@ Namespace Global.Launcher
         
         Private Shared defaultInstance As AppSettings = CType(Global.System.Configuration.ApplicationSettingsBase.Synchronized(New AppSettings()),AppSettings)
         
+        Public Shared ReadOnly Property [Default]() As AppSettings
+            Get
+                Return defaultInstance
+            End Get
+        End Property
+        
 #Region "My.Settings 自動保存機能"
     Private Shared addedHandler As Boolean
 

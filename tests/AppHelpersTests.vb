@@ -1,0 +1,142 @@
+''' <summary>Samples (frmSampleAdd), the working-file and image helpers, the licence gate at start and the splash.</summary>
+Public Class AppHelpersTests
+
+    ''' <summary>Closes each message box as a user would and keeps its text; between boxes runs onIdle.</summary>
+    Private Class MessageBoxCloser
+        Implements IDisposable
+        Public ReadOnly Texts As New List(Of String)
+        Private ReadOnly _timer As New Timer With {.Interval = 100}
+
+        Sub New(Optional onIdle As Action = Nothing)
+            AddHandler _timer.Tick,
+                Sub()
+                    Dim box = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.GetType().Name = "MessageBoxForm")
+                    If box IsNot Nothing Then
+                        Texts.Add(CStr(box.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(box)))
+                        box.Close()
+                    ElseIf onIdle IsNot Nothing Then
+                        onIdle()
+                    End If
+                End Sub
+            _timer.Start()
+        End Sub
+
+        Sub Dispose() Implements IDisposable.Dispose
+            _timer.Dispose()
+        End Sub
+    End Class
+
+    <Fact>
+    Sub NewSampleFromDialogMakesFoldersAndCopiesSettingsWhenAsked()
+        Dim copied As String = "t" & Guid.NewGuid().ToString("N").Substring(0, 10)
+        Dim plain As String = copied & "n"
+        Try
+            Using boxes As New MessageBoxCloser()
+                ' 作成 (copy the current sample's settings) and コピーせずに作成, as the user clicks them.
+                Dim add As New frmSampleAdd
+                add.SampleNameTextBox.Text = copied
+                Click(add.NewButton)
+                add = New frmSampleAdd
+                add.SampleNameTextBox.Text = plain
+                Click(add.NewNoCopyButton)
+                ' A full-width name is refused and makes nothing.
+                add = New frmSampleAdd
+                add.SampleNameTextBox.Text = "試料１"
+                Click(add.NewNoCopyButton)
+                Assert.Equal({"半角英数字を入力して下さい。"}, boxes.Texts)
+            End Using
+
+            For Each name In {copied, plain}
+                Assert.True(Directory.Exists(AppHelpers.GetPreprocessFolder(name)))
+                Assert.True(Directory.Exists(AppHelpers.GetAnalyzeFolder(name)))
+                Assert.True(Directory.Exists(AppHelpers.GetAnalyzeCsvFolder(name)))
+                Assert.True(Directory.Exists(AppHelpers.GetSampleOutputDirectory(name)))
+            Next
+            Assert.False(Directory.Exists(AppHelpers.sPath & "\試料１"))
+            Assert.False(File.Exists(AppHelpers.GetSampleDirectory(plain) & "\MIPHA_settings.config"))
+            Dim settings As clsSettings
+            Using reader As New StreamReader(AppHelpers.GetSampleDirectory(copied) & "\MIPHA_settings.config")
+                settings = CType(New Xml.Serialization.XmlSerializer(GetType(clsSettings)).Deserialize(reader), clsSettings)
+            End Using
+            Assert.Equal(AppHelpers.GetPreprocessFolder(copied), settings.PreprocessOutput)
+            Assert.Equal(AppHelpers.GetAnalyzeFolder(copied), settings.TWSOutput)
+            Assert.Equal(AppHelpers.GetAnalyzeCsvFolder(copied), settings.AnalyzeCsvOutputFolder)
+        Finally
+            For Each name In {copied, plain}
+                If Directory.Exists(AppHelpers.GetSampleDirectory(name)) Then Directory.Delete(AppHelpers.GetSampleDirectory(name), True)
+            Next
+        End Try
+    End Sub
+
+    <Fact>
+    Sub DeleteFilesKeepsFilesNewerThanTheDateAndOtherPatterns()
+        Dim folder As String = NewTempFolder()
+        For Each name In {"old.csv", "new.csv", "keep.txt"}
+            File.WriteAllText(Path.Combine(folder, name), "x")
+        Next
+        File.SetLastWriteTime(Path.Combine(folder, "old.csv"), Now.AddDays(-2))
+        AppHelpers.DeleteFiles(folder, "*.csv", Now.AddDays(-1))
+        Assert.Equal({"keep.txt", "new.csv"}, Directory.GetFiles(folder).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f))
+        AppHelpers.DeleteFiles(folder, "*.csv", Date.MinValue)
+        AppHelpers.DeleteFiles(Path.Combine(folder, "missing"), "*.csv", Nothing)
+        Assert.Equal({"keep.txt"}, Directory.GetFiles(folder).Select(Function(f) Path.GetFileName(f)))
+        Directory.Delete(folder, True)
+    End Sub
+
+    <Fact>
+    Sub FirstImageIsTheFirstImageFileByName()
+        Dim folder As String = NewTempFolder()
+        For Each name In {"notes.txt", "b0002.tif", "b0001.tif"}
+            File.WriteAllText(Path.Combine(folder, name), "x")
+        Next
+        Assert.Equal(Path.Combine(folder, "b0001.tif"), AppHelpers.FindFirstFile(folder, "*.*"))
+        Dim empty As String = NewTempFolder()
+        Assert.Equal(empty & "\*.*", AppHelpers.FindFirstFile(empty, "*.*"))
+        Directory.Delete(folder, True)
+        Directory.Delete(empty, True)
+    End Sub
+
+    <Fact>
+    Sub LicenceGateRefusesEveryCodeAndEndsTheProgram()
+        ' Drives frmSerial as a user would: OK with no code, OK with a code, then Cancel (Nothing).
+        Dim steps As New Queue(Of String)({"", "ABCD-EFGH-IJKL-MNOP", Nothing})
+        Dim busy As Boolean = False
+        Dim onIdle As Action =
+            Sub()
+                Dim serial = Application.OpenForms.OfType(Of frmSerial)().FirstOrDefault()
+                If serial Is Nothing OrElse busy OrElse steps.Count = 0 Then Return
+                busy = True
+                Dim code As String = steps.Dequeue()
+                serial.BeginInvoke(New MethodInvoker(
+                    Sub()
+                        If code Is Nothing Then
+                            Click(serial.CancelButton)
+                        Else
+                            serial.SerialTextBox.Text = code
+                            Click(serial.OkButton)
+                        End If
+                        busy = False
+                    End Sub))
+            End Sub
+        Dim started As Object
+        Using boxes As New MessageBoxCloser(onIdle)
+            started = CallPrivate(New Global.mipha.My.MyApplication(), "OnInitialize", New Collections.ObjectModel.ReadOnlyCollection(Of String)(New List(Of String)))
+            Assert.Equal({"シリアルコードを入力してください。", "シリアルコードが正しくありません。入力したシリアルコードを確認してください。"}, boxes.Texts)
+        End Using
+        Assert.False(CBool(started))
+        Assert.Equal("", AppHelpers.Read("Software\melrilin\reg"))
+    End Sub
+
+    <Fact>
+    Sub SplashShowsVersionAndLicencePeriod()
+        Dim v As Version = GetType(SplashScreen1).Assembly.GetName().Version
+        AppHelpers.availablePeriod = "2099/12/31"
+        Using splash As New SplashScreen1()
+            CallPrivate(splash, "OnLoad", EventArgs.Empty)
+            Assert.Equal("バージョン " & v.Major & "." & v.Minor & "." & v.Build, splash.VersionLabel.Text)
+            Assert.EndsWith("使用可能期間：2099/12/31", splash.UseDayLabel.Text)
+        End Using
+        AppHelpers.availablePeriod = ""
+    End Sub
+
+End Class
