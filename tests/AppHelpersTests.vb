@@ -27,33 +27,49 @@ Public Class AppHelpersTests
     End Class
 
     <Fact>
-    Sub NewSampleFromDialogMakesFoldersAndCopiesSettingsWhenAsked()
-        Dim copied As String = "t" & Guid.NewGuid().ToString("N").Substring(0, 10)
-        Dim plain As String = copied & "n"
+    Sub NewSampleMakesFoldersAndCopiesSettingsWhenAsked()
+        Dim plain As String = "t" & Guid.NewGuid().ToString("N").Substring(0, 10)
+        Dim copied As String = plain & "c"
+        ' The program's main form is the default instance, which createNewSample saves from.
+        Dim main As frmMain = Global.mipha.My.MyProject.Forms.frmMain
+        CallPrivate(main, "OnLoad", EventArgs.Empty)
+        ' Each step types a name into frmSampleAdd and clicks one of its buttons.
+        Dim steps As New Queue(Of Tuple(Of String, Boolean))
+        Dim busy As Boolean = False
+        Dim onIdle As Action =
+            Sub()
+                Dim add = Application.OpenForms.OfType(Of frmSampleAdd)().FirstOrDefault()
+                If add Is Nothing OrElse busy OrElse steps.Count = 0 Then Return
+                busy = True
+                Dim s = steps.Dequeue()
+                add.BeginInvoke(New MethodInvoker(
+                    Sub()
+                        add.SampleNameTextBox.Text = s.Item1
+                        Click(If(s.Item2, add.NewButton, add.NewNoCopyButton))
+                        busy = False
+                    End Sub))
+            End Sub
         Try
-            Using boxes As New MessageBoxCloser()
-                ' 作成 (copy the current sample's settings) and コピーせずに作成, as the user clicks them.
-                Dim add As New frmSampleAdd
-                add.SampleNameTextBox.Text = copied
-                Click(add.NewButton)
-                add = New frmSampleAdd
-                add.SampleNameTextBox.Text = plain
-                Click(add.NewNoCopyButton)
-                ' A full-width name is refused and makes nothing.
-                add = New frmSampleAdd
-                add.SampleNameTextBox.Text = "試料１"
-                Click(add.NewNoCopyButton)
+            Using boxes As New MessageBoxCloser(onIdle)
+                ' A full-width name is refused, then コピーせずに作成.
+                steps.Enqueue(Tuple.Create("試料１", False))
+                steps.Enqueue(Tuple.Create(plain, False))
+                Click(main.BtnNewSample)
+                Assert.False(File.Exists(AppHelpers.GetSampleDirectory(plain) & "\MIPHA_settings.config"))
+                ' 作成: copies the current sample's settings into the new one.
+                steps.Enqueue(Tuple.Create(copied, True))
+                Click(main.BtnNewSample)
                 Assert.Equal({"半角英数字を入力して下さい。"}, boxes.Texts)
             End Using
 
+            Assert.Equal(copied, main.CboSampleName.Text)
+            Assert.False(Directory.Exists(AppHelpers.sPath & "\試料１"))
             For Each name In {copied, plain}
                 Assert.True(Directory.Exists(AppHelpers.GetPreprocessFolder(name)))
                 Assert.True(Directory.Exists(AppHelpers.GetAnalyzeFolder(name)))
                 Assert.True(Directory.Exists(AppHelpers.GetAnalyzeCsvFolder(name)))
                 Assert.True(Directory.Exists(AppHelpers.GetSampleOutputDirectory(name)))
             Next
-            Assert.False(Directory.Exists(AppHelpers.sPath & "\試料１"))
-            Assert.False(File.Exists(AppHelpers.GetSampleDirectory(plain) & "\MIPHA_settings.config"))
             Dim settings As clsSettings
             Using reader As New StreamReader(AppHelpers.GetSampleDirectory(copied) & "\MIPHA_settings.config")
                 settings = CType(New Xml.Serialization.XmlSerializer(GetType(clsSettings)).Deserialize(reader), clsSettings)

@@ -123,10 +123,14 @@ Public Class HostJobsTests
             ' As DoAll does after its confirmation.
             Dim prg As New clsProgressListWindow
             prg.addProgressData(sample, "開始前", 4, 0)
-            prg.Show(f)
             CallPrivate(f, "ApplyBatchSettingsToTabs", f, EventArgs.Empty, False)
-            Dim done As Boolean = CallPrivate(f, "RunAllProcessingSteps", prg, 0)
-            prg.Close()
+            Dim done As Boolean
+            Try
+                done = f.GetType().GetMethod("RunAllProcessingSteps", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, New Object() {prg, 0})
+            Catch ex As Exception
+                File.WriteAllText("/tmp/dbg.txt", ex.ToString())
+            End Try
+            File.AppendAllText("/tmp/dbg.txt", "done=" & done & " msg=" & f.StatusMessageLabel.Text)
             Assert.True(done, f.StatusMessageLabel.Text)
             CallPrivate(f, "CollectResultsLogged_Tick", f.TimAllAnalyzeSum, EventArgs.Empty)
 
