@@ -488,7 +488,7 @@ Partial Public Class frmMain
             Dim previewPath As String = GetFileNameWithExtension(filePath)
             previewPath = AppHelpers.GetFolderPath(CboSampleName.Text) & "\" & previewPath
             If IO.File.Exists(previewPath) Then
-                Dim previewImage As Image = Image.FromFile(previewPath)
+                Dim previewImage As Image = Image.FromFile(previewPath.Replace("\"c, IO.Path.DirectorySeparatorChar))
                 IscOutForcedPreprocess.showImage(previewImage)
                 previewImage.Dispose()
             End If

@@ -123,14 +123,19 @@ Public Class HostJobsTests
             ' As DoAll does after its confirmation.
             Dim prg As New clsProgressListWindow
             prg.addProgressData(sample, "開始前", 4, 0)
+            ' Show waits for Activated, which no window manager raises under Xvfb: raise it as one would.
+            Dim showing As New Threading.Thread(Sub() prg.Show(f))
+            showing.Start()
+            Dim progressForm As Form = Nothing
+            Do While progressForm Is Nothing OrElse Not progressForm.IsHandleCreated
+                Threading.Thread.Sleep(100)
+                progressForm = GetType(clsProgressListWindow).GetField("pform", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(prg)
+            Loop
+            progressForm.Invoke(Sub() CallPrivate(progressForm, "OnActivated", EventArgs.Empty))
+            showing.Join()
             CallPrivate(f, "ApplyBatchSettingsToTabs", f, EventArgs.Empty, False)
-            Dim done As Boolean
-            Try
-                done = f.GetType().GetMethod("RunAllProcessingSteps", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, New Object() {prg, 0})
-            Catch ex As Exception
-                File.WriteAllText("/tmp/dbg.txt", ex.ToString())
-            End Try
-            File.AppendAllText("/tmp/dbg.txt", "done=" & done & " msg=" & f.StatusMessageLabel.Text)
+            Dim done As Boolean = CallPrivate(f, "RunAllProcessingSteps", prg, 0)
+            prg.Close()
             Assert.True(done, f.StatusMessageLabel.Text)
             CallPrivate(f, "CollectResultsLogged_Tick", f.TimAllAnalyzeSum, EventArgs.Empty)
 
