@@ -291,6 +291,16 @@ Public Module AppHelpers
         'エラー情報はどこにも記録していないので、リセットするものはない
     End Sub
 
+    ''' <summary>文書・URL を関連付けられたアプリケーションで開く。Mono の Process.Start は開くプログラムを
+    ''' 起動できないので、Windows 以外では xdg-open に渡す。</summary>
+    Public Sub OpenWithAssociatedApplication(ByVal target As String)
+        If Environment.OSVersion.Platform = PlatformID.Unix Then
+            Process.Start(New ProcessStartInfo("xdg-open", """" & target & """") With {.UseShellExecute = False})
+        Else
+            Process.Start(target)
+        End If
+    End Sub
+
 #End Region
 
 #Region "ライセンス"

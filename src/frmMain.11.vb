@@ -578,15 +578,10 @@ Partial Public Class frmMain
 
     Private Sub OpenResultFile()
         If GasStatusMessage <> "" Then
-            ' In .NET Framework, Process.Start uses the shell by default, so a document path opens
-            ' in its associated application. A failure only shows the message and leaves the form
-            ' as it is.
-            Dim proc As New System.Diagnostics.Process()
+            ' The document path opens in its associated application. A failure only shows the
+            ' message and leaves the form as it is.
             Try
-                With proc
-                    .StartInfo.FileName = GasStatusMessage
-                    .Start()
-                End With
+                AppHelpers.OpenWithAssociatedApplication(GasStatusMessage)
             Catch ex As Exception
                 MessageBox.Show(ex.Message)
             End Try

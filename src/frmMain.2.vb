@@ -131,8 +131,8 @@ Partial Public Class frmMain
     ''' <summary>Load image in input folder</summary>
     Private Sub ReloadImageList()
 
-        ' Files are listed by extension in this order and are not sorted, so the slider follows
-        ' this order.
+        ' Files are listed by extension in this order, by name within each extension, so the
+        ' slider follows this order.
         ImageFileList.Clear()
         CollectFiles(InputFolderBox.Text, "*.tif", ImageFileList)
         CollectFiles(InputFolderBox.Text, "*.tiff", ImageFileList)
@@ -164,7 +164,7 @@ Partial Public Class frmMain
     Private Sub CollectFiles(ByVal folderPath As String, ByVal pattern As String, ByVal fileList As ArrayList)
 
         Try
-            Dim files = System.IO.Directory.EnumerateFiles(folderPath, pattern)
+            Dim files = System.IO.Directory.EnumerateFiles(folderPath, pattern).OrderBy(Function(f) f, StringComparer.OrdinalIgnoreCase)
             For Each filePath As String In files
                 ' EnumerateFiles with a three-letter extension such as "*.tif" also matches
                 ' ".tiff" files, so the exact extension test keeps each file in the list once,
@@ -733,7 +733,7 @@ Partial Public Class frmMain
 
             ' open the browser
             If IsNothing(browser) Then
-                System.Diagnostics.Process.Start(url)
+                AppHelpers.OpenWithAssociatedApplication(url)
             Else
                 WebBrowser1.Navigate(New Uri(url))
             End If

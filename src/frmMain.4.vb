@@ -78,7 +78,7 @@ Partial Public Class frmMain
             StatusMessageLabel.Text = "TWSによる領域抽出中です。"
 
             'TWS の分類器で領域抽出をする。
-            output = WriteClassifyMacro(tmpaaa, TwsOutputFolderBox.Text, tmp2dclass, TxtPreprocess.Text, TxtAllOutputFolderPreprocess.Text)
+            output = WriteClassifyMacro(tmpaaa, TwsOutputFolderBox.Text, tmp2dclass, TxtPreprocess.Text, AppHelpers.GetPreprocessFolder(CboSampleName.Text))
 
             ' An empty result from WriteClassifyMacro skips loading and the preview redraw. The
             ' status label and radio buttons below are still reset.

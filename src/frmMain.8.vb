@@ -122,9 +122,9 @@ Partial Public Class frmMain
 
     Private Sub LaunchExternalApp(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnExecExcel.Click
         Try
-            ' Quotes keep paths with spaces as a single file name and a single argument.
+            ' Quotes keep a data path with spaces as a single argument.
             System.Diagnostics.Process.Start(New System.Diagnostics.ProcessStartInfo() With {
-                        .FileName = Chr(34) & TxtExcelExe.Text & Chr(34),
+                        .FileName = TxtExcelExe.Text,
                         .Arguments = Chr(34) & TxtExcelData.Text & Chr(34)
                     })
 
@@ -212,7 +212,7 @@ Partial Public Class frmMain
 
     Private Sub OpenManual(ByVal sender As Object, ByVal e As System.EventArgs) Handles ToolStripMenuItemManual.Click
         Try
-            System.Diagnostics.Process.Start("http://manual.example/MIPHA_manual.pdf")
+            AppHelpers.OpenWithAssociatedApplication("http://manual.example/MIPHA_manual.pdf")
         Catch ex As Exception
             MsgBox(ex.Message)
         End Try
@@ -220,7 +220,7 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub OpenForumLink(ByVal sender As Object, ByVal e As System.EventArgs) Handles ToolStripMenuItemBbs.Click
-        System.Diagnostics.Process.Start("http://forum.example/board/")
+        AppHelpers.OpenWithAssociatedApplication("http://forum.example/board/")
     End Sub
 
     ''' <summary>
@@ -247,7 +247,7 @@ Partial Public Class frmMain
         Try
             ' The tool runs from its own folder, so it can find files relative to its executable.
             System.Diagnostics.Process.Start(New System.Diagnostics.ProcessStartInfo() With {
-                        .FileName = Chr(34) & TxtInverseAnalysisExe.Text & Chr(34),
+                        .FileName = TxtInverseAnalysisExe.Text,
                         .Arguments = Chr(34) & TxtExcelExe.Text & Chr(34),
                         .WorkingDirectory = Path.GetDirectoryName(TxtInverseAnalysisExe.Text)
                                           })

@@ -414,8 +414,8 @@ Partial Public Class frmMain
 
     Private Sub ClearWorkingDirectories(ByVal sender As Object, ByVal e As EventArgs) Handles BtnWorkingDir.Click
         ' Both the working folder and its total subfolder are cleared.
-        AppHelpers.DeleteFiles("WorkingDir\", "*.*", DateTime.MinValue)
-        AppHelpers.DeleteFiles("WorkingDir\total", "*.*", DateTime.MinValue)
+        AppHelpers.DeleteFiles(".\WorkingDir\", "*.*", DateTime.MinValue)
+        AppHelpers.DeleteFiles(".\WorkingDir\total", "*.*", DateTime.MinValue)
     End Sub
 
     Private Sub BrowseAvizoExe(ByVal sender As Object, ByVal e As EventArgs) Handles BtnAllAvizoAmiraDialog.Click
@@ -453,7 +453,7 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub OpenProjectWebsite(ByVal sender As Object, ByVal e As EventArgs) Handles CheckUpdateMenuItem.Click
-        System.Diagnostics.Process.Start("http://www.lab.example/3DAI/MIPHA/index.html")
+        AppHelpers.OpenWithAssociatedApplication("http://www.lab.example/3DAI/MIPHA/index.html")
     End Sub
 
     Private Sub OnEmptyEventTwo(ByVal sender As Object, ByVal e As EventArgs) Handles InfoLabel.Click
@@ -514,14 +514,28 @@ Partial Public Class frmMain
     ''' </summary>
     Private Sub OpenResultCsv() Handles ResultOutPutButton.Click
         If File.Exists(BranchCsvPath) Then
-            Dim proc As New System.Diagnostics.Process()
             Try
-                proc.StartInfo.FileName = BranchCsvPath
-                proc.Start()
+                AppHelpers.OpenWithAssociatedApplication(BranchCsvPath)
             Catch ex As Exception
                 MessageBox.Show(ex.Message)
             End Try
         End If
+    End Sub
+
+    '特性推定・推定モデル作成のファイル参照
+    Private Sub BrowsePredictionModelFile(ByVal sender As Object, ByVal e As EventArgs) Handles PredictionModelFileSelectButton.Click
+        Dim selected As String = AppHelpers.SelectOpenFile(Me, Me.PredictionModelFilePathTextBox.Text, "", "推定モデル|*.npr", 2)
+        If selected.Length > 0 Then Me.PredictionModelFilePathTextBox.Text = selected
+    End Sub
+
+    Private Sub BrowseOrganizationDataFile(ByVal sender As Object, ByVal e As EventArgs) Handles OrganizationDataFileSelectButton.Click
+        Dim selected As String = AppHelpers.SelectOpenFile(Me, Me.OrganizationDataFilePathTextBox.Text, "", "組織データ|*.csv", 2)
+        If selected.Length > 0 Then Me.OrganizationDataFilePathTextBox.Text = selected
+    End Sub
+
+    Private Sub BrowseOrganizationCharacteristicsDataFile(ByVal sender As Object, ByVal e As EventArgs) Handles OrganizationCharacteristicsDataFileSelectButton.Click
+        Dim selected As String = AppHelpers.SelectOpenFile(Me, Me.OrganizationCharacteristicsDataFilePathTextBox.Text, "", "組織特性データ|*.csv", 2)
+        If selected.Length > 0 Then Me.OrganizationCharacteristicsDataFilePathTextBox.Text = selected
     End Sub
 
     Private Sub RunPrediction(ByVal sender As Object, ByVal e As EventArgs) Handles ExecutionButton.Click

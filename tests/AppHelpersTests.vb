@@ -1,7 +1,7 @@
 ''' <summary>Samples (frmSampleAdd), the working-file and image helpers, the licence gate at start and the splash.</summary>
 Public Class AppHelpersTests
 
-    ''' <summary>Closes each message box as a user would and keeps its text; between boxes runs onIdle.</summary>
+    ''' <summary>Closes each message box of this thread as a user would and keeps its text; between boxes runs onIdle.</summary>
     Private Class MessageBoxCloser
         Implements IDisposable
         Public ReadOnly Texts As New List(Of String)
@@ -10,7 +10,7 @@ Public Class AppHelpersTests
         Sub New(Optional onIdle As Action = Nothing)
             AddHandler _timer.Tick,
                 Sub()
-                    Dim box = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.GetType().Name = "MessageBoxForm")
+                    Dim box = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.GetType().Name = "MessageBoxForm" AndAlso Not f.InvokeRequired)
                     If box IsNot Nothing Then
                         Texts.Add(CStr(box.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(box)))
                         box.Close()
@@ -78,6 +78,7 @@ Public Class AppHelpersTests
             Assert.Equal(AppHelpers.GetAnalyzeFolder(copied), settings.TWSOutput)
             Assert.Equal(AppHelpers.GetAnalyzeCsvFolder(copied), settings.AnalyzeCsvOutputFolder)
         Finally
+            Global.mipha.My.MyProject.Forms.frmMain = Nothing
             For Each name In {copied, plain}
                 If Directory.Exists(AppHelpers.GetSampleDirectory(name)) Then Directory.Delete(AppHelpers.GetSampleDirectory(name), True)
             Next

@@ -90,17 +90,7 @@ POINT { float[3] EdgePointCoordinates } @5
         form.CboSampleName.Text = sample
         form.TxtSpatialGraphFilepath.Text = file
         form.TxtMergeDist.Text = mergeDist
-        Dim captions As New List(Of String)
-        Using t As New Timer With {.Interval = 100}
-            AddHandler t.Tick, Sub()
-                                   For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
-                                       If f IsNot form Then captions.Add(f.Text) : f.Close()
-                                   Next
-                               End Sub
-            t.Start()
-            Click(form.BtnAmalyzeBranch)
-        End Using
-        Return captions
+        Return CloseDialogsWhile(form, Sub() Click(form.BtnAmalyzeBranch))
     End Function
 
     <Theory>

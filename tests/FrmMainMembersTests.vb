@@ -1,21 +1,6 @@
 ''' <summary>frmMain's settings file read-back, sample switch, 3D summary (AllClasses2d3d.csv) and the multi-sample batch button.</summary>
 Public Class FrmMainMembersTests
 
-    ''' <summary>Runs action while a timer closes every other window that opens (message boxes, dialogs); returns their captions.</summary>
-    Private Shared Function ClosingDialogs(form As Form, action As Action) As List(Of String)
-        Dim captions As New List(Of String)
-        Using t As New Timer With {.Interval = 100}
-            AddHandler t.Tick, Sub()
-                                   For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
-                                       If f IsNot form Then captions.Add(f.Text) : f.Close()
-                                   Next
-                               End Sub
-            t.Start()
-            action()
-        End Using
-        Return captions
-    End Function
-
     ''' <summary>Name=value of every text box, number box, check box and radio button on the form.</summary>
     Private Shared Function Values(form As Form) As List(Of String)
         Dim list As New List(Of String)
@@ -56,7 +41,7 @@ Public Class FrmMainMembersTests
             saved.RbnAllCraftit.Checked = True
             saved.NudAllClassNumber.Value = 4
             Assert.NotEqual(Values(saved), Values(restored))
-            Assert.Empty(ClosingDialogs(saved, Sub()
+            Assert.Empty(CloseDialogsWhile(saved, Sub()
                                                   ' A missing file is normal: no message.
                                                   restored.ReadParameterSettings(file & ".missing")
                                                   saved.SaveParameterSettings(file)
@@ -79,7 +64,7 @@ Public Class FrmMainMembersTests
                     items.Add(New Hashtable From {{"combo_cd", AppHelpers.GetSampleDirectory(names(i))}, {"combo_text", names(i)}})
                 Next
                 SetNumbers(form, 90)
-                Assert.Empty(ClosingDialogs(form, Sub()
+                Assert.Empty(CloseDialogsWhile(form, Sub()
                                                       AppHelpers.SetComboItems(form.CboSampleName, items, False)
                                                       form.CboSampleName.Text = names(1)
                                                       Assert.Equal("26", form.TxtAllVoxelSizeX.Text)
@@ -118,7 +103,7 @@ Public Class FrmMainMembersTests
             form.CurvatureCheck.Checked = False
             ' The single 3D run's timer tick, once the MaterialStatistics file is there.
             GetType(frmMain).GetField("_analysisDone2", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(form, True)
-            Assert.Empty(ClosingDialogs(form, Sub() CallPrivate(form, "OnFirstFolderTimerTick", form.TimAnalyze3d, EventArgs.Empty)))
+            Assert.Empty(CloseDialogsWhile(form, Sub() CallPrivate(form, "OnFirstFolderTimerTick", form.TimAnalyze3d, EventArgs.Empty)))
         End Using
         Dim lines() As String = System.IO.File.ReadAllLines(Path.Combine(folder, "AllClasses2d3d.csv"), sjis)
         Assert.Equal(7, lines.Length)
@@ -136,7 +121,7 @@ Public Class FrmMainMembersTests
     <Fact>
     Public Sub BatchButtonOpensTheSampleChoiceOnce()
         Using form As New frmMain
-            Assert.Equal({"連続一括実行選択"}, ClosingDialogs(form, Sub() Click(form.DoMultiAllButton)))
+            Assert.Equal({"連続一括実行選択"}, CloseDialogsWhile(form, Sub() Click(form.DoMultiAllButton)))
         End Using
     End Sub
 

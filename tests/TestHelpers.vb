@@ -34,13 +34,14 @@ Friend Module TestHelpers
         Return p
     End Function
 
-    ''' <summary>Runs action while closing at once every other form that opens (Mono shows a MsgBox as a form); returns their captions.</summary>
+    ''' <summary>Runs action while closing at once every other form that opens meanwhile (Mono shows a MsgBox as a form); returns their captions.</summary>
     Function CloseDialogsWhile(main As Form, action As Action) As List(Of String)
         Dim captions As New List(Of String)
+        Dim before As List(Of Form) = Application.OpenForms.Cast(Of Form)().ToList()
         Using t As New Timer With {.Interval = 100}
             AddHandler t.Tick, Sub()
                                    For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
-                                       If f IsNot main Then captions.Add(f.Text) : f.Close()
+                                       If f IsNot main AndAlso Not before.Contains(f) Then captions.Add(f.Text) : f.Close()
                                    Next
                                End Sub
             t.Start()

@@ -30,9 +30,10 @@ Public Class ImageScreen
     Public Sub showOverlayImage(ByVal img As Image, ByVal level As Integer)
         If img Is Nothing OrElse _image Is Nothing Then Return
         Dim blended As New Bitmap(_image)
-        Using g As Graphics = Graphics.FromImage(blended), attr As New Imaging.ImageAttributes
+        ' 重ね画像は 32 bit に写してから描く (Mono の libgdiplus は 24 bit の画像を不透明度付きで描くと下地を黒にする)
+        Using g As Graphics = Graphics.FromImage(blended), attr As New Imaging.ImageAttributes, src As New Bitmap(img)
             attr.SetColorMatrix(New Imaging.ColorMatrix With {.Matrix33 = Math.Max(0, Math.Min(100, level)) / 100.0F})
-            g.DrawImage(img, New Rectangle(0, 0, blended.Width, blended.Height), 0, 0, img.Width, img.Height, GraphicsUnit.Pixel, attr)
+            g.DrawImage(src, New Rectangle(0, 0, blended.Width, blended.Height), 0, 0, img.Width, img.Height, GraphicsUnit.Pixel, attr)
         End Using
         If _shown IsNot Nothing Then _shown.Dispose()
         _shown = blended
