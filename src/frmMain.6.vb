@@ -70,7 +70,7 @@ Partial Public Class frmMain
         TimAnalyze3d.Start()
 
         If ChkOpenAfterAnalyse.Checked Then
-            System.Diagnostics.Process.Start(TxtAnalyzeCsvOutputFolder.Text)
+            AppHelpers.OpenWithAssociatedApplication(TxtAnalyzeCsvOutputFolder.Text)
         End If
         _analysisDone2 = True
     End Sub

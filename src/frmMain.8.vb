@@ -602,12 +602,12 @@ Partial Public Class frmMain
                 ProcessMaterialStatistics(TxtAllAnalyzeCsvOutputFolder.Text)
             End If
 
-            ' Process.Start on a folder path opens it in Explorer.
+            ' A folder path opens in Explorer (or the system file manager).
             If ((ChkAllTWS.Checked) And (ChkAllOprnAfterProcess.Checked)) Then
-                System.Diagnostics.Process.Start(TxtAllOutputFolderTws.Text)
+                AppHelpers.OpenWithAssociatedApplication(TxtAllOutputFolderTws.Text)
             End If
             If ((ChkAll2dAnalysis.Checked Or ChkAll3dAnalysis.Checked) And ChkAllOpenAfterAnalyse.Checked) Then
-                System.Diagnostics.Process.Start(TxtAllAnalyzeCsvOutputFolder.Text)
+                AppHelpers.OpenWithAssociatedApplication(TxtAllAnalyzeCsvOutputFolder.Text)
             End If
 
             ' This is the extra unit counted by the caller, so the bar reaches its total only
