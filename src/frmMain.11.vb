@@ -18,11 +18,12 @@ Partial Public Class frmMain
             If GaSearchStartButton.Text = "探索開始" Then
                 GaSearchStartButton.Text = "探索中断"
                 SetControlsEnabled(False)
+                IsCancelled = False
             Else
                 ' IsCancelled is set before anything else so that the polling loop of the earlier
                 ' click, still on the stack under DoEvents, returns on its next pass.
-                ' OnSearchCompleted later skips plotting and opening the file, then clears the
-                ' flag.
+                ' OnSearchCompleted later skips plotting and opening the file; the flag stays set
+                ' until the next search starts.
                 IsCancelled = True
                 GASearchBackgroundWorker.CancelAsync()
                 _gaSearch.SuspendingSearchProcess()
@@ -590,7 +591,7 @@ Partial Public Class frmMain
 
     ''' <summary>
     ''' This runs on the UI thread after DoWork ends, whether it succeeded, failed or was cancelled.
-    ''' IsCancelled is cleared here so the next search starts fresh.
+    ''' IsCancelled is left as it is, so that a polling loop still waiting under DoEvents sees it.
     ''' </summary>
     Private Sub OnSearchCompleted(ByVal sender As Object, ByVal e As RunWorkerCompletedEventArgs) Handles GASearchBackgroundWorker.RunWorkerCompleted
         If Not IsCancelled Then
@@ -601,7 +602,6 @@ Partial Public Class frmMain
                 OpenResultFile()
             End If
         End If
-        IsCancelled = False
         GaSearchStartButton.Text = "探索開始"
         SetControlsEnabled(True)
         GASearchStartProgressBar.Value = 0

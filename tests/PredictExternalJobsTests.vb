@@ -33,9 +33,10 @@ Public Class PredictExternalJobsTests
         Directory.Delete(_data, True)
     End Sub
 
-    Private Shared Function NewForm() As frmMain
+    ''' <summary>A new frmMain with its Load work done: shown on the screen, or loaded without a window.</summary>
+    Private Shared Function NewForm(Optional shown As Boolean = False) As frmMain
         Dim f As New frmMain()
-        CallPrivate(f, "MainForm_Load", f, EventArgs.Empty)
+        If shown Then f.Show() Else CallPrivate(f, "MainForm_Load", f, EventArgs.Empty)
         Return f
     End Function
 
@@ -97,10 +98,10 @@ Public Class PredictExternalJobsTests
     End Function
 
     ''' <summary>frmMain with model.npr and the curve of a = 2, b = 1 picked and the GA parameters filled.</summary>
-    Private Function SearchForm(generations As String) As frmMain
+    Private Function SearchForm(generations As String, Optional shown As Boolean = False) As frmMain
         Dim curve As String = Path.Combine(_data, "curve.csv")
         File.WriteAllLines(curve, {"t,y1,y2", "0,2,2", "1,3,1", "2,4,0", "3,5,-1"})
-        Dim f As frmMain = NewForm()
+        Dim f As frmMain = NewForm(shown)
         Answering(f, Sub()
                          Click(f.PredictModelFileSelectionButton)
                          f.CurveRadioButton.Checked = True
@@ -108,6 +109,8 @@ Public Class PredictExternalJobsTests
                      End Sub, {Path.Combine(_data, "model.npr"), curve})
         f.PopulationSizeTextBox.Text = "30" : f.MaxGenerationTextBox.Text = generations : f.CrossOverRateTextBox.Text = "0.8" : f.MutationRateTextBox.Text = "0.1"
         f.NumberOfTopRatingCasesComboBox.Text = "3" : f.MultiFitnessFactor1TextBox.Text = "1" : f.GasAutoOpenResultFileCheckBox.Checked = True
+        ' two divisions of each range: the search runs on the grid a = 1, 2, 3 by b = 0.5, 1, 1.5, which holds the answer
+        f.Division1TextBox.Text = "2" : f.Division2TextBox.Text = "2"
         Return f
     End Function
 
@@ -158,15 +161,21 @@ Public Class PredictExternalJobsTests
 
     <Fact>
     Public Sub CurveSearchFindsTheParametersOfTheTargetPlotsOpensAndKeepsItsSettings()
-        Using f As frmMain = SearchForm("30")
+        Using f As frmMain = SearchForm("30", True)
             ' the model's training ranges of a and b are offered; t is the curve's axis; the target curve is plotted
             Assert.Equal({"1", "3", "0.5", "1.5"}, {f.Variable1MinimumTextBox.Text, f.Variable1MaximumTextBox.Text, f.Variable2MinimumTextBox.Text, f.Variable2MaximumTextBox.Text})
             Assert.False(f.Variable3MinimumTextBox.Enabled)
             Assert.Equal(2, f.CharacteristicCurveChart.Series.Count)
+            ' the search completes after its log is shown, and the chart is drawn with the predicted curves
+            Dim linesAtEnd As Integer = -1, paintedSeries As Integer = -1
+            AddHandler f.GaSearchStartButton.TextChanged, Sub() If f.GaSearchStartButton.Text = "探索開始" Then linesAtEnd = f.GASearchLog.Lines.Length
+            AddHandler f.CharacteristicCurveChart.Paint, Sub() paintedSeries = f.CharacteristicCurveChart.Series.Count
+            f.TabMain.SelectedTab = f.TabInverseAnalysis
             Search(f)
-            Assert.Equal(30, f.GASearchLog.Lines.Length)
+            WaitFor(Function() paintedSeries = 4)
+            Assert.Equal(30, linesAtEnd)
             Assert.Equal("探索処理が終了しました。", f.MessageLabel.Text)
-            Assert.Equal(4, f.CharacteristicCurveChart.Series.Count)
+            Assert.Equal(4, paintedSeries)
             Dim result As String = Opened(1).Single()
             Dim best As String() = File.ReadAllLines(result)(1).Split(","c)
             Assert.InRange(Double.Parse(best(1)), 1.9, 2.1) : Assert.InRange(Double.Parse(best(2)), 0.9, 1.1)
@@ -185,11 +194,19 @@ Public Class PredictExternalJobsTests
     Public Sub SecondClickOfTheStartButtonStopsTheSearch()
         Using f As frmMain = SearchForm("5000")
             ' the user clicks again as soon as the first generation is shown
-            AddHandler f.GASearchLog.TextChanged, Sub() If f.GASearchLog.Text <> "" AndAlso f.MessageLabel.Text = "" Then Click(f.GaSearchStartButton)
+            Dim stopAtFirst As EventHandler = Sub() If f.GASearchLog.Text <> "" AndAlso f.MessageLabel.Text = "" Then Click(f.GaSearchStartButton)
+            AddHandler f.GASearchLog.TextChanged, stopAtFirst
             Search(f)
             Assert.Equal("処理を中断しました｡", f.MessageLabel.Text)
             Assert.True(f.GAParameterGroupBox.Enabled)
             Assert.False(File.Exists(_opened))
+            ' a second search then runs through to its last generation
+            RemoveHandler f.GASearchLog.TextChanged, stopAtFirst
+            f.MaxGenerationTextBox.Text = "3"
+            Search(f)
+            Assert.Equal(3, f.GASearchLog.Lines.Length)
+            Assert.Equal("探索処理が終了しました。", f.MessageLabel.Text)
+            Assert.Single(Opened(1))
         End Using
     End Sub
 

@@ -23,9 +23,32 @@ Namespace System.Windows.Forms.DataVisualization.Charting
         Public Property Name As String = ""
     End Class
 
+    ''' <summary>中身が変わるとグラフに描き直させる要素の集まり。</summary>
+    Public Class ChartElementCollection(Of T)
+        Inherits Collections.ObjectModel.Collection(Of T)
+        Friend Changed As Action = Sub()
+                                   End Sub
+        Protected Overrides Sub InsertItem(ByVal index As Integer, ByVal item As T)
+            MyBase.InsertItem(index, item)
+            Changed()
+        End Sub
+        Protected Overrides Sub SetItem(ByVal index As Integer, ByVal item As T)
+            MyBase.SetItem(index, item)
+            Changed()
+        End Sub
+        Protected Overrides Sub RemoveItem(ByVal index As Integer)
+            MyBase.RemoveItem(index)
+            Changed()
+        End Sub
+        Protected Overrides Sub ClearItems()
+            MyBase.ClearItems()
+            Changed()
+        End Sub
+    End Class
+
     ''' <summary>名前でも番号でも引ける要素の集まり。</summary>
     Public Class ChartNamedElementCollection(Of T As ChartNamedElement)
-        Inherits Collections.ObjectModel.Collection(Of T)
+        Inherits ChartElementCollection(Of T)
         Default Public Overloads ReadOnly Property Item(ByVal name As String) As T
             Get
                 Return Me.First(Function(x) x.Name = name)
@@ -74,7 +97,7 @@ Namespace System.Windows.Forms.DataVisualization.Charting
     End Class
 
     Public Class DataPointCollection
-        Inherits Collections.ObjectModel.Collection(Of DataPoint)
+        Inherits ChartElementCollection(Of DataPoint)
         Public Function AddXY(ByVal xValue As Double, ByVal yValue As Double) As Integer
             Add(New DataPoint(xValue, yValue))
             Return Count - 1
@@ -103,6 +126,11 @@ Namespace System.Windows.Forms.DataVisualization.Charting
             Add(s)
             Return s
         End Function
+        ''' <summary>系列の点が変わってもグラフを描き直す。</summary>
+        Protected Overrides Sub InsertItem(ByVal index As Integer, ByVal item As Series)
+            item.Points.Changed = Sub() Changed()
+            MyBase.InsertItem(index, item)
+        End Sub
     End Class
 
     Public Class Title
@@ -138,6 +166,8 @@ Namespace System.Windows.Forms.DataVisualization.Charting
         Public Sub New()
             DoubleBuffered = True
             BackColor = Color.White
+            Series.Changed = Sub() Invalidate()
+            Titles.Changed = Series.Changed
         End Sub
 
         Public Sub BeginInit() Implements Global.System.ComponentModel.ISupportInitialize.BeginInit

@@ -122,6 +122,12 @@ Public Class GASearch
         End If
         resultPath = Path.Combine(Path.GetDirectoryName(Path.GetFullPath(modelPath)), "GAResult_" & DateTime.Now.ToString("yyyyMMddHHmmss") & ".csv")
         File.WriteAllLines(resultPath, lines, NprModel.Sjis)
+        '本物の探索と同じく、呼び出し側が最終世代の経過を読み終えるか中断されるまで戻らない (完了は経過の表示の後)
+        SyncLock lockObject
+            While log.Count > 0 AndAlso Not suspended
+                Threading.Monitor.Wait(lockObject)
+            End While
+        End SyncLock
         Return 0
     End Function
 
@@ -141,7 +147,10 @@ Public Class GASearch
             If generation > log.Count Then Threading.Monitor.Wait(lockObject, 50)
             If generation < 1 OrElse generation > log.Count Then Return 1
             info = log(generation - 1)
-            If generation = maxGenerationCount Then log = New List(Of String)
+            If generation = maxGenerationCount Then
+                log = New List(Of String)
+                Threading.Monitor.PulseAll(lockObject)
+            End If
             Return 0
         End SyncLock
     End Function
@@ -151,6 +160,7 @@ Public Class GASearch
         SyncLock lockObject
             suspended = True
             log = New List(Of String)
+            Threading.Monitor.PulseAll(lockObject)
         End SyncLock
     End Sub
 End Class
