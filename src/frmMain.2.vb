@@ -408,7 +408,7 @@ Partial Public Class frmMain
             ShowOverlayImage(CStr(ClassFilePaths(ImageTrackBar2.Value - 1)))
         End If
 
-        If ClassNameList.Count >= ImageTrackBar2.Value Then
+        If BranchResultList.Count >= ImageTrackBar2.Value Then
             ShowPreviewImage(CStr(BranchResultList(ImageTrackBar2.Value - 1)))
         End If
 

@@ -384,7 +384,7 @@ Partial Public Class frmMain
                 .Out2dFeret = Chk2dFeret.Checked
 
                 ''AllOut2dAverage
-                .AllOut2dAverage = Chk2dAverage.Checked
+                .AllOut2dAverage = ChkAll2dAverage.Checked
 
                 ''AllOut2dStandardDeviation
                 .AllOut2dStandardDeviation = ChkAll2dStandardDeviation.Checked
@@ -645,6 +645,9 @@ Partial Public Class frmMain
 
             With data
                 InputFolderBox.Text = .InputFolder
+                ' The viewer and the image lists follow the sample's input folder, as after browsing
+                ' it; the saved sizes below then replace the ones scaled from its image.
+                If Directory.Exists(.InputFolder) Then ReloadImageList()
                 OriginalVoxelSizeXTextBox.Text = .InputVoxelSizeX
                 TxtOriginalVoxelSizeY.Text = .InputVoxelSizeY
                 TxtOriginalVoxelSizeX.Text = .InputVoxelSizeZ
@@ -676,7 +679,7 @@ Partial Public Class frmMain
                 Chk2dShape.Checked = .Out2dShape
                 Chk2dEllipse.Checked = .Out2dEllipse
                 Chk2dFeret.Checked = .Out2dFeret
-                Chk2dAverage.Checked = .AllOut2dAverage
+                ChkAll2dAverage.Checked = .AllOut2dAverage
                 ChkAll2dStandardDeviation.Checked = .AllOut2dStandardDeviation
                 ChkAll2dCount.Checked = .AllOut2dCount
                 ChkAll2dShape.Checked = .AllOut2dShape

@@ -460,8 +460,10 @@ Partial Public Class frmMain
 
             LoadOverlayFiles()
             ' The preview indexes BranchResultList after LoadOverlayFiles has run, using the
-            ' 1-based trackbar value.
-            ShowPreviewImage(BranchResultList(ImageTrackBar2.Value - 1))
+            ' 1-based trackbar value; the list is empty when the output is outside the sample folder.
+            If BranchResultList.Count >= ImageTrackBar2.Value Then
+                ShowPreviewImage(BranchResultList(ImageTrackBar2.Value - 1))
+            End If
         End If
         StatusMessageLabel.Text = ""
         RbnPreprocess.Checked = True

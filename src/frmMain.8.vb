@@ -449,6 +449,10 @@ Partial Public Class frmMain
                                     PrefixCsvRows(sumPartPath, False)
                                 End If
                             Next
+                            ' The timer cannot tick while the batch holds the UI thread, so the
+                            ' sample's 2D results are merged here, before its 3D step; the merge
+                            ' stops the timer.
+                            CollectResultsLogged_Tick(TimAllAnalyzeSum, EventArgs.Empty)
                         Else
 
                             AppHelpers.DeleteFiles(".\\fiji-win64\Fiji.app\macros\", "measure_*.txt", Nothing)

@@ -780,7 +780,7 @@ Partial Class frmMain
         Me.CraftItTabPage.Controls.Add(Me.Label6)
         Me.CraftItTabPage.Controls.Add(Me.PrgExec)
         Me.CraftItTabPage.Controls.Add(Me.PnlWait2)
-        Me.CraftItTabPage.Controls.Add(Me.PicOut2)
+        Me.CraftItTabPage.Controls.Add(Me.IscAnyImage)
         Me.CraftItTabPage.Name = "CraftItTabPage"
         Me.CraftItTabPage.Text = "CraftIT"
         Me.LblOutputFolder2.AutoSize = True
@@ -1356,14 +1356,14 @@ Partial Class frmMain
         Me.GroupBox10.Controls.Add(Me.BtnAmalyzeBranch)
         Me.GroupBox10.Location = New Point(559, 377)
         Me.GroupBox10.Name = "GroupBox10"
-        Me.GroupBox10.Size = New Size(216, 72)
+        Me.GroupBox10.Size = New Size(216, 128)
         Me.GroupBox10.Text = "分岐点解析"
         Me.LblBranchPoints.AutoSize = True
-        Me.LblBranchPoints.Location = New Point(8, 23)
+        Me.LblBranchPoints.Location = New Point(8, 52)
         Me.LblBranchPoints.Name = "LblBranchPoints"
         Me.LblBranchPoints.Size = New Size(200, 15)
         Me.LblBranchPoints.Text = "分岐　　：　"
-        Me.BtnAmalyzeBranch.Location = New Point(8, 41)
+        Me.BtnAmalyzeBranch.Location = New Point(8, 20)
         Me.BtnAmalyzeBranch.Name = "BtnAmalyzeBranch"
         Me.BtnAmalyzeBranch.Size = New Size(110, 23)
         Me.BtnAmalyzeBranch.Text = "分岐点解析実行"
@@ -2172,7 +2172,6 @@ Partial Class frmMain
         Me.TabBatchSettings.Controls.Add(Me.BtnDoAllSettings)
         Me.TabBatchSettings.Controls.Add(Me.DoAll)
         Me.TabBatchSettings.Controls.Add(Me.DoMultiAllButton)
-        Me.TabBatchSettings.Controls.Add(Me.IscAnyImage)
         Me.TabBatchSettings.Name = "TabBatchSettings"
         Me.TabBatchSettings.Text = "一括設定"
         Me.ChkAllProcess.AutoSize = True
@@ -2821,10 +2820,10 @@ Partial Class frmMain
         Me.DoMultiAllButton.Name = "DoMultiAllButton"
         Me.DoMultiAllButton.Size = New Size(100, 23)
         Me.DoMultiAllButton.Text = "連続一括処理"
-        Me.IscAnyImage.Location = New Point(649, 696)
+        Me.IscAnyImage.Location = New Point(6, 122)
         Me.IscAnyImage.BorderStyle = BorderStyle.FixedSingle
         Me.IscAnyImage.Name = "IscAnyImage"
-        Me.IscAnyImage.Size = New Size(100, 70)
+        Me.IscAnyImage.Size = New Size(480, 360)
         Me.Label67.AutoSize = True
         Me.Label67.Location = New Point(6, 33)
         Me.Label67.Name = "Label67"

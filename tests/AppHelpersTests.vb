@@ -117,11 +117,12 @@ Public Class AppHelpersTests
     Sub LicenceGateRefusesEveryCodeAndEndsTheProgram()
         ' Drives frmSerial as a user would: OK with no code, OK with a code, then Cancel (Nothing).
         Dim steps As New Queue(Of String)({"", "ABCD-EFGH-IJKL-MNOP", Nothing})
-        Dim busy As Boolean = False
+        Dim busy As Boolean = False, shown As frmSerial = Nothing
         Dim onIdle As Action =
             Sub()
                 Dim serial = Application.OpenForms.OfType(Of frmSerial)().FirstOrDefault()
                 If serial Is Nothing OrElse busy OrElse steps.Count = 0 Then Return
+                shown = serial
                 busy = True
                 Dim code As String = steps.Dequeue()
                 serial.BeginInvoke(New MethodInvoker(
@@ -142,6 +143,18 @@ Public Class AppHelpersTests
         End Using
         Assert.False(CBool(started))
         Assert.Equal("", AppHelpers.Read("Software\melrilin\reg"))
+        ' disposed at once, not left to the finalizer after its owner is gone
+        Assert.True(shown.IsDisposed)
+    End Sub
+
+    <Fact>
+    Sub AnExceptionThatEscapesAHandlerIsShownAndTheProgramGoesOn()
+        Dim e As New ApplicationServices.UnhandledExceptionEventArgs(True, New FormatException("入力文字列の形式が正しくありません。"))
+        Using boxes As New MessageBoxCloser()
+            CallPrivate(New Global.mipha.My.MyApplication(), "OnUnhandledException", e)
+            Assert.Equal({"入力文字列の形式が正しくありません。"}, boxes.Texts)
+        End Using
+        Assert.False(e.ExitApplication)
     End Sub
 
     <Fact>

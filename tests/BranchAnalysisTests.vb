@@ -107,6 +107,8 @@ POINT { float[3] EdgePointCoordinates } @5
                 Assert.Empty(RunAnalysis(form, sample, Graph, mergeDist))
                 Dim c() As String = counts.Split(","c)
                 Assert.Equal("3分岐　　：　" & c(0) & vbCrLf & "4分岐　　：　" & c(1) & vbCrLf & "5分岐　　：　" & c(2) & vbCrLf & "6分岐以上：　" & c(3) & vbCrLf, form.LblBranchPoints.Text)
+                ' every line shows, below the button
+                Assert.True(form.LblBranchPoints.Top >= form.BtnAmalyzeBranch.Bottom AndAlso form.LblBranchPoints.Top + form.LblBranchPoints.PreferredSize.Height <= form.GroupBox10.ClientSize.Height)
             End Using
             Dim outName As String = AppHelpers.GetSampleOutputDirectory(sample) & "\SpatialGraph_Class2"
             Assert.Equal("3分岐,4分岐,5分岐,6分岐以上" & vbCrLf & counts & vbCrLf, System.IO.File.ReadAllText(outName & ".csv", sjis))

@@ -37,6 +37,7 @@ Public Class FrmMainMembersTests
             saved.TxtAllAnalyzeFolder.Text = "C:\data\tws"
             saved.TxtAllPreprocess.Text = "run(""Median..."", ""radius=2"");"
             saved.Chk2dAverage.Checked = Not saved.Chk2dAverage.Checked
+            saved.ChkAll2dAverage.Checked = Not saved.ChkAll2dAverage.Checked
             saved.ChkAll3dAnalysis.Checked = False
             saved.RbnAllCraftit.Checked = True
             saved.NudAllClassNumber.Value = 4
@@ -56,10 +57,16 @@ Public Class FrmMainMembersTests
         Dim names() As String = {"swA" & Guid.NewGuid().ToString("N").Substring(0, 8), "swB" & Guid.NewGuid().ToString("N").Substring(0, 8)}
         Try
             Using form As New frmMain
-                Dim items As New ArrayList
+                CallPrivate(form, "OnLoad", EventArgs.Empty)
+                Dim items As New ArrayList, images As String = NewTempFolder()
+                Using bmp As New Drawing.Bitmap(40, 30)
+                    bmp.Save(Path.Combine(images, "slice001.bmp"), Drawing.Imaging.ImageFormat.Bmp)
+                End Using
                 For i As Integer = 0 To 1
                     Directory.CreateDirectory(AppHelpers.GetSampleDirectory(names(i)))
                     SetNumbers(form, 10 * (i + 1))
+                    ' the second sample's input folder holds an image 40 wide, preprocessed to 80
+                    form.InputFolderBox.Text = If(i = 1, images, "") : form.TxtAllPreprocessedWidth.Text = "80" : form.TxtPreprocessedWidth.Text = "80"
                     form.SaveParameterSettings(AppHelpers.GetSampleDirectory(names(i)) & "\MIPHA_settings.config")
                     items.Add(New Hashtable From {{"combo_cd", AppHelpers.GetSampleDirectory(names(i))}, {"combo_text", names(i)}})
                 Next
@@ -67,7 +74,10 @@ Public Class FrmMainMembersTests
                 Assert.Empty(CloseDialogsWhile(form, Sub()
                                                       AppHelpers.SetComboItems(form.CboSampleName, items, False)
                                                       form.CboSampleName.Text = names(1)
-                                                      Assert.Equal("26", form.TxtAllVoxelSizeX.Text)
+                                                      Assert.Equal({"1", "26"}, {form.MaxImageCountLabel.Text, form.TxtAllVoxelSizeX.Text})
+                                                      ' its image is loaded, so the batch voxel size is scaled by it: 20 x 40 / 80
+                                                      CallPrivate(form.OriginalVoxelSizeXTextBox, "OnLostFocus", EventArgs.Empty)
+                                                      Assert.Equal("10", form.TxtAllVoxelSizeX.Text)
                                                       form.CboSampleName.Text = names(0)
                                                   End Sub))
                 Assert.Equal("16", form.TxtAllVoxelSizeX.Text)

@@ -137,11 +137,12 @@ Public Class HostJobsTests
             Dim done As Boolean = CallPrivate(f, "RunAllProcessingSteps", prg, 0)
             prg.Close()
             Assert.True(done, f.StatusMessageLabel.Text)
-            CallPrivate(f, "CollectResultsLogged_Tick", f.TimAllAnalyzeSum, EventArgs.Empty)
 
+            ' The 2D results are merged within the run, before the 3D step joins them; the timer has nothing left to do.
             Assert.Equal(2, Directory.GetFiles(tws, "*.tif").Length)
-            Assert.Equal({5, 10.5, 13.125}, Row(Path.Combine(output, "AllClasses2d.csv"), "Class2", "2D Count", "2D Area", "2D %Area"))
-            Assert.Equal({4, 21, 13.125}, Row(Path.Combine(output, "AllClasses2d3d.csv"), "Class2", "3D Count", "3D 体積", "3D %Volume"))
+            Assert.Equal({5, 10.5, 13.125, 4, 21, 13.125}, Row(Path.Combine(output, "AllClasses2d3d.csv"), "Class2", "2D Count", "2D Area", "2D %Area", "3D Count", "3D 体積", "3D %Volume"))
+            Assert.Contains(File.ReadAllLines(AppHelpers.GetAnalyzeCsvFolder(sample) & "\ResultSum2d.csv"), Function(l) l.StartsWith("Class_2,Classified image0000,3,7,"))
+            Assert.False(f.TimAllAnalyzeSum.Enabled)
         End Using
         Directory.Delete(AppHelpers.GetSampleDirectory(sample), True)
     End Sub

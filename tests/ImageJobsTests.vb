@@ -53,15 +53,22 @@ Public Class ImageJobsTests
         Using f As frmMain = NewForm(MakeGrey(3), sample)
             ' What BtnImportMacro does with the chosen file.
             CallPrivate(f, "LoadTextFile", macro, f.TxtPreprocess, Nothing)
-            f.TxtOutputFolderPreprocess.Text = AppHelpers.GetPreprocessFolder(sample)
+            ' An output folder outside the sample's (as the default is): nothing to preview, also when the slider moves.
+            f.TxtOutputFolderPreprocess.Text = NewTempFolder()
             f.TxtPreprocessedWidth.Text = "12"
             f.ChkFijiCloseAfterPreprocess.Checked = True
             Click(f.BtnDoPreprocess)
+            f.ImageTrackBar2.Value = 3
+            CallPrivate(f, "OnImageSliderScroll", f.ImageTrackBar2, EventArgs.Empty)
 
             Dim output As String() = Directory.GetFiles(f.TxtOutputFolderPreprocess.Text, "*.tif").OrderBy(Function(n) n).ToArray()
             Assert.Equal(3, output.Length)
             ' Only the 100 band lies inside the threshold.
             Assert.Equal({0, 255, 0}, {Grey(output(2), 0, 0), Grey(output(2), 5, 0), Grey(output(2), 9, 0)})
+            Assert.Equal(0, f.IscOutForcedPreprocess.getImageWidth())
+            ' Into the sample's own folder, the result is previewed.
+            f.TxtOutputFolderPreprocess.Text = AppHelpers.GetPreprocessFolder(sample)
+            Click(f.BtnDoPreprocess)
             Assert.Equal(12, f.IscOutForcedPreprocess.getImageWidth())
             Assert.True(f.RbnPreprocess.Checked)
         End Using
@@ -114,6 +121,7 @@ Public Class ImageJobsTests
             ' The 3 x 3 median removes the speck and keeps the bands.
             Assert.Equal({100, 100, 200}, {Grey(output(0), 5, 4), Grey(output(0), 4, 4), Grey(output(0), 9, 4)})
             Assert.Equal(12, f.IscAnyImage.getImageWidth())
+            Assert.Same(f.CraftItTabPage, f.IscAnyImage.Parent)
         End Using
         Directory.Delete(input & "_out", True)
         Directory.Delete(AppHelpers.GetSampleDirectory(sample), True)

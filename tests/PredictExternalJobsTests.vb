@@ -48,10 +48,11 @@ Public Class PredictExternalJobsTests
         Return all
     End Function
 
-    ''' <summary>Runs action answering each file dialog with the next of files and each message box with its button answer
+    ''' <summary>Runs action answering each file dialog with the next of files and each message box with the next button of answers
     ''' (else its first); returns the messages.</summary>
-    Private Shared Function Answering(main As Form, action As Action, Optional files As String() = Nothing, Optional answer As String = "") As List(Of String)
+    Private Shared Function Answering(main As Form, action As Action, Optional files As String() = Nothing, Optional answers As String() = Nothing) As List(Of String)
         Dim texts As New List(Of String), queue As New Queue(Of String)(If(files, New String() {})), handled As New HashSet(Of Form)
+        Dim replies As New Queue(Of String)(If(answers, New String() {}))
         Using t As New Timer With {.Interval = 100}
             AddHandler t.Tick, Sub()
                                    For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
@@ -59,6 +60,7 @@ Public Class PredictExternalJobsTests
                                        Dim controls As List(Of Control) = Descendants(f), button As Button
                                        If f.GetType().Name = "MessageBoxForm" Then
                                            texts.Add(f.GetType().GetFields(BindingFlags.Instance Or BindingFlags.NonPublic).First(Function(x) x.FieldType Is GetType(String) AndAlso x.Name.Contains("text")).GetValue(f))
+                                           Dim answer As String = If(replies.Count > 0, replies.Dequeue(), "")
                                            button = If(controls.OfType(Of Button)().FirstOrDefault(Function(b) b.Text = answer), controls.OfType(Of Button)().First())
                                        ElseIf queue.Count > 0 Then
                                            controls.OfType(Of ComboBox)().First(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = queue.Dequeue()
@@ -181,7 +183,8 @@ Public Class PredictExternalJobsTests
             Assert.InRange(Double.Parse(best(1)), 1.9, 2.1) : Assert.InRange(Double.Parse(best(2)), 0.9, 1.1)
             Click(f.ResultFileOutputButton)
             Assert.Equal({result, result}, Opened(2))
-            Assert.Equal({"画面上の設定を保存しますか？"}, Answering(f, Sub() Click(f.GaSearchEndButton), answer:="Yes"))
+            ' the shown window also asks about the sample's settings when a sample is chosen: not saved
+            Assert.Equal("画面上の設定を保存しますか？", Answering(f, Sub() Click(f.GaSearchEndButton), answers:={"Yes", "No"})(0))
             Assert.True(f.IsDisposed)
         End Using
         Using g As frmMain = NewForm()

@@ -20,12 +20,24 @@ Namespace My
             If IsDate(AppHelpers.availablePeriod) AndAlso CDate(AppHelpers.availablePeriod) >= Today Then
                 Return True
             End If
-            If New frmSerial().ShowDialog() = DialogResult.OK Then
-                Return True
-            End If
+            ' Disposed here, before its owner goes: a dialog left to the finalizer ends the program under Mono.
+            Using serial As New frmSerial()
+                If serial.ShowDialog() = DialogResult.OK Then
+                    Return True
+                End If
+            End Using
             HideSplashScreen()
             Return False
         End Function
+
+        ''' <summary>
+        ''' An exception that escapes an event handler shows its message and the program goes on, as
+        ''' the framework's exception dialog lets it on Windows.
+        ''' </summary>
+        Private Sub MyApplication_UnhandledException(sender As Object, e As Global.Microsoft.VisualBasic.ApplicationServices.UnhandledExceptionEventArgs) Handles Me.UnhandledException
+            MessageBox.Show(e.Exception.Message, "エラー", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            e.ExitApplication = False
+        End Sub
 
     End Class
 
