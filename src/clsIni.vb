@@ -37,7 +37,7 @@ Public Class clsIni
     ' セクション内の項目・値一覧を取得する
     <DllImport("KERNEL32.DLL", CharSet:=CharSet.Auto)>
     Private Shared Function GetPrivateProfileSection(ByVal lpAppName As String,
-                                                     ByVal lpReturnedString As String,
+                                                     <MarshalAs(UnmanagedType.LPWStr)> ByVal lpReturnedString As String,
                                                      ByVal nSize As Integer,
                                                      ByVal lpFileName As String) As Integer
     End Function

@@ -31,6 +31,8 @@ Public Class StubCallersTests
         Assert.True(ini.ReadBool("表示", "有効", False))
         Assert.Equal(2.5F, ini.ReadSingle("表示", "倍率", 0))
         Assert.Equal("既定", ini.ReadString("表示", "なし", "既定"))
+        Assert.Equal({"/data/試料2", "-12"}, ini.ReadSectionValues("設定"))
+        Assert.Equal("2.5", ini.ReadSectionDictionaries("表示")("倍率"))
     End Sub
 
     <Fact>

@@ -1,6 +1,7 @@
 /* Stand-in for the few kernel32 calls mipha makes (_lopen/_lclose in IsFileAlreadyOpen, the
    private-profile (INI) functions in clsIni), done for real on Linux. Built to libkernel32.so
-   beside mipha.exe by kernel32.targets. Strings come as UTF-8. */
+   beside mipha.exe by kernel32.targets. Strings come as UTF-8, but for GetPrivateProfileSection's
+   buffer, which clsIni hands over as UTF-16 (as Windows does). */
 #define _GNU_SOURCE
 #include <errno.h>
 #include <fcntl.h>
@@ -122,8 +123,30 @@ unsigned GetPrivateProfileInt(const char *app, const char *key, int def, const c
     return n;
 }
 
-/* Fills buf with "key=value\0...\0\0" for the section. Returns the length without the last NUL. */
-unsigned GetPrivateProfileSection(const char *app, char *buf, unsigned size, const char *file)
+/* Writes UTF-8 s to out as UTF-16 (when out is not NULL). Returns the number of UTF-16 units. */
+static unsigned utf16(const char *s, unsigned short *out)
+{
+    const unsigned char *p = (const unsigned char *)s;
+    unsigned n = 0, c, more;
+    while (*p) {
+        c = *p++;
+        more = c >= 0xF0 ? 3 : c >= 0xE0 ? 2 : c >= 0xC0 ? 1 : 0;
+        c &= more ? 0x3F >> more : 0x7F;
+        for (; more && (*p & 0xC0) == 0x80; more--) c = c << 6 | (*p++ & 0x3F);
+        if (c >= 0x10000) {
+            if (out) { out[n] = (unsigned short)(0xD800 | (c - 0x10000) >> 10); out[n + 1] = (unsigned short)(0xDC00 | (c & 0x3FF)); }
+            n += 2;
+        } else {
+            if (out) out[n] = (unsigned short)c;
+            n++;
+        }
+    }
+    return n;
+}
+
+/* Fills buf (size UTF-16 units) with "key=value\0...\0\0" for the section. Returns the length in
+   UTF-16 units without the last NUL. */
+unsigned GetPrivateProfileSection(const char *app, unsigned short *buf, unsigned size, const char *file)
 {
     char *text = load(file), *p = text, *line, *end, *sec = NULL, *s, *k, *v;
     unsigned n = 0, len;
@@ -131,14 +154,17 @@ unsigned GetPrivateProfileSection(const char *app, char *buf, unsigned size, con
     while (p && (line = next_line(&p, &end))) {
         if ((s = section_of(line))) { sec = s; continue; }
         if (!sec || strcasecmp(sec, app) || !split(line, &k, &v)) continue;
-        len = (unsigned)(strlen(k) + 1 + strlen(v));
+        len = utf16(k, NULL) + 1 + utf16(v, NULL);
         if (n + len + 2 > size) break;
-        n += (unsigned)sprintf(buf + n, "%s=%s", k, v) + 1;
+        n += utf16(k, buf + n);
+        buf[n++] = '=';
+        n += utf16(v, buf + n);
+        buf[n++] = 0;
     }
     buf[n] = 0;
     if (n == 0) buf[1] = 0;
     free(text);
-    return n > 0 ? n : 0;
+    return n;
 }
 
 /* Sets app/key to value (key NULL: removes the section; value NULL: removes the key). */
