@@ -667,13 +667,13 @@ Partial Public Class frmMain
     ''' page do not reach the call intact. _lopen returns a file handle, or HFILE_ERROR (-1) when
     ''' the file cannot be opened, so check for -1 before using the result as a handle.
     ''' </summary>
-    Private Declare Ansi Function lopen Lib "kernel32" Alias "_lopen" (ByVal lpPathName As String, ByVal iReadWrite As Long) As Long
-    Private Declare Ansi Function GetLastError Lib "kernel32" Alias "GetLastError" () As Long
+    Private Declare Ansi Function lopen Lib "kernel32" Alias "_lopen" (ByVal lpPathName As String, ByVal iReadWrite As Integer) As Integer
+    Private Declare Ansi Function GetLastError Lib "kernel32" Alias "GetLastError" () As Integer
     ''' <summary>
     ''' Pass only handles that _lopen returned. _lclose returns HFILE_ERROR (-1) if the handle is
     ''' not valid. Every successful lopen needs exactly one matching lclose, or the file stays open
     ''' for the life of the process.
     ''' </summary>
-    Private Declare Ansi Function lclose Lib "kernel32" Alias "_lclose" (ByVal hFile As Long) As Long
+    Private Declare Ansi Function lclose Lib "kernel32" Alias "_lclose" (ByVal hFile As Integer) As Integer
 
 End Class

@@ -14,7 +14,7 @@
 
 /* _lopen: mode & 3 = read/write/readwrite; share bits 0x10..0x30 deny others. Another open of the
    file (seen by a write lease or a lock) gives -1 with error 32 (ERROR_SHARING_VIOLATION). */
-long long _lopen(const char *path, long long mode)
+int _lopen(const char *path, int mode)
 {
     int fd = open(path, (int)(mode & 3) == 1 ? O_WRONLY : (int)(mode & 3) == 2 ? O_RDWR : O_RDONLY);
     if (fd < 0) { if (errno == EACCES) errno = 5; return -1; }
@@ -27,9 +27,9 @@ long long _lopen(const char *path, long long mode)
     return fd;
 }
 
-long long _lclose(long long h)
+int _lclose(int h)
 {
-    return close((int)h) == 0 ? 0 : -1;
+    return close(h) == 0 ? 0 : -1;
 }
 
 /* --- INI files ------------------------------------------------------------------------------ */
