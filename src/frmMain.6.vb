@@ -70,7 +70,7 @@ Partial Public Class frmMain
         TimAnalyze3d.Start()
 
         If ChkOpenAfterAnalyse.Checked Then
-            AppHelpers.OpenWithAssociatedApplication(TxtAnalyzeCsvOutputFolder.Text)
+            AppHelpers.OpenWithAssociatedApplication(TxtAnalyzeCsvOutputFolder3d.Text)
         End If
         _analysisDone2 = True
     End Sub
