@@ -49,67 +49,66 @@ Partial Public Class frmMain
                 ' for any class.
                 Dim partFolderPath As String = AppHelpers.AppDirectory & "\WorkingDir\Class_" & classIndex & "_sumpart.csv"
 
-                Dim parsers As TextFieldParser
-                parsers = New TextFieldParser(partFolderPath, System.Text.Encoding.GetEncoding("Shift_JIS"))
-                parsers.TextFieldType = FieldType.Delimited
-                parsers.SetDelimiters(",")
-                Dim header As String() = parsers.ReadFields
-                classCountCol = FindIndexByPrefix(header, "Count")
-                totalAreaCol = FindIndexByPrefix(header, "Total Area")
-                avearageAreaCol = FindIndexByPrefix(header, "%Area")
-                averageCircCol = FindIndexByPrefix(header, "Circ.")
-                averageSolidityCol = FindIndexByPrefix(header, "Solidity")
-                majorCol = FindIndexByPrefix(header, "Major")
-                minorCol = FindIndexByPrefix(header, "Minor")
-                angleCol = FindIndexByPrefix(header, "Angle")
-                feretCol = FindIndexByPrefix(header, "Feret")
-                feretAngleCol = FindIndexByPrefix(header, "FeretAngle")
-                minFeretCol = FindIndexByPrefix(header, "MinFeret")
-                While Not parsers.EndOfData
-                    Dim currentLine As String()
-                    currentLine = parsers.ReadFields
-                    ' Rows with six fields or fewer are skipped entirely, so none of their values
-                    ' reach any list.
-                    If currentLine.Count > 6 Then
-                        ' Index 0 counts as absent here, so a metric can never be read from the
-                        ' first column of the part file, even if its header matches there.
-                        If avearageAreaCol > 0 Then
-                            AppHelpers.AddParsedValue(averageAreaList, currentLine(avearageAreaCol))
+                Using parsers As New TextFieldParser(partFolderPath, System.Text.Encoding.GetEncoding("Shift_JIS"))
+                    parsers.TextFieldType = FieldType.Delimited
+                    parsers.SetDelimiters(",")
+                    Dim header As String() = parsers.ReadFields
+                    classCountCol = FindIndexByPrefix(header, "Count")
+                    totalAreaCol = FindIndexByPrefix(header, "Total Area")
+                    avearageAreaCol = FindIndexByPrefix(header, "%Area")
+                    averageCircCol = FindIndexByPrefix(header, "Circ.")
+                    averageSolidityCol = FindIndexByPrefix(header, "Solidity")
+                    majorCol = FindIndexByPrefix(header, "Major")
+                    minorCol = FindIndexByPrefix(header, "Minor")
+                    angleCol = FindIndexByPrefix(header, "Angle")
+                    feretCol = FindIndexByPrefix(header, "Feret")
+                    feretAngleCol = FindIndexByPrefix(header, "FeretAngle")
+                    minFeretCol = FindIndexByPrefix(header, "MinFeret")
+                    While Not parsers.EndOfData
+                        Dim currentLine As String()
+                        currentLine = parsers.ReadFields
+                        ' Rows with six fields or fewer are skipped entirely, so none of their values
+                        ' reach any list.
+                        If currentLine.Count > 6 Then
+                            ' Index 0 counts as absent here, so a metric can never be read from the
+                            ' first column of the part file, even if its header matches there.
+                            If avearageAreaCol > 0 Then
+                                AppHelpers.AddParsedValue(averageAreaList, currentLine(avearageAreaCol))
+                            End If
+                            If averageCircCol > 0 Then
+                                AppHelpers.AddParsedValue(averageCircList, currentLine(averageCircCol))
+                            End If
+                            If averageSolidityCol > 0 Then
+                                AppHelpers.AddParsedValue(averageSolidList, currentLine(averageSolidityCol))
+                            End If
+                            If classCountCol > 0 Then
+                                AppHelpers.AddParsedValue(count2dList, currentLine(classCountCol))
+                            End If
+                            If totalAreaCol > 0 Then
+                                AppHelpers.AddParsedValue(total2dAreaList, currentLine(totalAreaCol))
+                            End If
+                            If majorCol > 0 Then
+                                AppHelpers.AddParsedValue(average2dMajorList, currentLine(majorCol))
+                            End If
+                            If minorCol > 0 Then
+                                AppHelpers.AddParsedValue(average2dMinorList, currentLine(minorCol))
+                            End If
+                            If angleCol > 0 Then
+                                AppHelpers.AddParsedValue(average2dAngleList, currentLine(angleCol))
+                            End If
+                            If feretCol > 0 Then
+                                AppHelpers.AddParsedValue(average2dFeretList, currentLine(feretCol))
+                            End If
+                            If feretAngleCol > 0 Then
+                                AppHelpers.AddParsedValue(average2dFeretAngleList, currentLine(feretAngleCol))
+                            End If
+                            If minFeretCol > 0 Then
+                                AppHelpers.AddParsedValue(average2dMinFeretList, currentLine(minFeretCol))
+                            End If
+                            totalSingleClassColums += 1
                         End If
-                        If averageCircCol > 0 Then
-                            AppHelpers.AddParsedValue(averageCircList, currentLine(averageCircCol))
-                        End If
-                        If averageSolidityCol > 0 Then
-                            AppHelpers.AddParsedValue(averageSolidList, currentLine(averageSolidityCol))
-                        End If
-                        If classCountCol > 0 Then
-                            AppHelpers.AddParsedValue(count2dList, currentLine(classCountCol))
-                        End If
-                        If totalAreaCol > 0 Then
-                            AppHelpers.AddParsedValue(total2dAreaList, currentLine(totalAreaCol))
-                        End If
-                        If majorCol > 0 Then
-                            AppHelpers.AddParsedValue(average2dMajorList, currentLine(majorCol))
-                        End If
-                        If minorCol > 0 Then
-                            AppHelpers.AddParsedValue(average2dMinorList, currentLine(minorCol))
-                        End If
-                        If angleCol > 0 Then
-                            AppHelpers.AddParsedValue(average2dAngleList, currentLine(angleCol))
-                        End If
-                        If feretCol > 0 Then
-                            AppHelpers.AddParsedValue(average2dFeretList, currentLine(feretCol))
-                        End If
-                        If feretAngleCol > 0 Then
-                            AppHelpers.AddParsedValue(average2dFeretAngleList, currentLine(feretAngleCol))
-                        End If
-                        If minFeretCol > 0 Then
-                            AppHelpers.AddParsedValue(average2dMinFeretList, currentLine(minFeretCol))
-                        End If
-                        totalSingleClassColums += 1
-                    End If
-                End While
-                parsers.Close()
+                    End While
+                End Using
                 ' Count and total area are summed over all rows; the other metrics are averaged.
                 ' For example, rows with Count 3 and 5 and %Area 10 and 20 give 2d_count 8 and
                 ' 2d_area_ave 15.
@@ -367,8 +366,9 @@ Partial Public Class frmMain
                 MsgBox("入力画像フォルダと出力画像フォルダは同じフォルダを指定できません。", MsgBoxStyle.Critical, "エラー")
                 Exit Sub
             End If
-            If ClearImageFolder(TxtOutputFolderPreprocess.Text) = False Then
+            If ClearImageFolder(selectedFolder) = False Then
                 TxtOutputFolderPreprocess.Text = ""
+                Exit Sub
             End If
             TxtOutputFolderPreprocess.Text = selectedFolder
             If ImageFileList.Count > 0 Then
