@@ -121,8 +121,8 @@ Partial Public Class frmMain
 
             writer.Close()
 
-        Catch
-
+        Catch ex As Exception
+            macroName = ""
         End Try
 
 
@@ -245,8 +245,8 @@ Partial Public Class frmMain
 
             writer.Close()
 
-        Catch
-
+        Catch ex As Exception
+            macroName = ""
         End Try
 
         Return macroName
@@ -401,31 +401,31 @@ Partial Public Class frmMain
     End Function
 
     Private Sub LoadCsvIntoGrid(grid As DataGridView, csvPath As String)
-        Dim parser As New FileIO.TextFieldParser(csvPath, System.Text.Encoding.GetEncoding("Shift_JIS"))
+        Using parser As New FileIO.TextFieldParser(csvPath, System.Text.Encoding.GetEncoding("Shift_JIS"))
 
-        parser.TextFieldType = FileIO.FieldType.Delimited
-        parser.SetDelimiters(",")
+            parser.TextFieldType = FileIO.FieldType.Delimited
+            parser.SetDelimiters(",")
 
-        grid.Columns.Clear()
+            grid.Columns.Clear()
 
-        ' An empty file makes ReadFields return Nothing, and headers.Length then throws.
-        Dim headers As String() = parser.ReadFields()
+            ' An empty file makes ReadFields return Nothing, and headers.Length then throws.
+            Dim headers As String() = parser.ReadFields()
 
-        Dim i As Integer
-        For i = 0 To headers.Length - 1
-            grid.Columns.Add(headers(i), headers(i))
-        Next
+            Dim i As Integer
+            For i = 0 To headers.Length - 1
+                grid.Columns.Add(headers(i), headers(i))
+            Next
 
-        ' The header row is also added as the first grid row, so row 0 repeats the column titles.
-        grid.Rows.Add(headers)
+            ' The header row is also added as the first grid row, so row 0 repeats the column titles.
+            grid.Rows.Add(headers)
 
-        Do While Not (parser.EndOfData)
+            Do While Not (parser.EndOfData)
 
-            Dim fields As String() = parser.ReadFields()
-            grid.Rows.Add(fields)
-        Loop
+                Dim fields As String() = parser.ReadFields()
+                grid.Rows.Add(fields)
+            Loop
 
-        parser.Close()
+        End Using
         grid.CurrentCell = Nothing
 
     End Sub
@@ -434,29 +434,29 @@ Partial Public Class frmMain
     ''' Same body as LoadCsvIntoGrid.
     ''' </summary>
     Private Sub LoadCsvRowsIntoGrid(grid As DataGridView, csvPath As String)
-        Dim parser As New FileIO.TextFieldParser(csvPath, System.Text.Encoding.GetEncoding("Shift_JIS"))
+        Using parser As New FileIO.TextFieldParser(csvPath, System.Text.Encoding.GetEncoding("Shift_JIS"))
 
-        parser.TextFieldType = FileIO.FieldType.Delimited
-        parser.SetDelimiters(",")
+            parser.TextFieldType = FileIO.FieldType.Delimited
+            parser.SetDelimiters(",")
 
-        grid.Columns.Clear()
+            grid.Columns.Clear()
 
-        Dim headers As String() = parser.ReadFields()
+            Dim headers As String() = parser.ReadFields()
 
-        Dim i As Integer
-        For i = 0 To headers.Length - 1
-            grid.Columns.Add(headers(i), headers(i))
-        Next
+            Dim i As Integer
+            For i = 0 To headers.Length - 1
+                grid.Columns.Add(headers(i), headers(i))
+            Next
 
-        grid.Rows.Add(headers)
+            grid.Rows.Add(headers)
 
-        Do While Not (parser.EndOfData)
+            Do While Not (parser.EndOfData)
 
-            Dim fields As String() = parser.ReadFields()
-            grid.Rows.Add(fields)
-        Loop
+                Dim fields As String() = parser.ReadFields()
+                grid.Rows.Add(fields)
+            Loop
 
-        parser.Close()
+        End Using
         grid.CurrentCell = Nothing
 
     End Sub
@@ -499,10 +499,10 @@ Partial Public Class frmMain
             End If
 
 
-            ' Runs on the previously selected folder, because the text box is replaced only
-            ' afterwards.
-            If ClearImageFolder(TxtOutputFolder2.Text, True) = False Then
+            ' Runs on the newly selected folder; when its images are kept the box is left empty.
+            If ClearImageFolder(selectedFolder, True) = False Then
                 TxtOutputFolder2.Text = ""
+                Return
             End If
 
             TxtOutputFolder2.Text = selectedFolder
@@ -650,7 +650,7 @@ Partial Public Class frmMain
 
                 Try
                     ' The open succeeds only if no other process holds the file with incompatible
-                    ' sharing. A failure is caught and counts as "still in use".
+                    ' sharing. A failure here or in the load below is shown in the status bar.
                     Dim probe As New IO.FileStream(resultsPath, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.ReadWrite)
                     probe.Close()
 
@@ -665,7 +665,8 @@ Partial Public Class frmMain
                     AnalyzeButton2.Enabled = True
 
                 Catch ex As Exception
-                    '既に使用中
+                    '使用中、または読み込めない
+                    StatusMessageLabel.Text = "解析結果を読み込めませんでした。" & ex.Message
                 End Try
             End If
 
@@ -700,7 +701,8 @@ Partial Public Class frmMain
                     LoadCsvIntoGrid(ImageJ2Grid, resultsPath)
 
                 Catch ex As Exception
-                    '既に使用中
+                    '使用中、または読み込めない
+                    StatusMessageLabel.Text = "解析結果を読み込めませんでした。" & ex.Message
                 End Try
             End If
 
