@@ -786,7 +786,7 @@ Partial Public Class frmMain
     ''' <summary>
     ''' Polls while a 2D analysis runs. It merges the per-image result parts into allres.csv and the
     ''' summary parts into allsum2d.csv, loads both grids, then writes the class summary and
-    ''' ResultSum2d.csv for the sample. Exceptions during the merges are discarded.
+    ''' ResultSum2d.csv for the sample. An exception during a merge is shown in the status bar.
     ''' </summary>
     Private Sub CollectResults_Tick(sender As Object, e As EventArgs) Handles AnalyzeSummaryTimer2.Tick
         If AnalysisRunning Then
@@ -814,13 +814,13 @@ Partial Public Class frmMain
                     ' bare letter. For example, "D:\Tools\WorkingDir" gives "D:". This takes the
                     ' path root without its trailing backslash.
                     Dim myDriveRoot As String = System.IO.Path.GetPathRoot(AppHelpers.AppFolder & "\WorkingDir").TrimEnd("\"c)
-                    ' The paths are not quoted, so AppFolder must contain no spaces. type with a
+                    ' The paths are quoted, so AppFolder may contain spaces. type with a
                     ' wildcard writes each matching part file in turn into one output, in the
                     ' order cmd lists them. The total folder must already exist, or the redirect
                     ' fails.
                     Dim dest As String = myDriveRoot &
-                    "&& cd " & AppHelpers.AppFolder & "\WorkingDir" &
-                    "&& type *_respart.csv > " & AppHelpers.AppFolder & "\WorkingDir\total\allres.csv"
+                    "&& cd """ & AppHelpers.AppFolder & "\WorkingDir"" " &
+                    "&& type *_respart.csv > """ & AppHelpers.AppFolder & "\WorkingDir\total\allres.csv"""
 
                     ' /c makes cmd exit when the command finishes, which is what lets WaitForExit
                     ' return.
@@ -835,10 +835,11 @@ Partial Public Class frmMain
 
                     AnalyzeButton2.Enabled = True
                 Catch ex As Exception
+                    StatusMessageLabel.Text = ex.Message
                 End Try
 
-                ' This is cleared whether or not the merge above succeeded, because any exception
-                ' there is discarded.
+                ' This is cleared whether or not the merge above succeeded; an exception there is
+                ' shown in the status bar.
                 ResultsPending = False
 
                 '-------------------------------------------------------------------------------
@@ -860,8 +861,8 @@ Partial Public Class frmMain
 
                     Dim myDriveRoot As String = System.IO.Path.GetPathRoot(AppHelpers.AppFolder & "\WorkingDir").TrimEnd("\"c)
                     Dim dest As String = myDriveRoot &
-                    "&& cd " & AppHelpers.AppFolder & "\WorkingDir" &
-                    "&& type *_sumpart.csv_out > " & AppHelpers.AppFolder & "\WorkingDir\total\allsum2d.csv"
+                    "&& cd """ & AppHelpers.AppFolder & "\WorkingDir"" " &
+                    "&& type *_sumpart.csv_out > """ & AppHelpers.AppFolder & "\WorkingDir\total\allsum2d.csv"""
 
                     myProcess.StartInfo.Arguments = "/c " & dest
                     myProcess.Start()
@@ -874,7 +875,7 @@ Partial Public Class frmMain
 
                     AnalyzeButton2.Enabled = True
                 Catch ex As Exception
-
+                    StatusMessageLabel.Text = ex.Message
                 End Try
 
                 '解析が終了したよ～。
@@ -915,8 +916,8 @@ Partial Public Class frmMain
 
                     Dim myDriveRoot As String = System.IO.Path.GetPathRoot(AppHelpers.AppFolder & "\WorkingDir").TrimEnd("\"c)
                     Dim dest As String = myDriveRoot &
-                    "&& cd " & AppHelpers.AppFolder & "\WorkingDir" &
-                    "&& type *_respart.csv > " & AppHelpers.AppFolder & "\WorkingDir\total\allres.csv"
+                    "&& cd """ & AppHelpers.AppFolder & "\WorkingDir"" " &
+                    "&& type *_respart.csv > """ & AppHelpers.AppFolder & "\WorkingDir\total\allres.csv"""
 
                     myProcess.StartInfo.Arguments = "/c " & dest
                     myProcess.Start()
@@ -956,8 +957,8 @@ Partial Public Class frmMain
 
                     Dim myDriveRoot As String = System.IO.Path.GetPathRoot(AppHelpers.AppFolder & "\WorkingDir").TrimEnd("\"c)
                     Dim dest As String = myDriveRoot &
-                    "&& cd " & AppHelpers.AppFolder & "\WorkingDir" &
-                    "&& type *_sumpart.csv_out > " & AppHelpers.AppFolder & "\WorkingDir\total\allsum2d.csv"
+                    "&& cd """ & AppHelpers.AppFolder & "\WorkingDir"" " &
+                    "&& type *_sumpart.csv_out > """ & AppHelpers.AppFolder & "\WorkingDir\total\allsum2d.csv"""
 
                     myProcess.StartInfo.Arguments = "/c " & dest
                     myProcess.Start()
