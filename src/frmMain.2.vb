@@ -164,12 +164,12 @@ Partial Public Class frmMain
     Private Sub CollectFiles(ByVal folderPath As String, ByVal pattern As String, ByVal fileList As ArrayList)
 
         Try
-            Dim files = System.IO.Directory.EnumerateFiles(folderPath, pattern).OrderBy(Function(f) f, StringComparer.OrdinalIgnoreCase)
+            Dim files = System.IO.Directory.EnumerateFiles(folderPath, "*").OrderBy(Function(f) f, StringComparer.OrdinalIgnoreCase)
             For Each filePath As String In files
-                ' EnumerateFiles with a three-letter extension such as "*.tif" also matches
-                ' ".tiff" files, so the exact extension test keeps each file in the list once,
-                ' since "*.tiff" is collected by its own call.
-                If System.IO.Path.GetExtension(filePath) = System.IO.Path.GetExtension(pattern) Then
+                ' Every file is listed (a pattern matches case-sensitively on some systems), and the
+                ' extension test, in any case, keeps each file with the pattern's extension once,
+                ' so "*.tif" does not take ".tiff" files, which "*.tiff" collects by its own call.
+                If String.Equals(System.IO.Path.GetExtension(filePath), System.IO.Path.GetExtension(pattern), StringComparison.OrdinalIgnoreCase) Then
                     fileList.Add(filePath)
                 End If
             Next
@@ -532,6 +532,7 @@ Partial Public Class frmMain
                 IscOutTws.showOverlayImage(overlayImage, OverlayTrackBar.Value)
 
                 baseImage.Dispose()
+                overlayImage.Dispose()
             End If
         Catch
         End Try
@@ -545,9 +546,10 @@ Partial Public Class frmMain
     ''' <summary>read image file</summary>
     Private Function LoadImageFromFile(ByVal filePath As String) As Image
 
-        Dim stream As System.IO.FileStream = New System.IO.FileStream(filePath, IO.FileMode.Open, IO.FileAccess.Read)
+        ' The image keeps reading its stream while it is drawn, so it gets an in-memory copy of the
+        ' file; the file itself is closed at once, also when decoding fails.
+        Dim stream As New System.IO.MemoryStream(System.IO.File.ReadAllBytes(filePath))
         Dim img As Image = Image.FromStream(stream)
-        stream.Close()
 
         Return img
 
@@ -727,7 +729,7 @@ Partial Public Class frmMain
         Try
 
             ' Errors from opening the address are only written to the console.
-            If Not (TxtUri.Text.StartsWith("http://")) Then
+            If Not (url.StartsWith("http://") OrElse url.StartsWith("https://")) Then
                 url = "http://" & url
             End If
 
@@ -735,7 +737,7 @@ Partial Public Class frmMain
             If IsNothing(browser) Then
                 AppHelpers.OpenWithAssociatedApplication(url)
             Else
-                WebBrowser1.Navigate(New Uri(url))
+                browser.Navigate(New Uri(url))
             End If
 
         Catch ex As Exception
@@ -773,6 +775,12 @@ Partial Public Class frmMain
             If IO.Directory.Exists(TxtAnalyzeCsvOutputFolder.Text) = False Then
                 MsgBox("解析結果を保存するフォルダを正しく指定してください。", _
                     MsgBoxStyle.Critical, "エラー")
+                Exit Sub
+            End If
+
+            ' The range boxes are converted with CLng below, after the button is disabled.
+            If Not IsNumeric(TxtRangeMin.Text) OrElse Not IsNumeric(TxtRangeMax.Text) Then
+                MsgBox("入力された値が数値ではありません。 [粒子サイズ]", MsgBoxStyle.Critical, "エラー")
                 Exit Sub
             End If
 
