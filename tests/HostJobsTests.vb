@@ -55,7 +55,11 @@ Public Class HostJobsTests
             f.ClassComboBox2.SelectedIndex = 0
             f.Chk2dCount.Checked = True : f.Chk2dShape.Checked = True : f.CloseFiji2CheckBox.Checked = True
             f.ChkExcludeEdges.Checked = False : f.ChkIncludeHoles.Checked = False
-            f.TxtRangeMin.Text = "0" : f.TxtRangeMax.Text = "0"
+            ' A size box that is not a number is refused before the button is disabled.
+            f.TxtRangeMin.Text = "" : f.TxtRangeMax.Text = "0"
+            Assert.Equal({"エラー"}, CloseDialogsWhile(f, Sub() Click(f.AnalyzeButton2)))
+            Assert.True(f.AnalyzeButton2.Enabled)
+            f.TxtRangeMin.Text = "0"
             Click(f.AnalyzeButton2)
             CallPrivate(f, "CollectResults_Tick", f.AnalyzeSummaryTimer2, EventArgs.Empty)
 
@@ -68,6 +72,15 @@ Public Class HostJobsTests
             Assert.Equal({0.0, 0.0, 0.0}, Row(csv, "Class6", "2D Count", "2D Area", "2D %Area"))
             ' The merged summary grid, each slice's row prefixed with its class, is saved for the sample.
             Assert.Contains(File.ReadAllLines(AppHelpers.GetAnalyzeCsvFolder(sample) & "\ResultSum2d.csv"), Function(l) l.StartsWith("Class_2,slice0,3,7,"))
+            ' An empty results file of a one-class run is reported, not taken for a file in use.
+            File.WriteAllText(Path.Combine(AppHelpers.AppDirectory, "WorkingDir", "AnalyzeResults.csv"), "")
+            GetType(frmMain).GetField("_analysisDone", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(f, True)
+            CallPrivate(f, "OnResultsTimerTick", f.AnalyzeTimer2, EventArgs.Empty)
+            Assert.StartsWith("解析結果を読み込めませんでした。", f.StatusMessageLabel.Text)
+            ' A macro that cannot be written (no Fiji macros folder here) gets no name.
+            Environment.CurrentDirectory = NewTempFolder()
+            Assert.Equal({"", ""}, {CallPrivate(f, "WriteParticleMacro", labels, "s.csv", "r.csv", False, False, -1, 0L, 0L), CallPrivate(f, "WriteMeasureMacro", labels, "s.csv", False, False, -1)})
+            Environment.CurrentDirectory = AppHelpers.AppDirectory
         End Using
         Directory.Delete(AppHelpers.GetSampleDirectory(sample), True)
     End Sub
@@ -98,6 +111,19 @@ Public Class HostJobsTests
             Assert.Equal({1, 127, 79.375}, Row(csv, "Class1", "3D Count", "3D 体積", "3D %Volume"))
             Assert.Equal({4, 21, 13.125}, Row(csv, "Class2", "3D Count", "3D 体積", "3D %Volume"))
             Assert.Equal({4, 12, 7.5}, Row(csv, "Class3", "3D Count", "3D 体積", "3D %Volume"))
+            ' Opened after the run: the 3D results folder, whatever the 2D one is (a recording xdg-open stands first on PATH).
+            Dim bin As String = NewTempFolder(), opened As String = Path.Combine(bin, "opened"), path0 As String = Environment.GetEnvironmentVariable("PATH")
+            File.WriteAllText(Path.Combine(bin, "xdg-open"), "#!/bin/sh" & vbLf & "echo ""$*"" > '" & opened & "'" & vbLf)
+            Process.Start("chmod", "+x " & Path.Combine(bin, "xdg-open")).WaitForExit()
+            Environment.SetEnvironmentVariable("PATH", bin & ":" & path0)
+            f.TxtAnalyzeCsvOutputFolder.Text = NewTempFolder()
+            f.ChkOpenAfterAnalyse.Checked = True
+            Click(f.Analyze3dButton)
+            f.TimAnalyze3d.Stop()
+            ' Waits for the run too (its statistics come last), so nothing writes after the test.
+            Threading.SpinWait.SpinUntil(Function() File.Exists(opened) AndAlso File.Exists(statistics), 30000)
+            Environment.SetEnvironmentVariable("PATH", path0)
+            Assert.Equal(output, File.ReadAllText(opened).Trim())
         End Using
         Directory.Delete(AppHelpers.GetSampleDirectory(sample), True)
     End Sub

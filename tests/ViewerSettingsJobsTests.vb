@@ -151,6 +151,8 @@ Public Class ViewerSettingsJobsTests
     <Fact>
     Public Sub ViewerShowsTheChosenFolderWithGammaWindowAndOverlay()
         Dim labels As String = Nothing, grey As String = MakeImages(labels)
+        ' An upper-case extension is listed too.
+        File.Move(Path.Combine(grey, "slice3.bmp"), Path.Combine(grey, "slice3.BMP"))
         Using f As frmMain = NewForm()
             f.InputFolderBox.Text = grey
             Driving(Sub() Click(f.InputBrowseButton), PickFolder(grey))
@@ -177,6 +179,25 @@ Public Class ViewerSettingsJobsTests
             Scroll(f.OverlayTrackBar, 100)
             Scroll(f.ImageTrackBar2, 1)
             Assert.Equal("60,60,60", Pixel(f.IscOutTws, 15, 30))
+            ' A file that is no image fails to load and is not left open.
+            Dim bad As String = Path.Combine(labels, "bad.tif")
+            File.WriteAllText(bad, "no image")
+            Assert.ThrowsAny(Of Exception)(Function() CallPrivate(f, "LoadImageFromFile", bad))
+            Assert.False(f.IsFileAlreadyOpen(bad))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub PreprocessOutputPickAsksToClearTheChosenFolderAndCancelLeavesItUnchosen()
+        Dim labels As String = Nothing, grey As String = MakeImages(labels)
+        Using f As frmMain = NewForm()
+            ' The box, then the images in the chosen folder and in the one left.
+            Dim state As Func(Of String()) = Function() {f.TxtOutputFolderPreprocess.Text, Directory.GetFiles(labels).Length.ToString(), Directory.GetFiles(grey).Length.ToString()}
+            f.TxtOutputFolderPreprocess.Text = grey
+            Driving(Sub() Click(f.BtnOutDialogPreprocess), PickFolder(labels), Press("Cancel"))
+            Assert.Equal({"", "3", "3"}, state())
+            Driving(Sub() Click(f.BtnOutDialogPreprocess), PickFolder(labels), Press("OK"))
+            Assert.Equal({labels, "0", "3"}, state())
         End Using
     End Sub
 
