@@ -14,7 +14,8 @@ Partial Public Class frmMain
                 Return
             End If
             ' The button caption is the only record of whether a search is running, so every early
-            ' Return below must put it back to "探索開始" and re-enable the controls.
+            ' Return below, and the Catch at the end, must put it back to "探索開始" and re-enable
+            ' the controls.
             If GaSearchStartButton.Text = "探索開始" Then
                 GaSearchStartButton.Text = "探索中断"
                 SetControlsEnabled(False)
@@ -330,6 +331,10 @@ Partial Public Class frmMain
                     Application.DoEvents()
                     GASearchLog.ScrollToCaret()
                     generation += 1
+                Else
+                    ' The window goes on handling its messages, such as a stop click or the
+                    ' worker's completion, while the next generation is not yet reported.
+                    Application.DoEvents()
                 End If
             End While
             GASearchStartProgressBar.Value = 100
@@ -337,6 +342,11 @@ Partial Public Class frmMain
             Application.DoEvents()
         Catch ex As Exception
             MessageBox.Show(ex.ToString())
+            ' A running search puts the button back when it completes.
+            If Not GASearchBackgroundWorker.IsBusy Then
+                GaSearchStartButton.Text = "探索開始"
+                SetControlsEnabled(True)
+            End If
         End Try
     End Sub
 
@@ -345,17 +355,17 @@ Partial Public Class frmMain
     ''' RunWorkerAsync.
     ''' </summary>
     Private Sub RunOptimization(ByVal sender As Object, ByVal e As DoWorkEventArgs) Handles GASearchBackgroundWorker.DoWork
-        ' Indexes 1 to 3 match AllOrganizationFilePaths; index 0 stays 0.
-        Dim factors(3) As Single
-        For i As Integer = 1 To 3
-            If AllOrganizationFilePaths(i) <> "" Then
-                factors(i) = Single.Parse(AllOrganizationFilePaths(i))
-            Else
-                factors(i) = 0.0F
-            End If
-        Next
-        Dim results() As String = Nothing
         Try
+            ' Indexes 1 to 3 match AllOrganizationFilePaths; index 0 stays 0.
+            Dim factors(3) As Single
+            For i As Integer = 1 To 3
+                If AllOrganizationFilePaths(i) <> "" Then
+                    factors(i) = Single.Parse(AllOrganizationFilePaths(i))
+                Else
+                    factors(i) = 0.0F
+                End If
+            Next
+            Dim results() As String = Nothing
             ' This array matches the 11 by 4 layout of _variableRanges, so the unused row 0 and
             ' column 0 become 0. Any other empty cell also becomes 0.
             Dim ranges(10, 3) As Single

@@ -121,8 +121,13 @@ Public Class PredictExternalJobsTests
         Dim context As System.Threading.SynchronizationContext = System.Threading.SynchronizationContext.Current
         System.Threading.SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
         Try
-            Click(f.GaSearchStartButton)
-            WaitFor(Function() f.GaSearchStartButton.Text = "探索開始")
+            ' A search still polling after a minute is stopped, so a broken one fails instead of hanging.
+            Using t As New Timer With {.Interval = 60000}
+                AddHandler t.Tick, Sub() If f.GaSearchStartButton.Text = "探索中断" Then Click(f.GaSearchStartButton)
+                t.Start()
+                Click(f.GaSearchStartButton)
+                WaitFor(Function() f.GaSearchStartButton.Text = "探索開始")
+            End Using
         Finally
             System.Threading.SynchronizationContext.SetSynchronizationContext(context)
         End Try
@@ -274,6 +279,22 @@ Public Class PredictExternalJobsTests
             Assert.Equal("探索開始", f.GaSearchStartButton.Text)
             Assert.True(f.GAParameterGroupBox.Enabled)
             Assert.Equal("", f.GASearchLog.Text)
+        End Using
+    End Sub
+
+    <Theory>
+    <InlineData("Variable1MinimumTextBox", "1", "System.FormatException")>
+    <InlineData("CrossOverRateTextBox", "0.8", "System.FormatException")>
+    <InlineData("MultiFitnessFactor2TextBox", "0", "探索処理でエラーが発生しました。入力条件を確認してください。")>
+    Public Sub TextInANumberBoxEndsTheSearchWithAMessageAndTheNextStartRuns(box As String, number As String, message As String)
+        Using f As frmMain = SearchForm("3")
+            f.Controls.Find(box, True)(0).Text = "x"
+            Assert.StartsWith(message, Answering(f, Sub() Search(f)).Single())
+            Assert.Equal("探索開始", f.GaSearchStartButton.Text)
+            Assert.True(f.GAParameterGroupBox.Enabled)
+            f.Controls.Find(box, True)(0).Text = number
+            Search(f)
+            Assert.Equal(3, f.GASearchLog.Lines.Length)
         End Using
     End Sub
 
