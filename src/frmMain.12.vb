@@ -143,8 +143,7 @@ Partial Public Class frmMain
             Me.Variable9MaximumTextBox.Enabled = False
             Me.Division9TextBox.Enabled = False
         End If
-        ' Row 10 is enabled only when axisCount is exactly 10, not when it is 10 or more.
-        If axisCount = 10 And Me._variableRanges(10, 0) = "0" Then
+        If axisCount >= 10 And Me._variableRanges(10, 0) = "0" Then
             Me.Variable10MinimumTextBox.Enabled = True
             Me.Variable10MaximumTextBox.Enabled = True
             Me.Division10TextBox.Enabled = True
@@ -170,7 +169,7 @@ Partial Public Class frmMain
             Exit Sub
         End If
 
-        If System.IO.File.Exists(Me.GasTargetDataPath) = False Then
+        If System.IO.File.Exists(Me.TxtAllPredictModelFilePath.Text) = False Then
             MessageBox.Show("指定したモデルファイルが存在しません。", "エラー",
                 MessageBoxButtons.OK, MessageBoxIcon.Error)
             Exit Sub
@@ -533,12 +532,13 @@ Partial Public Class frmMain
                                     ByVal High As Integer)
 
         '分岐点データ追記
+        Dim fs As System.IO.StreamReader = Nothing
         Try
             'SpatialGraphファイル名の末尾から番号を取得
             Dim num As Integer = CInt(Microsoft.VisualBasic.Right(System.IO.Path.GetFileNameWithoutExtension(TxtSpatialGraphFilepath.Text), 1))
 
             '既存ファイルから行を取得し、末尾に追記
-            Dim fs As New System.IO.StreamReader(System.IO.Path.Combine(fileName, "AllClasses2d3d.csv"),
+            fs = New System.IO.StreamReader(System.IO.Path.Combine(fileName, "AllClasses2d3d.csv"),
                                            System.Text.Encoding.GetEncoding("shift_jis"))
             ' The first line is the header. The branch column titles are appended to it.
             Dim line As String = fs.ReadLine()
@@ -569,10 +569,12 @@ Partial Public Class frmMain
                 fsOutFile.WriteLine(getLine & "," & dataString)
 
             Next
-            fs.Close()
             fsOutFile.Close()
         Catch ex As Exception
 
+        Finally
+            ' The source is closed also when the output file cannot be written.
+            If fs IsNot Nothing Then fs.Close()
         End Try
     End Sub
 

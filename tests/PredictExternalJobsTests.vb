@@ -299,6 +299,20 @@ Public Class PredictExternalJobsTests
     End Sub
 
     <Fact>
+    Public Sub BatchSettingsCheckTheModelFileTheyNameForTheSearch()
+        Using f As frmMain = SearchForm("30")
+            f.TxtAllPredictModelFilePath.Text = Path.Combine(_data, "none.npr")
+            Assert.Contains("指定したモデルファイルが存在しません。", Answering(f, Sub() Click(f.BtnDoAllSettings), answers:={"OK"}))
+            Assert.Equal(Path.Combine(_data, "model.npr"), f.PredictModelFilePathTextBox.Text)
+        End Using
+        Using g As frmMain = NewForm()
+            g.TxtAllPredictModelFilePath.Text = Path.Combine(_data, "model.npr")
+            Assert.Single(Answering(g, Sub() Click(g.BtnDoAllSettings), answers:={"OK"}))
+            Assert.Equal({Path.Combine(_data, "model.npr"), "3"}, {g.PredictModelFilePathTextBox.Text, g.Variable1MaximumTextBox.Text})
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ExcelAndInverseAnalysisProgramsStartWithTheirFileAndFijiStarts()
         ' a harmless stand-in as both programs: it writes "<its argument>_out"
         Dim program As String = Path.Combine(AppHelpers.AppDirectory, "filter", "median.exe")
