@@ -33,7 +33,7 @@ Partial Public Class frmMain
     ''' </summary>
     Private Function FindIndexByPrefix(ByVal lines() As String, ByVal prefix As String) As Integer
         FindIndexByPrefix = -1
-        Dim prefixLength As Integer = prefix.Length
+        Dim prefixLength As Integer = Trim(prefix).Length
         Dim i As Integer
         For i = 0 To lines.Length - 1
             ' Lines shorter than the prefix are skipped, so Substring cannot run past the end.
@@ -47,9 +47,9 @@ Partial Public Class frmMain
     End Function
 
     Private Sub OpenSliceFromCounter(ByVal sender As Object, ByVal e As System.EventArgs) Handles RbnOverrayPreprocess.CheckedChanged
-        ' The trackbar value is 1-based. When it exceeds the number of class files, nothing is
-        ' shown. For example, value 3 shows item 2.
-        If ClassFilePaths.Count < ImageTrackBar2.Value Then
+        ' The trackbar value is 1-based. When it exceeds the number of class files, or is 0 with
+        ' no images, nothing is shown. For example, value 3 shows item 2.
+        If ClassFilePaths.Count < ImageTrackBar2.Value OrElse ImageTrackBar2.Value < 1 Then
         Else
             ShowOverlayImage(ClassFilePaths(ImageTrackBar2.Value - 1))
         End If
@@ -57,7 +57,7 @@ Partial Public Class frmMain
 
     Private Sub OpenSliceFromButton(ByVal sender As Object, ByVal e As System.EventArgs) Handles RbnOverrayOriginal.CheckedChanged
         ' Same 1-based guard as OpenSliceFromCounter.
-        If ClassFilePaths.Count < ImageTrackBar2.Value Then
+        If ClassFilePaths.Count < ImageTrackBar2.Value OrElse ImageTrackBar2.Value < 1 Then
         Else
             ShowOverlayImage(ClassFilePaths(ImageTrackBar2.Value - 1))
         End If
@@ -166,7 +166,6 @@ Partial Public Class frmMain
 
             folder = System.Environment.GetFolderPath(
                      Environment.SpecialFolder.Personal)
-            TxtExcelExe.Text = folder
             TxtAnalyzeCsvOutputFolder.Text = folder
         End If
         Dim selected As String = AppHelpers.SelectFolder(Me, TxtAnalyzeCsvOutputFolder.Text)
@@ -186,7 +185,6 @@ Partial Public Class frmMain
 
             folder = System.Environment.GetFolderPath(
                      Environment.SpecialFolder.Personal)
-            TxtExcelExe.Text = folder
             TxtAnalyzeCsvOutputFolder3d.Text = folder
         End If
         Dim selected As String = AppHelpers.SelectFolder(Me, TxtAnalyzeCsvOutputFolder3d.Text)
@@ -773,8 +771,7 @@ Partial Public Class frmMain
 
             folder = System.Environment.GetFolderPath(
                      Environment.SpecialFolder.Personal)
-            TxtExcelExe.Text = folder
-            TxtAnalyzeCsvOutputFolder.Text = folder
+            TxtAllAnalyzeCsvOutputFolder.Text = folder
         End If
         Dim selected As String = AppHelpers.SelectFolder(Me, TxtAllAnalyzeCsvOutputFolder.Text)
         If selected.Length > 0 Then

@@ -102,6 +102,23 @@ Public Class HostJobsTests
         Directory.Delete(AppHelpers.GetSampleDirectory(sample), True)
     End Sub
 
+    <Theory>
+    <InlineData("BtnAnalyzeOutFolderDialog", "TxtAnalyzeCsvOutputFolder")>
+    <InlineData("BtnAnalyzeOutFolderDialog3d", "TxtAnalyzeCsvOutputFolder3d")>
+    <InlineData("BtnAllAnalyzeOutFolderDialog", "TxtAllAnalyzeCsvOutputFolder")>
+    Public Sub BrowsingFromAnEmptyCsvOutputFolderBoxSeedsItWithDocumentsAndLeavesTheOtherBoxes(button As String, box As String)
+        Using f As New frmMain()
+            CallPrivate(f, "MainForm_Load", f, EventArgs.Empty)
+            Dim boxes As Control() = {f.TxtExcelExe, f.TxtAnalyzeCsvOutputFolder, f.TxtAnalyzeCsvOutputFolder3d, f.TxtAllAnalyzeCsvOutputFolder}
+            For Each b As Control In boxes
+                b.Text = b.Name
+            Next
+            f.Controls.Find(box, True)(0).Text = ""
+            CloseDialogsWhile(f, Sub() Click(f.Controls.Find(button, True)(0)))
+            Assert.Equal(boxes.Select(Function(b) If(b.Name = box, Environment.GetFolderPath(Environment.SpecialFolder.Personal), b.Name)), boxes.Select(Function(b) b.Text))
+        End Using
+    End Sub
+
     <Fact>
     Public Sub BatchRunClassifiesMeasuresAndAnalysesOneSample()
         ' Grey input: the classify stand-in turns the grey levels 0, 100, 200 into the labels above.

@@ -187,6 +187,8 @@ Public Class ViewerSettingsJobsTests
             f.InputFolderBox.Text = ""
             Driving(Sub() Click(f.InputBrowseButton), Press("Cancel"))
             Assert.Equal({AppHelpers.CdefInputImageFolder, "0"}, {f.InputFolderBox.Text, f.MaxImageCountLabel.Text})
+            ' With no image the overlay sources switch without showing one.
+            f.RbnOverrayOriginal.Checked = True : f.RbnOverrayPreprocess.Checked = True
             f.InputFolderBox.Text = grey
             CallPrivate(f, "ReloadImageList")
             For Each c In {Tuple.Create(f.GammaBox, "abc", "1"), Tuple.Create(f.GammaBox, "2.5", "1"), Tuple.Create(f.GammaBox, "", "1"), Tuple.Create(f.WindowCenterBox, "300", "127"),
