@@ -269,7 +269,7 @@ Partial Public Class frmMain
                     ' data row must also have a third field.
                     If Cols = 2 Then ReDim Preserve y2(i - 1)
                     ' Double.Parse uses the current culture's number format. A non-numeric field
-                    ' throws and stops the read, so nothing is plotted.
+                    ' throws and stops the read, so nothing is plotted and the Catch shows why.
                     x1(i - 1) = CSng(Double.Parse(strArray(0)))
                     y1(i - 1) = CSng(Double.Parse(strArray(1)))
                     If Cols = 2 Then
@@ -287,7 +287,7 @@ Partial Public Class frmMain
                 End If
             End If
         Catch ex As Exception
-
+            MessageBox.Show("特性曲線ファイル内容が不正です。ヘッダを含むデータファイルを指定してください。")
         Finally
             MyReader.Close()
 
