@@ -190,15 +190,13 @@ Partial Public Class frmMain
     End Sub
 
     ''' <summary>
-    ''' An empty folder box starts at the user's Documents folder, and that folder is also copied
-    ''' into TxtExcelExe.
+    ''' An empty folder box starts at the user's Documents folder.
     ''' </summary>
     Private Sub BrowseWorkingFolder(ByVal sender As Object, ByVal e As EventArgs) Handles BtnAllAnalyzeFolderDialog.Click
         Dim selected As String
         If Me.TxtAllAnalyzeFolder.Text = "" Then
             Dim x As String = System.Environment.GetFolderPath(
                 System.Environment.SpecialFolder.Personal)
-            Me.TxtExcelExe.Text = x
             Me.TxtAllAnalyzeFolder.Text = x
         End If
         selected = AppHelpers.SelectFolder(Me, Me.TxtAllAnalyzeFolder.Text)

@@ -106,10 +106,11 @@ Public Class HostJobsTests
     <InlineData("BtnAnalyzeOutFolderDialog", "TxtAnalyzeCsvOutputFolder")>
     <InlineData("BtnAnalyzeOutFolderDialog3d", "TxtAnalyzeCsvOutputFolder3d")>
     <InlineData("BtnAllAnalyzeOutFolderDialog", "TxtAllAnalyzeCsvOutputFolder")>
-    Public Sub BrowsingFromAnEmptyCsvOutputFolderBoxSeedsItWithDocumentsAndLeavesTheOtherBoxes(button As String, box As String)
+    <InlineData("BtnAllAnalyzeFolderDialog", "TxtAllAnalyzeFolder")>
+    Public Sub BrowsingFromAnEmptyOutputFolderBoxSeedsItWithDocumentsAndLeavesTheOtherBoxes(button As String, box As String)
         Using f As New frmMain()
             CallPrivate(f, "MainForm_Load", f, EventArgs.Empty)
-            Dim boxes As Control() = {f.TxtExcelExe, f.TxtAnalyzeCsvOutputFolder, f.TxtAnalyzeCsvOutputFolder3d, f.TxtAllAnalyzeCsvOutputFolder}
+            Dim boxes As Control() = {f.TxtExcelExe, f.TxtAnalyzeCsvOutputFolder, f.TxtAnalyzeCsvOutputFolder3d, f.TxtAllAnalyzeCsvOutputFolder, f.TxtAllAnalyzeFolder}
             For Each b As Control In boxes
                 b.Text = b.Name
             Next
