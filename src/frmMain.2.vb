@@ -403,12 +403,12 @@ Partial Public Class frmMain
         CurrentImageNoBox.Text = CStr(ImageTrackBar2.Value)
         ShowImage(ImageTrackBar2.Value - 1, True)
 
-        ' Count at or above Value guarantees that Value - 1 is a valid index.
-        If ClassFilePaths.Count >= ImageTrackBar2.Value Then
+        ' Count at or above Value, with Value at least 1, guarantees that Value - 1 is a valid index.
+        If ClassFilePaths.Count >= ImageTrackBar2.Value AndAlso ImageTrackBar2.Value >= 1 Then
             ShowOverlayImage(CStr(ClassFilePaths(ImageTrackBar2.Value - 1)))
         End If
 
-        If BranchResultList.Count >= ImageTrackBar2.Value Then
+        If BranchResultList.Count >= ImageTrackBar2.Value AndAlso ImageTrackBar2.Value >= 1 Then
             ShowPreviewImage(CStr(BranchResultList(ImageTrackBar2.Value - 1)))
         End If
 

@@ -874,7 +874,7 @@ Partial Public Class frmMain
 
             LoadSourceFiles(TwsOutputFolderBox.Text)
 
-            If ClassFilePaths.Count > 0 Then
+            If ClassFilePaths.Count >= ImageTrackBar2.Value AndAlso ImageTrackBar2.Value >= 1 Then
                 ' ClassFilePaths is indexed with the same 1-based track bar value as the image
                 ' list.
                 ShowOverlayImage(ClassFilePaths(ImageTrackBar2.Value - 1))

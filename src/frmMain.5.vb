@@ -473,7 +473,7 @@ Partial Public Class frmMain
     Private Sub ShowPreviousImageClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles OverlayTrackBar.Scroll
         ' The guard keeps the 1-based trackbar value within the list size before it is turned into
         ' a 0-based index.
-        If ClassFilePaths.Count >= ImageTrackBar2.Value Then
+        If ClassFilePaths.Count >= ImageTrackBar2.Value AndAlso ImageTrackBar2.Value >= 1 Then
             ShowOverlayImage(ClassFilePaths(ImageTrackBar2.Value - 1))
         End If
     End Sub

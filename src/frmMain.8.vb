@@ -730,8 +730,9 @@ Partial Public Class frmMain
                 Exit Sub
             End If
 
-            If ClearImageFolder(TxtAllOutputFolderPreprocess.Text, True) = False Then
+            If ClearImageFolder(selected, True) = False Then
                 TxtAllOutputFolderPreprocess.Text = ""
+                Exit Sub
             End If
 
             TxtAllOutputFolderPreprocess.Text = selected
@@ -754,8 +755,9 @@ Partial Public Class frmMain
                 Exit Sub
             End If
 
-            If ClearImageFolder(TxtAllOutputFolderTws.Text, True) = False Then
+            If ClearImageFolder(selected, True) = False Then
                 TxtAllOutputFolderTws.Text = ""
+                Exit Sub
             End If
             TxtAllOutputFolderTws.Text = selected
         End If

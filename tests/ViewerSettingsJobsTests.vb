@@ -189,15 +189,18 @@ Public Class ViewerSettingsJobsTests
 
     <Fact>
     Public Sub PreprocessOutputPickAsksToClearTheChosenFolderAndCancelLeavesItUnchosen()
-        Dim labels As String = Nothing, grey As String = MakeImages(labels)
+        Dim labels As String = Nothing, grey As String = Nothing
         Using f As frmMain = NewForm()
-            ' The box, then the images in the chosen folder and in the one left.
-            Dim state As Func(Of String()) = Function() {f.TxtOutputFolderPreprocess.Text, Directory.GetFiles(labels).Length.ToString(), Directory.GetFiles(grey).Length.ToString()}
-            f.TxtOutputFolderPreprocess.Text = grey
-            Driving(Sub() Click(f.BtnOutDialogPreprocess), PickFolder(labels), Press("Cancel"))
-            Assert.Equal({"", "3", "3"}, state())
-            Driving(Sub() Click(f.BtnOutDialogPreprocess), PickFolder(labels), Press("OK"))
-            Assert.Equal({labels, "0", "3"}, state())
+            ' The single and the batch picker: the box, then the images in the chosen folder and in the one left.
+            For Each p In {Tuple.Create(f.BtnOutDialogPreprocess, f.TxtOutputFolderPreprocess), Tuple.Create(f.BtnAllOutDialogPreprocess, f.TxtAllOutputFolderPreprocess)}
+                Dim state As Func(Of String()) = Function() {p.Item2.Text, Directory.GetFiles(labels).Length.ToString(), Directory.GetFiles(grey).Length.ToString()}
+                grey = MakeImages(labels)
+                p.Item2.Text = grey
+                Driving(Sub() Click(p.Item1), PickFolder(labels), Press("Cancel"))
+                Assert.Equal({"", "3", "3"}, state())
+                Driving(Sub() Click(p.Item1), PickFolder(labels), Press("OK"))
+                Assert.Equal({labels, "0", "3"}, state())
+            Next
         End Using
     End Sub
 
@@ -208,8 +211,8 @@ Public Class ViewerSettingsJobsTests
             f.InputFolderBox.Text = ""
             Driving(Sub() Click(f.InputBrowseButton), Press("Cancel"))
             Assert.Equal({AppHelpers.CdefInputImageFolder, "0"}, {f.InputFolderBox.Text, f.MaxImageCountLabel.Text})
-            ' With no image the overlay sources switch without showing one.
-            f.RbnOverrayOriginal.Checked = True : f.RbnOverrayPreprocess.Checked = True
+            ' With no image the overlay sources and opacity switch without showing one.
+            f.RbnOverrayOriginal.Checked = True : f.RbnOverrayPreprocess.Checked = True : Scroll(f.OverlayTrackBar, 50)
             f.InputFolderBox.Text = grey
             CallPrivate(f, "ReloadImageList")
             For Each c In {Tuple.Create(f.GammaBox, "abc", "1"), Tuple.Create(f.GammaBox, "2.5", "1"), Tuple.Create(f.GammaBox, "", "1"), Tuple.Create(f.WindowCenterBox, "300", "127"),
