@@ -134,7 +134,7 @@ Public Class clsIni
         ' セクションの値を取得
         Dim buf As String = "".PadRight(1024, ControlChars.NullChar)
         Dim Result As New Collections.Generic.Dictionary(Of String, String)
-        Call GetPrivateProfileSection(section, buf, 256, filePath)
+        Call GetPrivateProfileSection(section, buf, buf.Length, filePath)
         ' 文字列を加工してDictionaryに格納
         Dim sps() As String = buf.TrimEnd(ControlChars.NullChar).Split(ControlChars.NullChar)
 

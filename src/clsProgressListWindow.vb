@@ -173,9 +173,10 @@ Public Class clsProgressListWindow
         ' can change it.
         _SerchValue = index
         Dim data As PROGRESS_DATA = progressList(index)
-        ' Once value reaches maxinum, further additions are ignored.
+        ' Once value reaches maxinum, further additions are ignored, and a step past it stops at
+        ' maxinum, the most the row's ProgressBar accepts.
         If data.value < data.maxinum Then
-            data.value += addValue
+            data.value = Math.Min(data.value + addValue, data.maxinum)
             ' PROGRESS_DATA is a Structure, so data is a copy. It must be written back for the
             ' change to stay in the list.
             progressList(index) = data
@@ -207,6 +208,11 @@ Public Class clsProgressListWindow
     End Sub
 
     Public Sub setFinish(ByVal index As Integer)
+        ' Called from the processing thread, the change is made on the form's thread.
+        If pform.InvokeRequired Then
+            pform.Invoke(New System.Windows.Forms.MethodInvoker(Sub() setFinish(index)))
+            Exit Sub
+        End If
         ' Greys the row's labels and fills its bar to Maximum, marking the sample as done.
         DirectCast(pannel.Controls("lbltitle_" & index), Label).BackColor = Color.Gainsboro
         DirectCast(pannel.Controls("lblstatus_" & index), Label).BackColor = Color.Gainsboro
@@ -286,6 +292,7 @@ Public Class clsProgressListWindow
         ' Blocks the caller until Form_Activated sets mre. By then pform exists and is on screen,
         ' so Invoke calls made by the caller have a live window to run on.
         Me.mre.WaitOne()
+        Me.mre.Close()
     End Sub
     ''' <summary>
     ''' 処理中のフォームを表示する
@@ -316,9 +323,13 @@ Public Class clsProgressListWindow
     ''' </summary>
     Public Sub Close()
         pform.Invoke(New System.Windows.Forms.MethodInvoker(AddressOf pform.Close))
+        ' Waits until the dialog thread has disposed the form and ended.
+        Me.runThread.Join()
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
+        ' After Close the form is already disposed, and a window never shown has none.
+        If pform Is Nothing OrElse pform.IsDisposed Then Exit Sub
         pform.Invoke(New System.Windows.Forms.MethodInvoker(AddressOf pform.Dispose))
     End Sub
 

@@ -174,6 +174,7 @@ Public Class clsProgressWindow
         ' Blocks the caller until the first Activated event sets mre, so pform exists before any
         ' property setter invokes on it.
         Me.mre.WaitOne()
+        Me.mre.Close()
     End Sub
     ''' <summary>
     ''' 処理中のフォームを表示する
@@ -204,6 +205,8 @@ Public Class clsProgressWindow
     ''' </summary>
     Public Sub Close()
         pform.Invoke(New System.Windows.Forms.MethodInvoker(AddressOf pform.Close))
+        ' Waits until the dialog thread has disposed the form and ended.
+        Me.runThread.Join()
         ' The cancellation notice is shown on the caller's thread after the dialog has been asked
         ' to close. It appears only if the user confirmed a cancel.
         If _Cancel = True Then
@@ -216,6 +219,8 @@ Public Class clsProgressWindow
     ''' 処理中のフォームを破棄する
     ''' </summary>
     Public Sub Dispose() Implements IDisposable.Dispose
+        ' After Close the form is already disposed, and a window never shown has none.
+        If pform Is Nothing OrElse pform.IsDisposed Then Exit Sub
         pform.Invoke(New System.Windows.Forms.MethodInvoker(AddressOf pform.Dispose))
     End Sub
 

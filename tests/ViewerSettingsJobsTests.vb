@@ -358,6 +358,9 @@ Public Class ViewerSettingsJobsTests
             Assert.Equal("処理をキャンセルしますか？", CancelAnswering(shown, "OK"))
             Assert.True(Threading.SpinWait.SpinUntil(Function() one.Cancel, 3000))
             Assert.Equal({"処理をキャンセルしました"}, Driving(Sub() one.Close()))
+            ' Dispose after Close (as a Using block ends) and on a window never shown does nothing.
+            one.Dispose()
+            Call New clsProgressWindow().Dispose()
 
             Dim list As New clsProgressListWindow With {.Title = "一括処理"}
             list.addProgressData("試料A", "開始前", 3, 0)
@@ -365,9 +368,18 @@ Public Class ViewerSettingsJobsTests
             shown = ShowActivated(list, f)
             list.StatusMsg(1, "2D解析中")
             list.addStatusValue(1, 2)
-            shown.Invoke(Sub() list.setFinish(0))
+            ' The batch calls setFinish from its own thread: the row is changed on the window's thread.
+            Control.CheckForIllegalCrossThreadCalls = True
+            Try
+                list.setFinish(0)
+            Finally
+                Control.CheckForIllegalCrossThreadCalls = False
+            End Try
             Dim rows = Children(shown).OfType(Of Panel)().First().Controls
             Assert.Equal({"2D解析中", "2", "3"}, {rows("lblstatus_1").Text, CType(rows("prgress_1"), ProgressBar).Value.ToString(), CType(rows("prgress_0"), ProgressBar).Value.ToString()})
+            ' A step past the row's maximum fills the bar.
+            list.addStatusValue(1, 2)
+            Assert.Equal(3, CType(rows("prgress_1"), ProgressBar).Value)
             CancelAnswering(shown, "OK")
             Assert.True(Threading.SpinWait.SpinUntil(Function() list.Cancel, 3000))
             Dim closing As New Threading.Thread(Sub() list.CancelClose())
@@ -375,6 +387,8 @@ Public Class ViewerSettingsJobsTests
             Assert.Equal("処理をキャンセルしました。", Answering("OK"))
             closing.Join()
             Assert.True(Threading.SpinWait.SpinUntil(Function() shown.IsDisposed, 3000))
+            list.Dispose()
+            Call New clsProgressListWindow().Dispose()
         End Using
     End Sub
 
