@@ -7,9 +7,10 @@ Public Class clsImageControl
         ' Any failure to open or decode the file is swallowed, and the function then returns
         ' Nothing, so callers must check the result.
         Try
-            Dim fs As New FileStream(filename, FileMode.Open, FileAccess.Read)
+            ' GDI+ reads the stream for the image's lifetime, so the image is made from the file's
+            ' bytes in memory; the file itself is closed at once, also when decoding fails.
+            Dim fs As New MemoryStream(File.ReadAllBytes(filename))
             Dim img As Image = Image.FromStream(fs)
-            fs.Close()
             Return img
         Catch
         End Try
