@@ -12,6 +12,7 @@ Public Class frmSampleDetails
     Const n As Integer = 26
     Private sSampleName As String
     Private sSef As String
+    Private bLoadFailed As Boolean
 
     ''' <summary>
     ''' フォームを表示します。
@@ -66,13 +67,15 @@ Public Class frmSampleDetails
 
             Next
 
-            ' This must run after all 26 pairs exist, because it finds them by name. Any
-            ' exception, such as one from a malformed details.xml, is swallowed here, and the form
-            ' opens with whatever was filled so far.
+            ' This must run after all 26 pairs exist, because it finds them by name. An exception,
+            ' such as one from a malformed details.xml, is shown, and the form closes without
+            ' saving, so the stored file is kept as it is.
             fillControls()
 
-        Catch
-
+        Catch ex As Exception
+            bLoadFailed = True
+            MessageBox.Show(AppHelpers.getResultDataPath(sSampleName) & "\" & sDetailFile & vbCrLf & ex.Message)
+            Me.Close()
         End Try
     End Sub
 
@@ -93,7 +96,7 @@ Public Class frmSampleDetails
     ''' <param name="e">イベント引数</param>
     Private Sub frmSampleDetails_Closing(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         'フォームクローズ時に、表示内容を保存する
-        Save2File()
+        If Not bLoadFailed Then Save2File()
     End Sub
 
     ''' <summary>
@@ -181,7 +184,7 @@ Public Class frmSampleDetails
             Dim s As String = ""
 
             Dim txtItm As Control = Me.CompositionPanel.Controls("txtSoseiItm" & Chr(Asc("A") + j))
-            s = CType(txtItm, TextBox).Text
+            s = CsvField(CType(txtItm, TextBox).Text)
             ' The last column gets no trailing comma, so each row has exactly 26 fields: item
             ' names first, then values.
             If j < 25 Then s = s & ","
@@ -197,7 +200,7 @@ Public Class frmSampleDetails
             Dim s As String = ""
 
             Dim txtVal As Control = Me.CompositionPanel.Controls("txtSoseiVal" & Chr(Asc("A") + j))
-            s = CType(txtVal, TextBox).Text
+            s = CsvField(CType(txtVal, TextBox).Text)
             If j < 25 Then s = s & ","
             sw.Write(s)
 
@@ -207,6 +210,14 @@ Public Class frmSampleDetails
         sw.Close()
 
     End Sub
+
+    ''' <summary>
+    ''' A CSV field: text holding a comma, a quote or a line break is quoted, its quotes doubled.
+    ''' </summary>
+    Private Shared Function CsvField(ByVal s As String) As String
+        If s.IndexOfAny({","c, """"c, ControlChars.Cr, ControlChars.Lf}) < 0 Then Return s
+        Return """" & s.Replace("""", """""") & """"
+    End Function
 
     ''' <summary>
     ''' 試料図面(jpg)を表示します。

@@ -121,6 +121,7 @@ Public Class ViewerSettingsJobsTests
                     Dim details = CType(d, frmSampleDetails), boxes = details.CompositionPanel.Controls
                     boxes("txtSoseiItmA").Text = "Fe" : boxes("txtSoseiValA").Text = "60"
                     boxes("txtSoseiItmB").Text = "Cr" : boxes("txtSoseiValB").Text = "20"
+                    boxes("txtSoseiItmC").Text = "Mo,""Nb"""
                     boxes("txtSoseiItmZ").Text = "温度" : boxes("txtSoseiValZ").Text = "850"
                     details.CommentBox.Text = "一行目" & vbCrLf & "二行目"
                     Click(details.ImportImageButton)
@@ -130,8 +131,8 @@ Public Class ViewerSettingsJobsTests
             Assert.Equal(3, seen.Count)
             Dim dir As String = Path.Combine(AppHelpers.AppDirectory, "result", sample)
             Assert.True(File.Exists(Path.Combine(dir, "photo.png")))
-            ' The import overwrites A and fills D; 26 columns, item names then values.
-            Assert.Equal({"Fe2,Cr,,Ni" & New String(","c, 22) & "温度", "70,20,,3.5" & New String(","c, 22) & "850"},
+            ' The import overwrites A and fills D; 26 columns, item names then values; C quoted.
+            Assert.Equal({"Fe2,Cr,""Mo,""""Nb"""""",Ni" & New String(","c, 22) & "温度", "70,20,,3.5" & New String(","c, 22) & "850"},
                          File.ReadAllLines(Path.Combine(dir, sample & "_details.csv"), Text.Encoding.GetEncoding("shift_jis")))
             Dim shown As String = ""
             Driving(Sub() Click(f.BtnSampleDetails),
@@ -141,6 +142,11 @@ Public Class ViewerSettingsJobsTests
                     d.Close()
                 End Sub)
             Assert.Equal(sample & "|Fe2|3.5|一行目" & vbCrLf & "二行目|12", shown)
+            ' A stored file that cannot be read is reported, and closing keeps it as it is.
+            Dim broken As String = "<sampleDetails><Sosei><Item>Cu</Item></Sosei></sampleDetails>"
+            File.WriteAllText(Path.Combine(dir, "details.xml"), broken)
+            Assert.Contains(Driving(Sub() Click(f.BtnSampleDetails)), Function(t) t.Contains("details.xml"))
+            Assert.Equal(broken, File.ReadAllText(Path.Combine(dir, "details.xml")))
             ' No sample chosen: a message, no form.
             f.CboSampleName.Text = ""
             Assert.Equal({"試料名を選択して下さい。"}, Driving(Sub() Click(f.BtnSampleDetails)))
