@@ -116,9 +116,9 @@ Public Class clsIni
         Dim sps() As String = buf.TrimEnd(ControlChars.NullChar).Split(ControlChars.NullChar)
 
         For Each item As String In sps
-            ' Splitting on every "=" means an entry "a=b=c" yields only "b". Entries without "="
+            ' Only the first "=" splits, so an entry "a=b=c" yields "b=c". Entries without "="
             ' are skipped.
-            Dim kv() As String = item.Split("="c)
+            Dim kv() As String = item.Split({"="c}, 2)
             If (kv.Length >= 2) Then
                 ' Only values are kept, in file order. Keys are discarded.
                 Result.Add(kv(1))
@@ -139,7 +139,7 @@ Public Class clsIni
         Dim sps() As String = buf.TrimEnd(ControlChars.NullChar).Split(ControlChars.NullChar)
 
         For Each item As String In sps
-            Dim kv() As String = item.Split("="c)
+            Dim kv() As String = item.Split({"="c}, 2)
             If (kv.Length >= 2) Then
                 ' Dictionary.Add throws ArgumentException if the section repeats a key.
                 Result.Add(kv(0), kv(1))

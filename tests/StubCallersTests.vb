@@ -33,6 +33,10 @@ Public Class StubCallersTests
         Assert.Equal("既定", ini.ReadString("表示", "なし", "既定"))
         Assert.Equal({"/data/試料2", "-12"}, ini.ReadSectionValues("設定"))
         Assert.Equal("2.5", ini.ReadSectionDictionaries("表示")("倍率"))
+        ' A value holding "=" comes back whole.
+        ini.WriteString("表示", "式", "x=1")
+        Assert.Equal({"1", "2.5", "x=1"}, ini.ReadSectionValues("表示"))
+        Assert.Equal("x=1", ini.ReadSectionDictionaries("表示")("式"))
         ' A section longer than 256 characters comes back whole.
         For i As Integer = 1 To 8
             ini.WriteString("長い", "項目" & i, New String("x"c, 40))
