@@ -121,6 +121,7 @@ Public Class ViewerSettingsJobsTests
                     Dim details = CType(d, frmSampleDetails), boxes = details.CompositionPanel.Controls
                     boxes("txtSoseiItmA").Text = "Fe" : boxes("txtSoseiValA").Text = "60"
                     boxes("txtSoseiItmB").Text = "Cr" : boxes("txtSoseiValB").Text = "20"
+                    boxes("txtSoseiItmC").Text = "Mo,""Nb"""
                     boxes("txtSoseiItmZ").Text = "温度" : boxes("txtSoseiValZ").Text = "850"
                     details.CommentBox.Text = "一行目" & vbCrLf & "二行目"
                     Click(details.ImportImageButton)
@@ -130,8 +131,8 @@ Public Class ViewerSettingsJobsTests
             Assert.Equal(3, seen.Count)
             Dim dir As String = Path.Combine(AppHelpers.AppDirectory, "result", sample)
             Assert.True(File.Exists(Path.Combine(dir, "photo.png")))
-            ' The import overwrites A and fills D; 26 columns, item names then values.
-            Assert.Equal({"Fe2,Cr,,Ni" & New String(","c, 22) & "温度", "70,20,,3.5" & New String(","c, 22) & "850"},
+            ' The import overwrites A and fills D; 26 columns, item names then values; C quoted.
+            Assert.Equal({"Fe2,Cr,""Mo,""""Nb"""""",Ni" & New String(","c, 22) & "温度", "70,20,,3.5" & New String(","c, 22) & "850"},
                          File.ReadAllLines(Path.Combine(dir, sample & "_details.csv"), Text.Encoding.GetEncoding("shift_jis")))
             Dim shown As String = ""
             Driving(Sub() Click(f.BtnSampleDetails),
@@ -141,6 +142,11 @@ Public Class ViewerSettingsJobsTests
                     d.Close()
                 End Sub)
             Assert.Equal(sample & "|Fe2|3.5|一行目" & vbCrLf & "二行目|12", shown)
+            ' A stored file that cannot be read is reported, and closing keeps it as it is.
+            Dim broken As String = "<sampleDetails><Sosei><Item>Cu</Item></Sosei></sampleDetails>"
+            File.WriteAllText(Path.Combine(dir, "details.xml"), broken)
+            Assert.Contains(Driving(Sub() Click(f.BtnSampleDetails)), Function(t) t.Contains("details.xml"))
+            Assert.Equal(broken, File.ReadAllText(Path.Combine(dir, "details.xml")))
             ' No sample chosen: a message, no form.
             f.CboSampleName.Text = ""
             Assert.Equal({"試料名を選択して下さい。"}, Driving(Sub() Click(f.BtnSampleDetails)))
@@ -384,6 +390,9 @@ Public Class ViewerSettingsJobsTests
             Assert.Equal("処理をキャンセルしますか？", CancelAnswering(shown, "OK"))
             Assert.True(Threading.SpinWait.SpinUntil(Function() one.Cancel, 3000))
             Assert.Equal({"処理をキャンセルしました"}, Driving(Sub() one.Close()))
+            ' Dispose after Close (as a Using block ends) and on a window never shown does nothing.
+            one.Dispose()
+            Call New clsProgressWindow().Dispose()
 
             Dim list As New clsProgressListWindow With {.Title = "一括処理"}
             list.addProgressData("試料A", "開始前", 3, 0)
@@ -391,9 +400,18 @@ Public Class ViewerSettingsJobsTests
             shown = ShowActivated(list, f)
             list.StatusMsg(1, "2D解析中")
             list.addStatusValue(1, 2)
-            shown.Invoke(Sub() list.setFinish(0))
+            ' The batch calls setFinish from its own thread: the row is changed on the window's thread.
+            Control.CheckForIllegalCrossThreadCalls = True
+            Try
+                list.setFinish(0)
+            Finally
+                Control.CheckForIllegalCrossThreadCalls = False
+            End Try
             Dim rows = Children(shown).OfType(Of Panel)().First().Controls
             Assert.Equal({"2D解析中", "2", "3"}, {rows("lblstatus_1").Text, CType(rows("prgress_1"), ProgressBar).Value.ToString(), CType(rows("prgress_0"), ProgressBar).Value.ToString()})
+            ' A step past the row's maximum fills the bar.
+            list.addStatusValue(1, 2)
+            Assert.Equal(3, CType(rows("prgress_1"), ProgressBar).Value)
             CancelAnswering(shown, "OK")
             Assert.True(Threading.SpinWait.SpinUntil(Function() list.Cancel, 3000))
             Dim closing As New Threading.Thread(Sub() list.CancelClose())
@@ -401,6 +419,8 @@ Public Class ViewerSettingsJobsTests
             Assert.Equal("処理をキャンセルしました。", Answering("OK"))
             closing.Join()
             Assert.True(Threading.SpinWait.SpinUntil(Function() shown.IsDisposed, 3000))
+            list.Dispose()
+            Call New clsProgressListWindow().Dispose()
         End Using
     End Sub
 
