@@ -153,7 +153,8 @@ Public Class clsProgressListWindow
     Public Sub showMsg(ByVal titlestr As String, ByVal str As String)
         _msg = str
         _msgTitle = titlestr
-        If Me.pform IsNot Nothing Then
+        ' A window already closed, as a failed step of the batch run closes it, shows nothing.
+        If Me.pform IsNot Nothing AndAlso Not pform.IsDisposed Then
             pform.Invoke(New System.Windows.Forms.MethodInvoker(AddressOf BeginShowMsg))
         End If
     End Sub
@@ -322,6 +323,8 @@ Public Class clsProgressListWindow
     ''' 処理中のフォームを閉じる
     ''' </summary>
     Public Sub Close()
+        ' A window already closed, or never shown, has nothing to close.
+        If pform Is Nothing OrElse pform.IsDisposed Then Exit Sub
         pform.Invoke(New System.Windows.Forms.MethodInvoker(AddressOf pform.Close))
         ' Waits until the dialog thread has disposed the form and ended.
         Me.runThread.Join()

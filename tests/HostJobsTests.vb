@@ -181,6 +181,8 @@ Public Class HostJobsTests
             Dim done As Boolean = CallPrivate(f, "RunAllProcessingSteps", prg, 0)
             prg.Close()
             Assert.True(done, f.StatusMessageLabel.Text)
+            ' As the batch buttons do after a step that closed the window itself: nothing more is shown.
+            prg.showMsg("エラー", "一括処理でエラーが発生しました。") : prg.Close()
 
             ' The 2D results are merged within the run, before the 3D step joins them; the timer has nothing left to do.
             Assert.Equal(2, Directory.GetFiles(tws, "*.tif").Length)
