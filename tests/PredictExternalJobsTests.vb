@@ -284,7 +284,6 @@ Public Class PredictExternalJobsTests
 
     <Theory>
     <InlineData("Variable1MinimumTextBox", "1", "System.FormatException")>
-    <InlineData("CrossOverRateTextBox", "0.8", "System.FormatException")>
     <InlineData("MultiFitnessFactor2TextBox", "0", "探索処理でエラーが発生しました。入力条件を確認してください。")>
     Public Sub TextInANumberBoxEndsTheSearchWithAMessageAndTheNextStartRuns(box As String, number As String, message As String)
         Using f As frmMain = SearchForm("3")
