@@ -1,14 +1,13 @@
-Imports mipha
-Namespace Global.Launcher
+Namespace My
     
     <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced),  _
      Global.System.CodeDom.Compiler.GeneratedCodeAttribute("Microsoft.VisualStudio.Editors.SettingsDesigner.SettingsSingleFileGenerator", "14.0.0.0")>  _
-    Partial Friend NotInheritable Class AppSettings
+    Partial Friend NotInheritable Class MySettings
         Inherits Global.System.Configuration.ApplicationSettingsBase
         
-        Private Shared defaultInstance As AppSettings = CType(Global.System.Configuration.ApplicationSettingsBase.Synchronized(New AppSettings()),AppSettings)
+        Private Shared defaultInstance As MySettings = CType(Global.System.Configuration.ApplicationSettingsBase.Synchronized(New MySettings()),MySettings)
         
-        Public Shared ReadOnly Property [Default]() As AppSettings
+        Public Shared ReadOnly Property [Default]() As MySettings
             Get
                 Return defaultInstance
             End Get
@@ -22,16 +21,16 @@ Namespace Global.Launcher
     End Class
 End Namespace
 
-Namespace Global.Launcher
+Namespace My
     
     <Global.Microsoft.VisualBasic.HideModuleNameAttribute(),  _
      Global.System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
-    Friend Module SettingsAccess
+    Friend Module MySettingsProperty
         
         <Global.System.ComponentModel.Design.HelpKeywordAttribute("My.Settings")>  _
-        Friend ReadOnly Property [Default]() As Global.Launcher.AppSettings
+        Friend ReadOnly Property Settings() As Global.mipha.My.MySettings
             Get
-                Return Global.Launcher.AppSettings.[Default]
+                Return Global.mipha.My.MySettings.[Default]
             End Get
         End Property
     End Module

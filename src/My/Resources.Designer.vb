@@ -1,5 +1,4 @@
-Imports mipha
-Namespace Global.AppResources
+Namespace My.Resources
     
     '''<summary>
     '''  A strongly-typed resource class, for looking up localized strings, etc.
@@ -7,7 +6,7 @@ Namespace Global.AppResources
     <Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Resources.Tools.StronglyTypedResourceBuilder", "4.0.0.0"),  _
      Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
      Global.Microsoft.VisualBasic.HideModuleNameAttribute()>  _
-    Friend Module ResourceStrings
+    Friend Module Resources
         
         Private resourceMan As Global.System.Resources.ResourceManager
         
@@ -17,10 +16,10 @@ Namespace Global.AppResources
         '''  Returns the cached ResourceManager instance used by this class.
         '''</summary>
         <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)>  _
-        Friend ReadOnly Property Manager() As Global.System.Resources.ResourceManager
+        Friend ReadOnly Property ResourceManager() As Global.System.Resources.ResourceManager
             Get
                 If Object.ReferenceEquals(resourceMan, Nothing) Then
-                    Dim temp As Global.System.Resources.ResourceManager = New Global.System.Resources.ResourceManager("mipha.Resources", GetType(ResourceStrings).Assembly)
+                    Dim temp As Global.System.Resources.ResourceManager = New Global.System.Resources.ResourceManager("mipha.Resources", GetType(Resources).Assembly)
                     resourceMan = temp
                 End If
                 Return resourceMan
@@ -46,7 +45,7 @@ Namespace Global.AppResources
         '''</summary>
         Friend ReadOnly Property Logo() As System.Drawing.Bitmap
             Get
-                Dim obj As Object = Manager.GetObject("MIPHA2", resourceCulture)
+                Dim obj As Object = ResourceManager.GetObject("MIPHA2", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
             End Get
         End Property
