@@ -1,5 +1,5 @@
 ''' <summary>
-''' Avizo / Amira（Avizo.exe）の代役。引数の .scro（frmMain.7.vb の GenerateScript が書く Tcl）を読み、
+''' Avizo / Amira（Avizo.exe）の代役。引数の .scro（frmMain.AmiraScript.vb の GenerateScript が書く Tcl）を読み、
 ''' スクリプトが書き出させるファイルだけを、ラベル画像のボクセルと +box の大きさから素直に計算して書く：
 ''' removeIslands の後のクラスごとの連結成分（26 近傍）の数と体積（Class&lt;i&gt;.Statistics.csv、ClassDummy）、
 ''' ラベル解析・フラクタル次元（ボックスカウント）・曲率の CSV、SpatialGraph の .am（スライスごとの断面の重心を
