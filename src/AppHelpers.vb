@@ -178,19 +178,7 @@ Public Module AppHelpers
         Return folder & "\" & pattern
     End Function
 
-    Public Function GetFileList(ByVal folder As String, ByVal pattern As String) As String
-        Return FindFirstFile(folder, pattern)
-    End Function
-
     Public Function FindFileInFolder(ByVal folder As String, ByVal pattern As String) As String
-        Return FindFirstFile(folder, pattern)
-    End Function
-
-    Public Function FindinImage(ByVal folder As String, ByVal pattern As String) As String
-        Return FindFirstFile(folder, pattern)
-    End Function
-
-    Public Function BuildFileMask(ByVal folder As String, ByVal pattern As String) As String
         Return FindFirstFile(folder, pattern)
     End Function
 

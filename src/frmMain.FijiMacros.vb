@@ -255,7 +255,7 @@ Partial Public Class frmMain
 
     Private Function WriteRecordMacro(ByVal imagePath As String, ByVal outputPath As String) As String
 
-        AppHelpers.FindinImage(IO.Path.GetDirectoryName(imagePath), IO.Path.GetFileName(imagePath))
+        AppHelpers.FindFirstFile(IO.Path.GetDirectoryName(imagePath), IO.Path.GetFileName(imagePath))
         Dim macroName As String = ""
 
         macroName = "Newmacro_" + CurrentImagePath + ".txt"
@@ -280,7 +280,7 @@ Partial Public Class frmMain
 
     Private Function WriteTrainableSegmentationMacro(ByVal imagePath As String, ByVal resultsPath As String) As String
 
-        AppHelpers.FindinImage(IO.Path.GetDirectoryName(imagePath), IO.Path.GetFileName(imagePath))
+        AppHelpers.FindFirstFile(IO.Path.GetDirectoryName(imagePath), IO.Path.GetFileName(imagePath))
         Dim macroName As String = ""
 
 
@@ -562,7 +562,7 @@ Partial Public Class frmMain
         Dim imagePath As String = ""
         Dim resultsPath As String = ""
 
-        imagePath = AppHelpers.FindinImage(InputFolderBox.Text, "*.*")
+        imagePath = AppHelpers.FindFirstFile(InputFolderBox.Text, "*.*")
         resultsPath = AppHelpers.AppDirectory & "\WorkingDir\AnalyzeResultsFukuso.csv"
 
         macroName = WriteTrainableSegmentationMacro(imagePath, resultsPath)
@@ -750,7 +750,7 @@ Partial Public Class frmMain
 
     Private Function WriteClassifyMacro(ByVal imagePath As String, ByVal classifiedFolder As String, ByVal classifierPath As String, ByVal preprocessMacro As String, ByVal preprocessFolder As String) As String
 
-        AppHelpers.FindinImage(IO.Path.GetDirectoryName(imagePath), IO.Path.GetFileName(imagePath))
+        AppHelpers.FindFirstFile(IO.Path.GetDirectoryName(imagePath), IO.Path.GetFileName(imagePath))
         Dim macroName As String = ""
 
         '==================================
@@ -808,7 +808,7 @@ Partial Public Class frmMain
 
     Private Function WritePreprocessMacro(ByVal imagePath As String, ByVal outputFolder As String) As String
 
-        AppHelpers.FindinImage(IO.Path.GetDirectoryName(imagePath), IO.Path.GetFileName(imagePath))
+        AppHelpers.FindFirstFile(IO.Path.GetDirectoryName(imagePath), IO.Path.GetFileName(imagePath))
         Dim macroName As String = ""
 
         '==================================

@@ -813,7 +813,7 @@ Partial Public Class frmMain
                 For classIndex As Integer = 1 To 6
 
                     StatusMessageLabel.Text = "Class " & classIndex & " を解析しています。"
-                    imageFiles = AppHelpers.GetFileList(TwsOutputFolderBox.Text, "*.*")
+                    imageFiles = AppHelpers.FindFirstFile(TwsOutputFolderBox.Text, "*.*")
 
                     resultCsvPath = AppHelpers.AppPath & "\WorkingDir\RES" & classIndex & "_respart.csv"
                     summaryCsvPath = AppHelpers.AppPath & "\WorkingDir\Class_" & classIndex & "_sumpart.csv"
@@ -851,7 +851,7 @@ Partial Public Class frmMain
 
                 StatusMessageLabel.Text = ClassComboBox2.SelectedItem & " を解析しています。"
 
-                imageFiles = AppHelpers.GetFileList(TwsOutputFolderBox.Text, "*.*")
+                imageFiles = AppHelpers.FindFirstFile(TwsOutputFolderBox.Text, "*.*")
 
                 resultCsvPath = AppHelpers.AppPath & "\WorkingDir\AnalyzeResults.csv"
                 summaryCsvPath = AppHelpers.AppPath & "\WorkingDir\AnalyzeResultsFukuso.csv"
@@ -883,7 +883,7 @@ Partial Public Class frmMain
             AnalyzeOverlapTimer.Start()
 
             StatusMessageLabel.Text = "解析しています。"
-            imageFiles = AppHelpers.GetFileList(TxtOutputFolderPreprocess.Text, "*.*")
+            imageFiles = AppHelpers.FindFirstFile(TxtOutputFolderPreprocess.Text, "*.*")
 
             resultCsvPath = AppHelpers.AppPath & "\WorkingDir\AnalyzeResults.csv"
             summaryCsvPath = AppHelpers.AppPath & "\WorkingDir\AnalyzeResultsFukuso.csv"

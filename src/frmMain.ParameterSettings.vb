@@ -71,7 +71,7 @@ Partial Public Class frmMain
 
             Dim tmp2dclass As String = ""
 
-            tmpaaa = AppHelpers.BuildFileMask(InputFolderBox.Text, "*.*")
+            tmpaaa = AppHelpers.FindFirstFile(InputFolderBox.Text, "*.*")
 
             ' With an empty classifier selection, this resolves to the classifier folder itself.
             tmp2dclass = AppHelpers.AppFolder & "\classifier\" & Trim(ClassifierComboBox2.Text)

@@ -441,7 +441,7 @@ Partial Public Class frmMain
         Dim fileList As String = ""
         Dim resultCsv As String = ""
 
-        fileList = AppHelpers.GetFileList(Me.InputFolderBox.Text, "*.*")
+        fileList = AppHelpers.FindFirstFile(Me.InputFolderBox.Text, "*.*")
         resultCsv = AppHelpers.CdefInputImageFolder & "\WorkingDir\AnalyzeResultsFukuso.csv"
         macroPath = WriteRecordMacro(fileList, resultCsv)
         ' An empty macro path from WriteRecordMacro means nothing is run in Fiji.
