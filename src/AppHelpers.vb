@@ -47,10 +47,6 @@ Public Module AppHelpers
         Return GetSampleDirectory(sampleName) & "\preprocess"
     End Function
 
-    Public Function GetFolderPath(ByVal sampleName As String) As String
-        Return GetPreprocessFolder(sampleName)
-    End Function
-
     Public Function GetImageDir(ByVal sampleName As String) As String
         Return GetPreprocessFolder(sampleName)
     End Function
@@ -72,10 +68,6 @@ Public Module AppHelpers
     ''' <summary>Avizo/Amira の出力（SpatialGraph、分岐解析結果）</summary>
     Public Function GetSampleOutputDirectory(ByVal sampleName As String) As String
         Return GetSampleDirectory(sampleName) & "\output"
-    End Function
-
-    Public Function GetSampleDir(ByVal sampleName As String) As String
-        Return GetSampleOutputDirectory(sampleName)
     End Function
 
     ''' <summary>試料フォルダを作成し、copySettings のときは現在の設定を試料名に合わせて保存する。</summary>

@@ -360,7 +360,7 @@ Partial Public Class frmMain
                     sw.WriteLine("""Spatial Graph View Class" & i & """ fire")
                     sw.WriteLine("set sptFormat ""AmiraMesh ascii SpatialGraph""")
                     ' The brackets make eval run the export command and evaluate its result.
-                    sw.WriteLine("eval [""SpatialGraph_Class" & i & """ $saveCmd $sptFormat" & Space(1) & """" + AppHelpers.GetSampleDir(CboSampleName.Text).Replace("\", "/") + "/SpatialGraph_Class" & i & ".am""]")
+                    sw.WriteLine("eval [""SpatialGraph_Class" & i & """ $saveCmd $sptFormat" & Space(1) & """" + AppHelpers.GetSampleOutputDirectory(CboSampleName.Text).Replace("\", "/") + "/SpatialGraph_Class" & i & ".am""]")
                 End If
 
                 'Analyze a connected component

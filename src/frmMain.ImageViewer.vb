@@ -209,7 +209,7 @@ Partial Public Class frmMain
     Private Sub LoadOverlayFiles()
 
         BranchResultList.Clear()
-        Dim folderPath = AppHelpers.GetFolderPath(CboSampleName.Text)
+        Dim folderPath = AppHelpers.GetPreprocessFolder(CboSampleName.Text)
 
         CollectFiles(folderPath, "*.tif", BranchResultList)
         CollectFiles(folderPath, "*.tiff", BranchResultList)
@@ -486,7 +486,7 @@ Partial Public Class frmMain
             ' Only the file name is kept; the same name is looked up in the selected sample
             ' folder, and a missing file shows nothing.
             Dim previewPath As String = GetFileNameWithExtension(filePath)
-            previewPath = AppHelpers.GetFolderPath(CboSampleName.Text) & "\" & previewPath
+            previewPath = AppHelpers.GetPreprocessFolder(CboSampleName.Text) & "\" & previewPath
             If IO.File.Exists(previewPath) Then
                 Dim previewImage As Image = Image.FromFile(previewPath.Replace("\"c, IO.Path.DirectorySeparatorChar))
                 IscOutForcedPreprocess.showImage(previewImage)
