@@ -126,10 +126,6 @@ Public Module AppHelpers
         Return ShowFileDialog(If(mode = OpenFileDialogMode.FileSave, CType(New SaveFileDialog, FileDialog), New OpenFileDialog), owner, currentPath, fileName, filter, initialDir)
     End Function
 
-    Public Function SetFileSelectFolder(ByVal owner As IWin32Window, ByVal currentPath As String, ByVal fileName As String, ByVal filter As String, ByVal mode As OpenFileDialogMode, Optional ByVal initialDir As String = "") As String
-        Return SelectFile(owner, currentPath, fileName, filter, mode, initialDir)
-    End Function
-
     Private Function ShowFileDialog(ByVal fd As FileDialog, ByVal owner As IWin32Window, ByVal currentPath As String, ByVal fileName As String, ByVal filter As String, ByVal initialDir As String) As String
         fd.Filter = filter
         fd.FileName = fileName
@@ -232,10 +228,6 @@ Public Module AppHelpers
     End Sub
 
     Public Sub FillComboBox(ByVal combo As ComboBox, ByVal items As ArrayList, ByVal addBlank As Boolean)
-        SetComboItems(combo, items, addBlank)
-    End Sub
-
-    Public Sub combo_append(ByVal combo As ComboBox, ByVal items As ArrayList, ByVal addBlank As Boolean)
         SetComboItems(combo, items, addBlank)
     End Sub
 

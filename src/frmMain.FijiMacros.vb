@@ -742,8 +742,8 @@ Partial Public Class frmMain
 
         ' Both combos receive the same list, so models with equal names in different subfolders
         ' show the same text with different paths.
-        AppHelpers.combo_append(ClassifierComboBox2, items, False)
-        AppHelpers.combo_append(CboAllClassifier, items, False)
+        AppHelpers.SetComboItems(ClassifierComboBox2, items, False)
+        AppHelpers.SetComboItems(CboAllClassifier, items, False)
 
     End Sub
 

@@ -379,7 +379,7 @@ Partial Public Class frmMain
         Dim tmpFileName As String
 
         If TxtSpatialGraphFilepath.Text = "" Then TxtSpatialGraphFilepath.Text = ""
-        tmpFileName = AppHelpers.SetFileSelectFolder(Me, TxtSpatialGraphFilepath.Text, "", "SpatialGraph asciiファイル(*.am)|*.am",
+        tmpFileName = AppHelpers.SelectFile(Me, TxtSpatialGraphFilepath.Text, "", "SpatialGraph asciiファイル(*.am)|*.am",
             OpenFileDialogMode.FileOpen, AppHelpers.GetSampleOutputDirectory(CboSampleName.Text))
         If tmpFileName.Length > 0 Then
             TxtSpatialGraphFilepath.Text = tmpFileName
