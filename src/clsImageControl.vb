@@ -10,8 +10,7 @@ Public Class clsImageControl
             ' GDI+ reads the stream for the image's lifetime, so the image is made from the file's
             ' bytes in memory; the file itself is closed at once, also when decoding fails.
             Dim fs As New MemoryStream(File.ReadAllBytes(filename))
-            Dim img As Image = Image.FromStream(fs)
-            Return img
+            Return Image.FromStream(fs)
         Catch
         End Try
     End Function
