@@ -16,8 +16,8 @@ Public Class clsImageControl
     End Function
 
     Public Shared Function chengeGammaAdjusted(ByVal img As Image, val As Single) As Image
-        Dim Imgborder As Image = New Bitmap(img.Width, img.Height)
-        Dim g As Graphics = Graphics.FromImage(Imgborder)
+        Dim adjusted As Image = New Bitmap(img.Width, img.Height)
+        Dim g As Graphics = Graphics.FromImage(adjusted)
         Dim attr As New ImageAttributes()
         ' The gamma passed to GDI+ is the reciprocal of val, so val = 2 applies gamma 0.5 and val
         ' = 1 leaves the image unchanged.
@@ -34,7 +34,7 @@ Public Class clsImageControl
         ' keep only the returned bitmap.
         img.Dispose()
 
-        Return Imgborder
+        Return adjusted
     End Function
 
     ''' <summary>
