@@ -41,7 +41,7 @@ Public Class clsImageControl
     ''' Pixels whose RGB average is below the lower bound become black, and those above the upper
     ''' bound become white. Pixels in between are left as they are.
     ''' </summary>
-    Public Shared Sub chengeWindowLevelWidth2(img As Bitmap, level As Integer, width As Integer)
+    Public Shared Sub chengeWindowLevelWidth(img As Bitmap, level As Integer, width As Integer)
         '「img」のピクセル形式を取得
         Dim pf As PixelFormat = img.PixelFormat
         'PixelFormatから1ピクセルあたりのバイト数を求める

@@ -455,7 +455,7 @@ Partial Public Class frmMain
         If WindowWidthTrackBar2.Value < 255 Then
             ' Windowing runs only below the full width of 255, so at the default width only gamma
             ' is applied. Gamma is applied first and windowing works on the adjusted image.
-            clsImageControl.chengeWindowLevelWidth2(img, WindowCenterTrackBar2.Value, WindowWidthTrackBar2.Value)
+            clsImageControl.chengeWindowLevelWidth(img, WindowCenterTrackBar2.Value, WindowWidthTrackBar2.Value)
         End If
         IscIn.showImage(img)
         LblImageSize.Text = "Width: " & IscIn.getImageWidth() & Space(2) & "Height: " & IscIn.getImageHeight()

@@ -379,7 +379,7 @@ Public Class ViewerSettingsJobsTests
         Dim img As Drawing.Bitmap = clsImageControl.chengeGammaAdjusted(clsImageControl.createImage(file), 2)
         Dim grey As Func(Of Integer()) = Function() {0, 1, 2, 3}.Select(Function(x) CInt(img.GetPixel(x, 0).R)).ToArray()
         Assert.Equal({50, 128, 181, 247}, grey())
-        clsImageControl.chengeWindowLevelWidth2(img, 128, 100)
+        clsImageControl.chengeWindowLevelWidth(img, 128, 100)
         Assert.Equal({0, 128, 255, 255}, grey())
 
         Using f As frmMain = NewForm()
