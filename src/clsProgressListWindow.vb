@@ -12,7 +12,7 @@ Public Class clsProgressListWindow
     Private pannel As New Panel
 
     Private _Title As String = "進行状況"
-    Private _SerchValue As Integer = 0
+    Private _rowIndex As Integer = 0
     Private _msg As String = ""
     Private _msgTitle As String = ""
 
@@ -170,9 +170,9 @@ Public Class clsProgressListWindow
 
     Public Sub addStatusValue(ByVal index As Integer, ByVal addValue As Integer)
         ' MethodInvoker takes no arguments, so the index reaches the form's thread through
-        ' _SerchValue. Invoke waits for the delegate, so it reads this value before the next call
+        ' _rowIndex. Invoke waits for the delegate, so it reads this value before the next call
         ' can change it.
-        _SerchValue = index
+        _rowIndex = index
         Dim data As PROGRESS_DATA = progressList(index)
         ' Once value reaches maxinum, further additions are ignored, and a step past it stops at
         ' maxinum, the most the row's ProgressBar accepts.
@@ -190,12 +190,12 @@ Public Class clsProgressListWindow
 
     Private Sub BeginAddProgress()
         If Me.pform IsNot Nothing And Not pform.IsDisposed Then
-            DirectCast(pannel.Controls("prgress_" & _SerchValue), ProgressBar).Value = progressList(_SerchValue).value
+            DirectCast(pannel.Controls("prgress_" & _rowIndex), ProgressBar).Value = progressList(_rowIndex).value
         End If
     End Sub
 
     Public Sub StatusMsg(ByVal index As Integer, ByVal msg As String)
-        _SerchValue = index
+        _rowIndex = index
         Dim data As PROGRESS_DATA = progressList(index)
         data.status = msg
         progressList(index) = data
@@ -205,7 +205,7 @@ Public Class clsProgressListWindow
     End Sub
 
     Public Sub setStatusMsg()
-        DirectCast(pannel.Controls("lblstatus_" & _SerchValue), Label).Text = progressList(_SerchValue).status
+        DirectCast(pannel.Controls("lblstatus_" & _rowIndex), Label).Text = progressList(_rowIndex).status
     End Sub
 
     Public Sub setFinish(ByVal index As Integer)
