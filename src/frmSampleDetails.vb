@@ -11,7 +11,7 @@ Public Class frmSampleDetails
     Const sSoseiVal As String = "txtSoseiVal"
     Const n As Integer = 26
     Private sSampleName As String
-    Private sSef As String
+    Private sImageFile As String
     Private bLoadFailed As Boolean
 
     ''' <summary>
@@ -135,7 +135,7 @@ Public Class frmSampleDetails
 
             ' This holds the image path exactly as stored. When no details.xml exists, it stays
             ' Nothing for showSampleImage.
-            Me.sSef = xDoc.Element("sampleDetails").Element("Image").Value
+            Me.sImageFile = xDoc.Element("sampleDetails").Element("Image").Value
 
         End If
 
@@ -167,7 +167,7 @@ Public Class frmSampleDetails
             xRoot.Add(xSosei)
         Next
 
-        xRoot.Add(New XElement("Image", sSef))
+        xRoot.Add(New XElement("Image", sImageFile))
         xRoot.Add(New XElement("Comment", Me.CommentBox.Text))
 
         'ルート要素にする
@@ -224,7 +224,7 @@ Public Class frmSampleDetails
     ''' </summary>
     Private Sub showSampleImage()
         'jpgファイルを作成
-        Dim img As Image = clsImageControl.createImage(sSef)
+        Dim img As Image = clsImageControl.createImage(sImageFile)
 
         '表示
         Me.SampleImage.showImage(img)
@@ -249,10 +249,10 @@ Public Class frmSampleDetails
                 ' A file of the same name in the result folder is overwritten. The copied path,
                 ' not the source, is stored and later saved as Image.
                 System.IO.File.Copy(fd.FileName, AppHelpers.getResultDataPath(sSampleName) & "\" & Path.GetFileName(fd.FileName), True)
-                Me.sSef = AppHelpers.getResultDataPath(sSampleName) & "\" & Path.GetFileName(fd.FileName)
+                Me.sImageFile = AppHelpers.getResultDataPath(sSampleName) & "\" & Path.GetFileName(fd.FileName)
 
                 'jpgファイルを作成
-                Dim img As Image = clsImageControl.createImage(sSef)
+                Dim img As Image = clsImageControl.createImage(sImageFile)
 
                 '表示
                 Me.SampleImage.showImage(img)
