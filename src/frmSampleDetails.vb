@@ -35,35 +35,35 @@ Public Class frmSampleDetails
         Try
 
             For j As Integer = 0 To 25
-                Dim txt0 As New Label
+                Dim lblHeader As New Label
                 ' Save2File and fillControls look up these boxes by "txtSoseiItm"/"txtSoseiVal"
                 ' plus the letter A to Z, so the names must stay in step with them, or a lookup
                 ' returns Nothing and CType(...).Text throws.
-                txt0.Name = "lblSosei" & Chr(Asc("A") + j)
+                lblHeader.Name = "lblSosei" & Chr(Asc("A") + j)
                 ' Each column is 80 px wide. The header sits 1 px in and is 78 px wide, leaving a
                 ' gap on each side. The last column starts at 80*25 = 2000, so the row is 2080 px
                 ' wide and the 800 px panel scrolls.
-                txt0.Location = New Point(80 * j + 1, 1)
-                txt0.Size = New Size(78, 20)
-                txt0.Text = Chr(Asc("A") + j)
-                txt0.TextAlign = ContentAlignment.MiddleCenter
-                txt0.BackColor = Color.DodgerBlue
-                txt0.ForeColor = Color.White
-                Me.CompositionPanel.Controls.Add(txt0)
+                lblHeader.Location = New Point(80 * j + 1, 1)
+                lblHeader.Size = New Size(78, 20)
+                lblHeader.Text = Chr(Asc("A") + j)
+                lblHeader.TextAlign = ContentAlignment.MiddleCenter
+                lblHeader.BackColor = Color.DodgerBlue
+                lblHeader.ForeColor = Color.White
+                Me.CompositionPanel.Controls.Add(lblHeader)
 
-                Dim txt As New TextBox
-                txt.Name = "txtSoseiItm" & Chr(Asc("A") + j)
-                txt.Location = New Point(80 * j, 23)
-                txt.Size = New Size(80, 20)
-                txt.Text = ""
-                Me.CompositionPanel.Controls.Add(txt)
+                Dim txtItm As New TextBox
+                txtItm.Name = "txtSoseiItm" & Chr(Asc("A") + j)
+                txtItm.Location = New Point(80 * j, 23)
+                txtItm.Size = New Size(80, 20)
+                txtItm.Text = ""
+                Me.CompositionPanel.Controls.Add(txtItm)
 
-                Dim txt2 As New TextBox
-                txt2.Name = "txtSoseiVal" & Chr(Asc("A") + j)
-                txt2.Location = New Point(80 * j, 43)
-                txt2.Size = New Size(80, 20)
-                txt2.Text = ""
-                Me.CompositionPanel.Controls.Add(txt2)
+                Dim txtVal As New TextBox
+                txtVal.Name = "txtSoseiVal" & Chr(Asc("A") + j)
+                txtVal.Location = New Point(80 * j, 43)
+                txtVal.Size = New Size(80, 20)
+                txtVal.Text = ""
+                Me.CompositionPanel.Controls.Add(txtVal)
 
             Next
 
