@@ -132,7 +132,7 @@ Public Class clsSGAmiraMesh
     ''' 結合後のグラフを AmiraMesh ASCII の SpatialGraph として出力する
     ''' </summary>
     ''' <param name="flag">呼び出し側は常にFalse(使用しない)</param>
-    Public Sub outputLineset(ByVal filePath As String, ByVal flag As Boolean)
+    Public Sub outputSpatialGraph(ByVal filePath As String, ByVal flag As Boolean)
         Dim sb As New System.Text.StringBuilder
         sb.AppendLine("# AmiraMesh 3D ASCII 2.0").AppendLine()
         sb.AppendLine("define VERTEX " & vertices.Count)

@@ -454,7 +454,7 @@ Partial Public Class frmMain
         strName = System.IO.Path.GetFileNameWithoutExtension(strFile)
 
         '分岐点データ出力
-        objSgMesh.outputLineset(strSavePath & "\" & strName & ".merged.am", False)
+        objSgMesh.outputSpatialGraph(strSavePath & "\" & strName & ".merged.am", False)
         objSgMesh.outputBranchLandMark(strSavePath & "\" & strName & ".LM.am", branchInfo)
 
         '分岐点の個数
