@@ -244,9 +244,9 @@ Partial Public Class frmMain
 
 
                 sw.WriteLine("set materialName1 [""Class" & i & """ parameters Materials index 1]")
-                ' SelectedImagePaths must hold at least Labels entries. Entry i-1 is written verbatim
+                ' ClassColors must hold at least Labels entries. Entry i-1 is written verbatim
                 ' as the material colour of Class i.
-                sw.WriteLine("""Class" & i & """ parameters Materials $materialName1 setValue Color " & SelectedImagePaths(i - 1))
+                sw.WriteLine("""Class" & i & """ parameters Materials $materialName1 setValue Color " & ClassColors(i - 1))
                 sw.WriteLine("""Class" & i & """ fire")
                 sw.WriteLine("create HxDisplaySurface ""Surface View Class" & i & """")
                 sw.WriteLine("""Surface View Class" & i & """ data connect ""Class" & i & """")

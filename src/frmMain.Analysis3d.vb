@@ -33,7 +33,7 @@ Partial Public Class frmMain
             ' non-numeric text throws.
             sizeX = (IscOutForcedPreprocess.getImageWidth() - 1) * VoxelSizeXBox.Text
             sizeY = (IscOutForcedPreprocess.getImageHeight() - 1) * VoxelSizeYBox.Text
-            sizeZ = (BranchResultList.Count - 1) * VoxelSizeZBox.Text
+            sizeZ = (PreprocessedFileList.Count - 1) * VoxelSizeZBox.Text
 
         ElseIf Not PreprocessRadio3d.Checked AndAlso TwsRadio3d.Checked Then
 

@@ -359,7 +359,7 @@ Partial Public Class frmMain
                     End If
                     Call LoadOverlayFiles()
                     ' The trackbar is 1-based, so value 1 shows the first result.
-                    Call ShowPreviewImage(BranchResultList(ImageTrackBar2.Value - 1))
+                    Call ShowPreviewImage(PreprocessedFileList(ImageTrackBar2.Value - 1))
                 End If
                 StatusMessageLabel.Text = ""
             End If
@@ -544,7 +544,7 @@ Partial Public Class frmMain
                 If RbnAllCraftit.Checked Then
                     sizeX = (IscOutForcedPreprocess.getImageWidth() - 1) * TxtAllVoxelSizeX.Text
                     sizeY = (IscOutForcedPreprocess.getImageHeight() - 1) * TxtAllVoxelSizeY.Text
-                    sizeZ = (BranchResultList.Count - 1) * TxtAllVoxelSizeZ.Text
+                    sizeZ = (PreprocessedFileList.Count - 1) * TxtAllVoxelSizeZ.Text
                 Else
                     ' When neither source is selected, all three sizes stay at 0.
                     If Not RbnAllCraftit.Checked Then

@@ -459,10 +459,10 @@ Partial Public Class frmMain
             RunAnalysisMacroAndLoad(singlePartScriptFolder, singlePardID, TwsOutputFolderBox.Text, Nothing)
 
             LoadOverlayFiles()
-            ' The preview indexes BranchResultList after LoadOverlayFiles has run, using the
+            ' The preview indexes PreprocessedFileList after LoadOverlayFiles has run, using the
             ' 1-based trackbar value; the list is empty when the output is outside the sample folder.
-            If BranchResultList.Count >= ImageTrackBar2.Value Then
-                ShowPreviewImage(BranchResultList(ImageTrackBar2.Value - 1))
+            If PreprocessedFileList.Count >= ImageTrackBar2.Value Then
+                ShowPreviewImage(PreprocessedFileList(ImageTrackBar2.Value - 1))
             End If
         End If
         StatusMessageLabel.Text = ""

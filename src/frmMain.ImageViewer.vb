@@ -9,9 +9,9 @@ Partial Public Class frmMain
     Private OutputFileList As ArrayList = New ArrayList()
     Private ResultRowList As ArrayList = New ArrayList()
     Private ClassFilePaths As ArrayList = New ArrayList()
-    Private ClassNameList As ArrayList = New ArrayList()
-    Private BranchResultList As ArrayList = New ArrayList()
-    Private AnalysisErrorList As ArrayList = New ArrayList()
+    Private PreprocessOutputFileList As ArrayList = New ArrayList()
+    Private PreprocessedFileList As ArrayList = New ArrayList()
+    Private PreviewFileList As ArrayList = New ArrayList()
     ''' <summary>
     ''' Starts as True, so the folder progress callback does nothing until an analysis clears it.
     ''' </summary>
@@ -22,7 +22,7 @@ Partial Public Class frmMain
     Private ResultsPending As Boolean = False
     Private AnalysisRunning As Boolean = False
     Private _analysisDone2 As Boolean = False
-    Private SelectedImagePaths() As String = {"0.996 0 0", "0.309 0.996 0.508", "0.773 0.461 0.996", "0.996 0.879 0.039", "0.328 0.883 0.996", "0.996 0.473 0.754"}
+    Private ClassColors() As String = {"0.996 0 0", "0.309 0.996 0.508", "0.773 0.461 0.996", "0.996 0.879 0.039", "0.328 0.883 0.996", "0.996 0.473 0.754"}
     Private _debugPrompted As Boolean = False
     ''' <summary>
     ''' Read once when the form is created, relative to the current directory. A missing file gives
@@ -184,19 +184,19 @@ Partial Public Class frmMain
     ''' <summary>Load image in output folder</summary>
     Private Sub LoadResultFiles()
 
-        ClassNameList.Clear()
-        CollectFiles(TxtOutputFolderPreprocess.Text, "*.tif", ClassNameList)
-        CollectFiles(TxtOutputFolderPreprocess.Text, "*.tiff", ClassNameList)
-        CollectFiles(TxtOutputFolderPreprocess.Text, "*.jpg", ClassNameList)
-        CollectFiles(TxtOutputFolderPreprocess.Text, "*.jpeg", ClassNameList)
-        CollectFiles(TxtOutputFolderPreprocess.Text, "*.bmp", ClassNameList)
+        PreprocessOutputFileList.Clear()
+        CollectFiles(TxtOutputFolderPreprocess.Text, "*.tif", PreprocessOutputFileList)
+        CollectFiles(TxtOutputFolderPreprocess.Text, "*.tiff", PreprocessOutputFileList)
+        CollectFiles(TxtOutputFolderPreprocess.Text, "*.jpg", PreprocessOutputFileList)
+        CollectFiles(TxtOutputFolderPreprocess.Text, "*.jpeg", PreprocessOutputFileList)
+        CollectFiles(TxtOutputFolderPreprocess.Text, "*.bmp", PreprocessOutputFileList)
 
         If ImageFileList.Count > 0 Then
             ImageTrackBar2.Minimum = 1
             ImageTrackBar2.Maximum = ImageFileList.Count
             MaxImageCountLabel.Text = CStr(ImageFileList.Count)
             CurrentImageNoBox.Text = "1"
-            ClassNameList.Sort()
+            PreprocessOutputFileList.Sort()
         Else
             ImageTrackBar2.Minimum = 0
             ImageTrackBar2.Maximum = 0
@@ -208,21 +208,21 @@ Partial Public Class frmMain
 
     Private Sub LoadOverlayFiles()
 
-        BranchResultList.Clear()
+        PreprocessedFileList.Clear()
         Dim folderPath = AppHelpers.GetFolderPath(CboSampleName.Text)
 
-        CollectFiles(folderPath, "*.tif", BranchResultList)
-        CollectFiles(folderPath, "*.tiff", BranchResultList)
-        CollectFiles(folderPath, "*.jpg", BranchResultList)
-        CollectFiles(folderPath, "*.jpeg", BranchResultList)
-        CollectFiles(folderPath, "*.bmp", BranchResultList)
+        CollectFiles(folderPath, "*.tif", PreprocessedFileList)
+        CollectFiles(folderPath, "*.tiff", PreprocessedFileList)
+        CollectFiles(folderPath, "*.jpg", PreprocessedFileList)
+        CollectFiles(folderPath, "*.jpeg", PreprocessedFileList)
+        CollectFiles(folderPath, "*.bmp", PreprocessedFileList)
 
         If ImageFileList.Count > 0 Then
             ImageTrackBar2.Minimum = 1
             ImageTrackBar2.Maximum = ImageFileList.Count
             MaxImageCountLabel.Text = CStr(ImageFileList.Count)
             CurrentImageNoBox.Text = "1"
-            BranchResultList.Sort()
+            PreprocessedFileList.Sort()
         Else
             ImageTrackBar2.Minimum = 0
             ImageTrackBar2.Maximum = 0
@@ -235,17 +235,17 @@ Partial Public Class frmMain
     ''' <summary>list image file in folder</summary>
     Private Sub LoadPreviewFolder(ByVal folderPath As String)
 
-        AnalysisErrorList.Clear()
-        CollectFiles(folderPath, "*.tif", AnalysisErrorList)
-        CollectFiles(folderPath, "*.tiff", AnalysisErrorList)
-        CollectFiles(folderPath, "*.jpg", AnalysisErrorList)
-        CollectFiles(folderPath, "*.jpeg", AnalysisErrorList)
-        CollectFiles(folderPath, "*.bmp", AnalysisErrorList)
+        PreviewFileList.Clear()
+        CollectFiles(folderPath, "*.tif", PreviewFileList)
+        CollectFiles(folderPath, "*.tiff", PreviewFileList)
+        CollectFiles(folderPath, "*.jpg", PreviewFileList)
+        CollectFiles(folderPath, "*.jpeg", PreviewFileList)
+        CollectFiles(folderPath, "*.bmp", PreviewFileList)
 
-        If AnalysisErrorList.Count > 0 Then
+        If PreviewFileList.Count > 0 Then
             ' Sorted so the first file shown is the first by name.
-            AnalysisErrorList.Sort()
-            ShowSingleImage(CStr(AnalysisErrorList(0)))
+            PreviewFileList.Sort()
+            ShowSingleImage(CStr(PreviewFileList(0)))
         End If
 
     End Sub
@@ -408,8 +408,8 @@ Partial Public Class frmMain
             ShowOverlayImage(CStr(ClassFilePaths(ImageTrackBar2.Value - 1)))
         End If
 
-        If BranchResultList.Count >= ImageTrackBar2.Value AndAlso ImageTrackBar2.Value >= 1 Then
-            ShowPreviewImage(CStr(BranchResultList(ImageTrackBar2.Value - 1)))
+        If PreprocessedFileList.Count >= ImageTrackBar2.Value AndAlso ImageTrackBar2.Value >= 1 Then
+            ShowPreviewImage(CStr(PreprocessedFileList(ImageTrackBar2.Value - 1)))
         End If
 
     End Sub
@@ -525,7 +525,7 @@ Partial Public Class frmMain
                 ' The overlay comes from the preprocessed list or from the input list, at the same
                 ' slider position as the base image.
                 If RbnOverrayPreprocess.Checked Then
-                    overlayImage = LoadImageFromFile(BranchResultList.Item(ImageTrackBar2.Value - 1))
+                    overlayImage = LoadImageFromFile(PreprocessedFileList.Item(ImageTrackBar2.Value - 1))
                 Else
                     overlayImage = LoadImageFromFile(ImageFileList.Item(ImageTrackBar2.Value - 1))
                 End If

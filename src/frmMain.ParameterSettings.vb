@@ -90,7 +90,7 @@ Partial Public Class frmMain
                 LoadOverlayFiles()
 
                 'バグ修正用のGraph再描画処理追加
-                ShowPreviewImage(CStr(BranchResultList(ImageTrackBar2.Value - 1)))
+                ShowPreviewImage(CStr(PreprocessedFileList(ImageTrackBar2.Value - 1)))
                 ShowOverlayImage(CStr(ClassFilePaths(ImageTrackBar2.Value - 1)))
             End If
 
