@@ -72,6 +72,6 @@ Partial Public Class frmMain
         If ChkOpenAfterAnalyse.Checked Then
             AppHelpers.OpenWithAssociatedApplication(TxtAnalyzeCsvOutputFolder3d.Text)
         End If
-        _analysisDone2 = True
+        _analysis3dDone = True
     End Sub
 End Class

@@ -533,7 +533,7 @@ Partial Public Class frmMain
         ' For example, "C:\img" gives "C:\img_out".
         CurrentInputPath = InputFolderBox.Text & "_out"
 
-        _isAnalyzing = False
+        _progressPaused = False
         _isBusy = True
 
 

@@ -15,13 +15,13 @@ Partial Public Class frmMain
     ''' <summary>
     ''' Starts as True, so the folder progress callback does nothing until an analysis clears it.
     ''' </summary>
-    Private _isAnalyzing As Boolean = True
+    Private _progressPaused As Boolean = True
     Private _isBusy As Boolean = False
     Private _analysisDone As Boolean = False
     Private _averageDone As Boolean = False
     Private ResultsPending As Boolean = False
     Private AnalysisRunning As Boolean = False
-    Private _analysisDone2 As Boolean = False
+    Private _analysis3dDone As Boolean = False
     Private ClassColors() As String = {"0.996 0 0", "0.309 0.996 0.508", "0.773 0.461 0.996", "0.996 0.879 0.039", "0.328 0.883 0.996", "0.996 0.473 0.754"}
     Private _debugPrompted As Boolean = False
     ''' <summary>
@@ -29,8 +29,8 @@ Partial Public Class frmMain
     ''' a fixed placeholder time rather than an exception.
     ''' </summary>
     Private _analysisStartTime As DateTime = System.IO.File.GetLastWriteTime(".\\\WorkingDir\\Results.csv")
-    Dim _isDebugMode As Boolean = False
-    Dim _isRunning As Boolean = False
+    Dim _isLoadingSampleList As Boolean = False
+    Dim _saveOnSampleChange As Boolean = False
     Dim ImageCountTotal As Int32 = 0
     Dim FolderPathCache As String = String.Empty
     Dim FilePathCache As String = String.Empty
@@ -607,11 +607,11 @@ Partial Public Class frmMain
 
     ''' <summary>
     ''' This runs as a thread pool timer callback, so the bar is updated through Invoke. Progress is
-    ''' the number of files now in CurrentInputPath, and nothing happens while _isAnalyzing is set.
+    ''' the number of files now in CurrentInputPath, and nothing happens while _progressPaused is set.
     ''' </summary>
     Private Sub UpdateProgressFromFolder(ByVal state As Object)
 
-        If _isAnalyzing Then Exit Sub
+        If _progressPaused Then Exit Sub
 
         Dim folderPath As String = CurrentInputPath
         If Not System.IO.Directory.Exists(folderPath) Then

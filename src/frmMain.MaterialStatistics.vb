@@ -6,7 +6,7 @@ Partial Public Class frmMain
 
     Private Sub OnFirstFolderTimerTick(ByVal sender As Object, ByVal e As System.EventArgs) Handles TimAnalyze3d.Tick
 
-        If _analysisDone2 = True Then
+        If _analysis3dDone = True Then
             Dim summaryPath As String = Path.Combine(TxtAnalyzeCsvOutputFolder.Text, "AllClasses2d.csv")
 
             If File.Exists(summaryPath) = False Then
@@ -22,7 +22,7 @@ Partial Public Class frmMain
 
                 ProcessMaterialStatistics(TxtAnalyzeCsvOutputFolder.Text)
                 ' Clearing the flag and stopping the timer make each run process only once.
-                _analysisDone2 = False
+                _analysis3dDone = False
                 TimAnalyze3d.Stop()
             End If
         End If
@@ -31,7 +31,7 @@ Partial Public Class frmMain
 
     Private Sub OnSecondFolderTimerTick(ByVal sender As Object, ByVal e As System.EventArgs) Handles TimAllAnalyze3d.Tick
 
-        If _analysisDone2 = True Then
+        If _analysis3dDone = True Then
             Dim summaryPath As String = Path.Combine(TxtAllAnalyzeCsvOutputFolder.Text, "AllClasses2d.csv")
 
             If File.Exists(summaryPath) = False Then
@@ -44,7 +44,7 @@ Partial Public Class frmMain
             If File.Exists(statisticsPath) = True AndAlso IsFileAlreadyOpen(statisticsPath) = False Then
 
                 ProcessMaterialStatistics(TxtAllAnalyzeCsvOutputFolder.Text)
-                _analysisDone2 = False
+                _analysis3dDone = False
                 TimAllAnalyze3d.Stop()
             End If
         End If

@@ -773,12 +773,12 @@ Partial Public Class frmMain
         DefaultPreprocessMacro = ""
 
         '試料一覧を作り、最初の試料の設定を読み込む(一覧の作成中は設定の保存・読込をしない)
-        Me._isDebugMode = True
+        Me._isLoadingSampleList = True
         PopulateFolderCombo()
         If CboSampleName.Items.Count > 0 Then CboSampleName.SelectedIndex = 0
-        Me._isDebugMode = False
+        Me._isLoadingSampleList = False
         If CboSampleName.Items.Count > 0 Then OnSampleChanged(Nothing, Nothing)
-        Me._isRunning = True
+        Me._saveOnSampleChange = True
 
         LoadInitialSettings()
     End Sub

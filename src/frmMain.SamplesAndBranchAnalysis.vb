@@ -253,11 +253,11 @@ Partial Public Class frmMain
     ''' <param name="e"></param>
     ''' <remarks></remarks>
     Private Sub OnSampleChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CboSampleName.SelectedIndexChanged
-        ' While _isDebugMode is True, no settings are saved or loaded. This lets the combo be
+        ' While _isLoadingSampleList is True, no settings are saved or loaded. This lets the combo be
         ' filled without triggering sample switches.
-        If Me._isDebugMode = False Then
+        If Me._isLoadingSampleList = False Then
             '前の試料の設定値を保存
-            If Me._isRunning = True Then
+            If Me._saveOnSampleChange = True Then
                 ' LogText still holds the previously selected sample name, because it is updated
                 ' only at the end of this handler. This saves the old sample's settings before the
                 ' new sample's settings are read.
@@ -322,7 +322,7 @@ Partial Public Class frmMain
             Dim listDatas As New ArrayList
             ' Filling the combo can raise SelectedIndexChanged, and this flag keeps that event
             ' from saving or loading settings.
-            Me._isDebugMode = True
+            Me._isLoadingSampleList = True
             addData.Add("combo_cd", AppHelpers.GetSampleDirectory(input_sample_name))
             addData.Add("combo_text", input_sample_name)
             listDatas.Add(addData)
@@ -332,19 +332,19 @@ Partial Public Class frmMain
             Else
                 AppHelpers.AddComboBox(CboSampleName, listDatas)
             End If
-            Me._isDebugMode = False
+            Me._isLoadingSampleList = False
 
             ' With a single item there is no previous sample, so the handler is called directly
-            ' with _isRunning False and nothing is saved. Otherwise, setting Text selects the new
+            ' with _saveOnSampleChange False and nothing is saved. Otherwise, setting Text selects the new
             ' item, and the raised event saves the previous sample first.
             If CboSampleName.Items.Count = 1 Then
-                Me._isRunning = False
+                Me._saveOnSampleChange = False
                 OnSampleChanged(Nothing, Nothing)
             Else
                 CboSampleName.Text = input_sample_name
             End If
             ' From here on, every sample switch saves the settings of the sample being left.
-            Me._isRunning = True
+            Me._saveOnSampleChange = True
         End If
 
         '後処理
