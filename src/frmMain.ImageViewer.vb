@@ -32,27 +32,27 @@ Partial Public Class frmMain
     Dim _isLoadingSampleList As Boolean = False
     Dim _saveOnSampleChange As Boolean = False
     Dim ImageCountTotal As Int32 = 0
-    Dim FolderPathCache As String = String.Empty
-    Dim FilePathCache As String = String.Empty
-    Dim CurrentIndex As Int32 = 1
+    Dim _characteristicsDataPath As String = String.Empty
+    Dim _predictionModelName As String = String.Empty
+    Dim _targetVariablesCount As Int32 = 1
     Dim _noiseSetting As String = "moderate"
     Dim _dataTransformSetting As String = "moderate"
     Dim _variableSelectionSetting As String = "comprehensive"
     Dim _networkSearchSetting As String = "comprehensive"
-    Dim ClassNumber As Int32 = 0
-    Dim AnalyzeFolderPath As String = "30"
-    Dim Analyze3dFolderPath As String = "Sigmoid"
-    Dim OutputCsvPath As String = "0.0005"
-    Dim OutputCsvPath3d As String = "0.0001"
-    Dim VoxelSizeText As String = "20.0"
-    Dim SkeletonPath As String = "1.0"
-    Dim SurfacePath As String = String.Empty
-    Dim AvizoExePath As String = String.Empty
-    Dim BranchCsvPath As String = String.Empty
+    Dim _outlierDetectionOffFlag As Int32 = 0
+    Dim _maxHiddenNodes As String = "30"
+    Dim _outputTransferFunction As String = "Sigmoid"
+    Dim _hiddenWeightDecay As String = "0.0005"
+    Dim _outputWeightDecay As String = "0.0001"
+    Dim _hiddenNoise As String = "20.0"
+    Dim _outputNoise As String = "1.0"
+    Dim _organizationDataPath As String = String.Empty
+    Dim _predictionModelPath As String = String.Empty
+    Dim _predictResultPath As String = String.Empty
     Dim BranchPointCount As Int32 = 0
-    Dim InverseAnalysisExePath As String = String.Empty
-    Dim AllInputPath As String = String.Empty
-    Dim AllOutputPath As String = String.Empty
+    Dim _modelReportText As String = String.Empty
+    Dim _modelReportPath As String = String.Empty
+    Dim _predictionFilePath As String = String.Empty
     ''' <summary>
     ''' A VB array bound is the last index, so this array has three entries, indices 0 to 2.
     ''' </summary>

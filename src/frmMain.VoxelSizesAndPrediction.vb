@@ -507,13 +507,13 @@ Partial Public Class frmMain
     End Function
 
     ''' <summary>
-    ''' PREDICT の結果ファイル(BranchCsvPath)を関連付けられたアプリケーションで開く。
+    ''' PREDICT の結果ファイル(_predictResultPath)を関連付けられたアプリケーションで開く。
     ''' 失敗した実行の後にも呼ばれるため、ファイルが無いときは何もしない
     ''' </summary>
     Private Sub OpenResultCsv() Handles ResultOutPutButton.Click
-        If File.Exists(BranchCsvPath) Then
+        If File.Exists(_predictResultPath) Then
             Try
-                AppHelpers.OpenWithAssociatedApplication(BranchCsvPath)
+                AppHelpers.OpenWithAssociatedApplication(_predictResultPath)
             Catch ex As Exception
                 MessageBox.Show(ex.Message)
             End Try
@@ -551,97 +551,97 @@ Partial Public Class frmMain
             If Me.CpModelRadioButton.Checked = True Then
                 '作成の場合
                 '戻り値の設定
-                Me.SkeletonClassNumber = 1                                                              '予期せぬエラー
+                Me.PredictResultCode = 1                                                              '予期せぬエラー
                 Me.ResultOutputTextBox.Text = String.Empty
-                Me.InverseAnalysisExePath = String.Empty
+                Me._modelReportText = String.Empty
 
-                Me.FolderPathCache = Me.OrganizationCharacteristicsDataFilePathTextBox.Text.Trim()       '組織データ
-                Me.FilePathCache = Me.PredictionModelNameTextBox.Text.Trim()         '推定モデル
+                Me._characteristicsDataPath = Me.OrganizationCharacteristicsDataFilePathTextBox.Text.Trim()       '組織データ
+                Me._predictionModelName = Me.PredictionModelNameTextBox.Text.Trim()         '推定モデル
                 ' CInt and CSng throw on empty or non-numeric text. The outer Catch then shows the
                 ' full exception.
-                Me.CurrentIndex = CInt(Me.NumberOfTargetVariablesComboBox.Text)
+                Me._targetVariablesCount = CInt(Me.NumberOfTargetVariablesComboBox.Text)
                 Me._noiseSetting = CStr(Me.NoiseComboBox.SelectedValue)
                 Me._dataTransformSetting = CStr(Me.DataTransformationComboBox.SelectedValue)
                 Me._variableSelectionSetting = CStr(Me.VariableSelectionComboBox.SelectedValue)
                 Me._networkSearchSetting = CStr(Me.NetworkSearchComboBox.SelectedValue)
                 ' IIf returns Object, so CInt is needed. The flag is 1 when the
                 ' outlier-detection-off box is checked and 0 otherwise.
-                Me.ClassNumber = CInt(IIf(Me.OutlierDetectionOFFCheckBox.Checked, 1, 0))
-                Me.AnalyzeFolderPath = Me.MaximumHiddenNodesTextBox.Text.Trim()    '隠れ層構造-最大ノード数
-                Me.Analyze3dFolderPath = CStr(Me.OutputLayerTransferFunctionComboBox.SelectedValue)
-                Me.OutputCsvPath = Me.HiddenWeightDecayTextBox.Text.Trim()             '重み減衰率(隠れ層)
-                Me.OutputCsvPath3d = Me.OutputWeightDecayTextBox.Text.Trim()             '重み減衰率(出力層)
-                Me.VoxelSizeText = Me.HiddenNoiseTextBox.Text.Trim()             '雑音(カルマン)隠れ層
-                Me.SkeletonPath = Me.OutputNoiseTextBox.Text.Trim()             '雑音(カルマン)出力層
+                Me._outlierDetectionOffFlag = CInt(IIf(Me.OutlierDetectionOFFCheckBox.Checked, 1, 0))
+                Me._maxHiddenNodes = Me.MaximumHiddenNodesTextBox.Text.Trim()    '隠れ層構造-最大ノード数
+                Me._outputTransferFunction = CStr(Me.OutputLayerTransferFunctionComboBox.SelectedValue)
+                Me._hiddenWeightDecay = Me.HiddenWeightDecayTextBox.Text.Trim()             '重み減衰率(隠れ層)
+                Me._outputWeightDecay = Me.OutputWeightDecayTextBox.Text.Trim()             '重み減衰率(出力層)
+                Me._hiddenNoise = Me.HiddenNoiseTextBox.Text.Trim()             '雑音(カルマン)隠れ層
+                Me._outputNoise = Me.OutputNoiseTextBox.Text.Trim()             '雑音(カルマン)出力層
 
                 '入力チェック
-                If ValidateCharacteristicsInputs(Me.FolderPathCache, Me.FilePathCache, Me.OutputCsvPath, Me.OutputCsvPath3d, Me.VoxelSizeText, Me.SkeletonPath, Me.AnalyzeFolderPath) = False Then
+                If ValidateCharacteristicsInputs(Me._characteristicsDataPath, Me._predictionModelName, Me._hiddenWeightDecay, Me._outputWeightDecay, Me._hiddenNoise, Me._outputNoise, Me._maxHiddenNodes) = False Then
                     Exit Sub
                 End If
 
                 Dim creator As New CharacteristicsPrediction.CreatingPredictionModel              '特性推定クラス
-                Me.BranchCsvPath = String.Empty
+                Me._predictResultPath = String.Empty
                 '作成を実行
-                Me.SkeletonClassNumber = creator.CreatingPredictionModel(Me.FolderPathCache, Me.FilePathCache, Me.CurrentIndex, Me._noiseSetting, Me._dataTransformSetting, Me._variableSelectionSetting, Me._networkSearchSetting, Me.ClassNumber, CInt(Me.AnalyzeFolderPath), Me.Analyze3dFolderPath, CSng(Me.OutputCsvPath), CSng(Me.OutputCsvPath3d), CSng(Me.VoxelSizeText), CSng(Me.SkeletonPath), Me.BranchCsvPath)
+                Me.PredictResultCode = creator.CreatingPredictionModel(Me._characteristicsDataPath, Me._predictionModelName, Me._targetVariablesCount, Me._noiseSetting, Me._dataTransformSetting, Me._variableSelectionSetting, Me._networkSearchSetting, Me._outlierDetectionOffFlag, CInt(Me._maxHiddenNodes), Me._outputTransferFunction, CSng(Me._hiddenWeightDecay), CSng(Me._outputWeightDecay), CSng(Me._hiddenNoise), CSng(Me._outputNoise), Me._predictResultPath)
 
                 ' Code 0 means success. Codes 1 to 14 each map to a message, and any other value
                 ' is shown as an unexpected error.
-                If Me.SkeletonClassNumber = 0 Then
+                If Me.PredictResultCode = 0 Then
                     '作成完了の場合
-                    Me.AllInputPath = Me.BranchCsvPath
+                    Me._modelReportPath = Me._predictResultPath
                     ' The result file is read as Shift_JIS. Each line is re-joined with
                     ' Environment.NewLine, so the text box always ends with a line break.
-                    Dim reader As New StreamReader(Me.BranchCsvPath, System.Text.Encoding.GetEncoding("Shift_JIS"))
-                    Me.InverseAnalysisExePath = String.Empty
+                    Dim reader As New StreamReader(Me._predictResultPath, System.Text.Encoding.GetEncoding("Shift_JIS"))
+                    Me._modelReportText = String.Empty
 
                     Do While reader.Peek() >= 0                                               '終端まで繰り返し
                         Dim line As String = reader.ReadLine                                            '１行読み込み
-                        Me.InverseAnalysisExePath = Me.InverseAnalysisExePath & line & Environment.NewLine
+                        Me._modelReportText = Me._modelReportText & line & Environment.NewLine
                     Loop
                     '閉じる
                     reader.Close()
-                    Me.ResultOutputTextBox.Text = Me.InverseAnalysisExePath
+                    Me.ResultOutputTextBox.Text = Me._modelReportText
                     Me.ResultOutPutButton.Enabled = True
-                ElseIf Me.SkeletonClassNumber = 1 Then
+                ElseIf Me.PredictResultCode = 1 Then
                     '予期せぬエラー
                     Me.ResultOutputTextBox.Text = "モデル作成エラー"
-                ElseIf Me.SkeletonClassNumber = 2 Then
+                ElseIf Me.PredictResultCode = 2 Then
                     'モデル名称が不正
                     Me.ResultOutputTextBox.Text = "モデル名称が不正"
-                ElseIf Me.SkeletonClassNumber = 3 Then
+                ElseIf Me.PredictResultCode = 3 Then
                     '雑音設定が不正
                     Me.ResultOutputTextBox.Text = "雑音設定が不正"
-                ElseIf Me.SkeletonClassNumber = 4 Then
+                ElseIf Me.PredictResultCode = 4 Then
                     'データ変換設定が不正
                     Me.ResultOutputTextBox.Text = "データ変換設定が不正"
-                ElseIf Me.SkeletonClassNumber = 5 Then
+                ElseIf Me.PredictResultCode = 5 Then
                     '変数選択設定が不正
                     Me.ResultOutputTextBox.Text = "変数選択設定が不正"
-                ElseIf Me.SkeletonClassNumber = 6 Then
+                ElseIf Me.PredictResultCode = 6 Then
                     'ネットワーク探索設定が不正
                     Me.ResultOutputTextBox.Text = "ネットワーク探索設定が不正"
-                ElseIf Me.SkeletonClassNumber = 7 Then
+                ElseIf Me.PredictResultCode = 7 Then
                     '隠れ層構造-最大ノード数が不正
                     Me.ResultOutputTextBox.Text = "隠れ層構造-最大ノード数が不正"
-                ElseIf Me.SkeletonClassNumber = 8 Then
+                ElseIf Me.PredictResultCode = 8 Then
                     '出力層の伝達関数が不正
                     Me.ResultOutputTextBox.Text = "出力層の伝達関数が不正"
-                ElseIf Me.SkeletonClassNumber = 9 Then
+                ElseIf Me.PredictResultCode = 9 Then
                     '重み減衰率(隠れ層)が不正
                     Me.ResultOutputTextBox.Text = "重み減衰率(隠れ層)が不正"
-                ElseIf Me.SkeletonClassNumber = 10 Then
+                ElseIf Me.PredictResultCode = 10 Then
                     '重み減衰率(出力層)が不正
                     Me.ResultOutputTextBox.Text = "重み減衰率(出力層)が不正"
-                ElseIf Me.SkeletonClassNumber = 11 Then
+                ElseIf Me.PredictResultCode = 11 Then
                     '雑音(カルマン)隠れ層が不正
                     Me.ResultOutputTextBox.Text = "雑音(カルマン)隠れ層が不正"
-                ElseIf Me.SkeletonClassNumber = 12 Then
+                ElseIf Me.PredictResultCode = 12 Then
                     '雑音(カルマン)出力層が不正
                     Me.ResultOutputTextBox.Text = "雑音(カルマン)出力層が不正"
-                ElseIf Me.SkeletonClassNumber = 13 Then
+                ElseIf Me.PredictResultCode = 13 Then
                     '外れ値非検出フラグが不正
                     Me.ResultOutputTextBox.Text = "外れ値非検出フラグが不正"
-                ElseIf Me.SkeletonClassNumber = 14 Then
+                ElseIf Me.PredictResultCode = 14 Then
                     '出力数の設定エラー
                     Me.ResultOutputTextBox.Text = "出力数の設定エラー"
                 Else
@@ -650,26 +650,26 @@ Partial Public Class frmMain
             Else
                 '特性推定の場合
                 Dim predictor As New CharacteristicsPrediction.CharacteristicsPrediction
-                Me.SurfacePath = Me.OrganizationDataFilePathTextBox.Text     '組織データファイル
-                Me.AvizoExePath = Me.PredictionModelFilePathTextBox.Text     '推定モデルファイル
-                If ValidateInputFiles(Me.SurfacePath, Me.AvizoExePath) = False Then
+                Me._organizationDataPath = Me.OrganizationDataFilePathTextBox.Text     '組織データファイル
+                Me._predictionModelPath = Me.PredictionModelFilePathTextBox.Text     '推定モデルファイル
+                If ValidateInputFiles(Me._organizationDataPath, Me._predictionModelPath) = False Then
                     Exit Sub
                 End If
-                Me.BranchCsvPath = String.Empty
-                Me.SkeletonClassNumber = predictor.CharacteristicsPrediction(Me.SurfacePath, Me.AvizoExePath, Me.BranchCsvPath)
+                Me._predictResultPath = String.Empty
+                Me.PredictResultCode = predictor.CharacteristicsPrediction(Me._organizationDataPath, Me._predictionModelPath, Me._predictResultPath)
                 ' Code 0 reports the path of the created file and enables the output button.
-                If Me.SkeletonClassNumber = 0 Then
+                If Me.PredictResultCode = 0 Then
                     '作成完了の場合
-                    Me.AllOutputPath = Me.BranchCsvPath
-                    Me.ResultOutputTextBox.Text = "以下のファイルが作成されました。" & Environment.NewLine & Me.AllOutputPath
+                    Me._predictionFilePath = Me._predictResultPath
+                    Me.ResultOutputTextBox.Text = "以下のファイルが作成されました。" & Environment.NewLine & Me._predictionFilePath
                     Me.ResultOutPutButton.Enabled = True
-                ElseIf Me.SkeletonClassNumber = 1 Then
+                ElseIf Me.PredictResultCode = 1 Then
                     '特性推定エラー
                     Me.ResultOutputTextBox.Text = "特性推定エラー"
-                ElseIf Me.SkeletonClassNumber = 2 Then
+                ElseIf Me.PredictResultCode = 2 Then
                     '組織データが不正
                     Me.ResultOutputTextBox.Text = "組織データが不正"
-                ElseIf Me.SkeletonClassNumber = 3 Then
+                ElseIf Me.PredictResultCode = 3 Then
                     '推定モデルが不正
                     Me.ResultOutputTextBox.Text = "推定モデルが不正"
                 End If

@@ -92,7 +92,7 @@ Partial Public Class frmMain
     ''' </summary>
     Private ProcessedImageCount As Integer
     Private LogText As String
-    Private SkeletonClassNumber As Integer
+    Private PredictResultCode As Integer
     Private AllPreprocessPath As String
     Private AllSummaryPath As String
     Private AllPredictionModelPath As String
@@ -626,7 +626,7 @@ Partial Public Class frmMain
     Friend WithEvents Check3dStandardDeviation As System.Windows.Forms.CheckBox
     Friend WithEvents Check3dAverage As System.Windows.Forms.CheckBox
     ''' <summary>
-    ''' Value is a Decimal. Converting it to an Integer such as SkeletonClassNumber rounds half to
+    ''' Value is a Decimal. Converting it to an Integer rounds half to
     ''' even under Option Strict Off.
     ''' </summary>
     Friend WithEvents SkelClassNumberUpDown As System.Windows.Forms.NumericUpDown
