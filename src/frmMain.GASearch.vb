@@ -32,19 +32,19 @@ Partial Public Class frmMain
                 Application.DoEvents()
                 Return
             End If
-            ' AllPreprocessPath holds "0" for a curve target and "1" for a value target.
-            ' AllPredictionModelPath is set only in value mode, so in curve mode it keeps its
+            ' TargetSettingMode holds "0" for a curve target and "1" for a value target.
+            ' CharacteristicValueSettingMode is set only in value mode, so in curve mode it keeps its
             ' previous value.
             If CurveRadioButton.Checked Then
-                AllPreprocessPath = "0"
+                TargetSettingMode = "0"
             Else
-                AllPreprocessPath = "1"
+                TargetSettingMode = "1"
                 If ValueRadioButtonValue.Checked Then
-                    AllPredictionModelPath = "0"
+                    CharacteristicValueSettingMode = "0"
                 ElseIf ValueRadioButtonMaxValue.Checked Then
-                    AllPredictionModelPath = "1"
+                    CharacteristicValueSettingMode = "1"
                 ElseIf ValueRadioButtonMinValue.Checked Then
-                    AllPredictionModelPath = "2"
+                    CharacteristicValueSettingMode = "2"
                 End If
             End If
             If CurveRadioButton.Checked And TargetDataFilePathTextBox.Text = "" Then
@@ -53,9 +53,9 @@ Partial Public Class frmMain
                 SetControlsEnabled(True)
                 Return
             End If
-            AllSummaryPath = TargetDataFilePathTextBox.Text
+            CharacteristicCurveFilePath = TargetDataFilePathTextBox.Text
             ' Target values are read only for the direct value setting; in the max or min modes
-            ' AllTargetFilePaths keeps earlier contents.
+            ' CharacteristicValues keeps earlier contents.
             If ValueRadioButton.Checked And ValueRadioButtonValue.Checked Then
                 If CharacteristicValue1TextBox.Text = "" Then
                     MsgBox("特性値が不正です。実数値を指定してください。", MsgBoxStyle.OkOnly)
@@ -63,20 +63,20 @@ Partial Public Class frmMain
                     SetControlsEnabled(True)
                     Return
                 End If
-                AllTargetFilePaths(1) = CharacteristicValue1TextBox.Text
-                ' GasMaxGeneration is saved as the output variable number. Only a value of 2
-                ' requires the second target value and the fitness factors.
-                If GasMaxGeneration = 2 Then
+                CharacteristicValues(1) = CharacteristicValue1TextBox.Text
+                ' Only an OutputVariableNumber of 2 requires the second target value and the
+                ' fitness factors.
+                If OutputVariableNumber = 2 Then
                     If CharacteristicValue2TextBox.Text = "" Then
                         MsgBox("特性値が不正です。実数値を指定してください。", MsgBoxStyle.OkOnly)
                         GaSearchStartButton.Text = "探索開始"
                         SetControlsEnabled(True)
                         Return
                     End If
-                    AllTargetFilePaths(2) = CharacteristicValue2TextBox.Text
+                    CharacteristicValues(2) = CharacteristicValue2TextBox.Text
                 End If
             End If
-            If GasMaxGeneration = 2 Then
+            If OutputVariableNumber = 2 Then
                 ' The check fails only when all three factors are empty; any single empty factor
                 ' becomes 0 in RunOptimization.
                 If MultiFitnessFactor1TextBox.Text = "" And MultiFitnessFactor2TextBox.Text = "" And MultiFitnessFactor3TextBox.Text = "" Then
@@ -85,14 +85,14 @@ Partial Public Class frmMain
                     SetControlsEnabled(True)
                     Return
                 End If
-                AllOrganizationFilePaths(1) = MultiFitnessFactor1TextBox.Text
-                AllOrganizationFilePaths(2) = MultiFitnessFactor2TextBox.Text
-                AllOrganizationFilePaths(3) = MultiFitnessFactor3TextBox.Text
+                MultiFitnessFactors(1) = MultiFitnessFactor1TextBox.Text
+                MultiFitnessFactors(2) = MultiFitnessFactor2TextBox.Text
+                MultiFitnessFactors(3) = MultiFitnessFactor3TextBox.Text
             End If
             If NormalizedEvaluationCheckBox.Checked Then
-                GasPredictionModelPath = "1"
+                NormalizedEvaluationFlag = "1"
             Else
-                GasPredictionModelPath = "0"
+                NormalizedEvaluationFlag = "0"
             End If
             If PredictModelFilePathTextBox.Text = "" Then
                 MsgBox("PREDICTモデルファイルが指定されていません。", MsgBoxStyle.OkOnly)
@@ -100,7 +100,7 @@ Partial Public Class frmMain
                 SetControlsEnabled(True)
                 Return
             End If
-            GasTargetDataPath = PredictModelFilePathTextBox.Text
+            PredictModelFilePath = PredictModelFilePathTextBox.Text
             ' Rows 1 to 10 of _variableRanges hold minimum, maximum and division in columns 1 to
             ' 3; row 0 and column 0 are never written. Non-numeric bounds make Single.Parse throw
             ' into the Catch at the end.
@@ -232,16 +232,16 @@ Partial Public Class frmMain
                 SetControlsEnabled(True)
                 Return
             End If
-            ' GasResultPath holds the population size and GasSearchLogPath the maximum generation
-            ' count, both as text. The worker and the polling loop parse them back with CInt.
-            GasResultPath = CStr(Integer.Parse(PopulationSizeTextBox.Text))
+            ' PopulationSize and MaxGenerationNumber are held as text. The worker and the polling
+            ' loop parse them back with CInt.
+            PopulationSize = CStr(Integer.Parse(PopulationSizeTextBox.Text))
             If Integer.Parse(MaxGenerationTextBox.Text) <= 0 Then
                 MsgBox("最大世代数が不正です。正の整数値を入力してください。", MsgBoxStyle.OkOnly)
                 GaSearchStartButton.Text = "探索開始"
                 SetControlsEnabled(True)
                 Return
             End If
-            GasSearchLogPath = CStr(Integer.Parse(MaxGenerationTextBox.Text))
+            MaxGenerationNumber = CStr(Integer.Parse(MaxGenerationTextBox.Text))
             ' Both rates must lie strictly between 0 and 1, so 0 and 1.0 are rejected.
             If Single.Parse(CrossOverRateTextBox.Text) > 0F And Single.Parse(CrossOverRateTextBox.Text) < 1.0F Then
                 CrossoverRate = CStr(Single.Parse(CrossOverRateTextBox.Text))
@@ -282,7 +282,7 @@ Partial Public Class frmMain
             CharacteristicCurveChart.Titles.Clear()
             CharacteristicCurveChart.Series.Clear()
             ' The chart is shown only for curve targets.
-            If AllPreprocessPath = "0" Then
+            If TargetSettingMode = "0" Then
                 CharacteristicCurveChart.Show()
             Else
                 CharacteristicCurveChart.Hide()
@@ -296,14 +296,14 @@ Partial Public Class frmMain
             GASearchStartProgressBar.Value = 0
             GASearchStartProgressBar.Value = 5
             MessageLabel.Text = ""
-            ' OpenResultFile does nothing while GasStatusMessage is empty, so clearing it here
+            ' OpenResultFile does nothing while GasResultFilePath is empty, so clearing it here
             ' keeps the path from an earlier run from being opened.
-            GasStatusMessage = ""
+            GasResultFilePath = ""
             GASearchBackgroundWorker.WorkerReportsProgress = True
             GASearchBackgroundWorker.WorkerSupportsCancellation = True
             GASearchBackgroundWorker.RunWorkerAsync()
             Dim generation As Integer = 1
-            Dim maxGeneration As Integer = CInt(GasSearchLogPath)
+            Dim maxGeneration As Integer = CInt(MaxGenerationNumber)
             ' The search runs on the background worker while this loop polls it on the UI thread.
             ' Application.DoEvents lets a second click of the same button run during the loop;
             ' that click sets IsCancelled, and the next pass returns here. The loop ends only
@@ -356,11 +356,11 @@ Partial Public Class frmMain
     ''' </summary>
     Private Sub RunOptimization(ByVal sender As Object, ByVal e As DoWorkEventArgs) Handles GASearchBackgroundWorker.DoWork
         Try
-            ' Indexes 1 to 3 match AllOrganizationFilePaths; index 0 stays 0.
+            ' Indexes 1 to 3 match MultiFitnessFactors; index 0 stays 0.
             Dim factors(3) As Single
             For i As Integer = 1 To 3
-                If AllOrganizationFilePaths(i) <> "" Then
-                    factors(i) = Single.Parse(AllOrganizationFilePaths(i))
+                If MultiFitnessFactors(i) <> "" Then
+                    factors(i) = Single.Parse(MultiFitnessFactors(i))
                 Else
                     factors(i) = 0.0F
                 End If
@@ -378,11 +378,11 @@ Partial Public Class frmMain
                     End If
                 Next
             Next
-            ' Indexes 1 and 2 match AllTargetFilePaths; an empty target becomes 0.
+            ' Indexes 1 and 2 match CharacteristicValues; an empty target becomes 0.
             Dim targetValues(2) As Single
             For i As Integer = 1 To 2
-                If AllTargetFilePaths(i) <> "" Then
-                    targetValues(i) = Single.Parse(AllTargetFilePaths(i))
+                If CharacteristicValues(i) <> "" Then
+                    targetValues(i) = Single.Parse(CharacteristicValues(i))
                 Else
                     targetValues(i) = 0.0F
                 End If
@@ -390,10 +390,10 @@ Partial Public Class frmMain
             ' A nonzero return, like an exception, sets IsCancelled. This stops the UI polling
             ' loop and makes OnSearchCompleted skip plotting and opening the result file. Results
             ' are handed on only in curve mode, the only mode that plots them.
-            If _gaSearch.GetOptimumValues(AllPreprocessPath, AllSummaryPath, AllPredictionModelPath, targetValues, factors, GasPredictionModelPath, GasTargetDataPath, _inputVariableCount, GasMaxGeneration, ranges, CInt(GasResultPath), CInt(GasSearchLogPath), Single.Parse(CrossoverRate), Single.Parse(GasMutationRate), CInt(GasTopCasesText), GasStatusMessage, results) <> 0 Then
+            If _gaSearch.GetOptimumValues(TargetSettingMode, CharacteristicCurveFilePath, CharacteristicValueSettingMode, targetValues, factors, NormalizedEvaluationFlag, PredictModelFilePath, _inputVariableCount, OutputVariableNumber, ranges, CInt(PopulationSize), CInt(MaxGenerationNumber), Single.Parse(CrossoverRate), Single.Parse(GasMutationRate), CInt(GasTopCasesText), GasResultFilePath, results) <> 0 Then
                 IsCancelled = True
                 MessageBox.Show("探索処理でエラーが発生しました。入力条件を確認してください。")
-            ElseIf CDbl(AllPreprocessPath) = 0 Then
+            ElseIf CDbl(TargetSettingMode) = 0 Then
                 e.Result = results
             End If
         Catch ex As Exception
@@ -564,18 +564,18 @@ Partial Public Class frmMain
     Private Function SaveSettings() As Boolean
         Dim result As Boolean
         Try
-            _initialParameters.SetTargetSettingMode(AllPreprocessPath)
-            _initialParameters.SetInitialCharacteristicCurveFilePath(AllSummaryPath)
-            _initialParameters.SetInitialCharacteristicValueSettingMode(AllPredictionModelPath)
-            _initialParameters.SetInitialCharacteristicValue(AllTargetFilePaths)
-            _initialParameters.SetInitialMultiFitnessEvaluationFactors(AllOrganizationFilePaths)
-            _initialParameters.SetInitialNormalizedEvaluationFlag(GasPredictionModelPath)
-            _initialParameters.SetInitialPredictModelFilePath(GasTargetDataPath)
+            _initialParameters.SetTargetSettingMode(TargetSettingMode)
+            _initialParameters.SetInitialCharacteristicCurveFilePath(CharacteristicCurveFilePath)
+            _initialParameters.SetInitialCharacteristicValueSettingMode(CharacteristicValueSettingMode)
+            _initialParameters.SetInitialCharacteristicValue(CharacteristicValues)
+            _initialParameters.SetInitialMultiFitnessEvaluationFactors(MultiFitnessFactors)
+            _initialParameters.SetInitialNormalizedEvaluationFlag(NormalizedEvaluationFlag)
+            _initialParameters.SetInitialPredictModelFilePath(PredictModelFilePath)
             _initialParameters.SetInitialPredictModelInputVariableNumber(CStr(_inputVariableCount))
-            _initialParameters.SetInitialPredictModelOutputVariableNumber(CStr(GasMaxGeneration))
+            _initialParameters.SetInitialPredictModelOutputVariableNumber(CStr(OutputVariableNumber))
             _initialParameters.SetInitialVariableRanges(_variableRanges)
-            _initialParameters.SetInitialPopulationSize(GasResultPath)
-            _initialParameters.SetInitialMaxGenerationNumber(GasSearchLogPath)
+            _initialParameters.SetInitialPopulationSize(PopulationSize)
+            _initialParameters.SetInitialMaxGenerationNumber(MaxGenerationNumber)
             _initialParameters.SetInitialCrossoverRate(CrossoverRate)
             _initialParameters.SetInitialMutationRate(GasMutationRate)
             _initialParameters.SetInitialNumberOfTopRatingCases(GasTopCasesText)
@@ -588,11 +588,11 @@ Partial Public Class frmMain
     End Function
 
     Private Sub OpenResultFile()
-        If GasStatusMessage <> "" Then
+        If GasResultFilePath <> "" Then
             ' The document path opens in its associated application. A failure only shows the
             ' message and leaves the form as it is.
             Try
-                AppHelpers.OpenWithAssociatedApplication(GasStatusMessage)
+                AppHelpers.OpenWithAssociatedApplication(GasResultFilePath)
             Catch ex As Exception
                 MessageBox.Show(ex.Message)
             End Try
@@ -605,7 +605,7 @@ Partial Public Class frmMain
     ''' </summary>
     Private Sub OnSearchCompleted(ByVal sender As Object, ByVal e As RunWorkerCompletedEventArgs) Handles GASearchBackgroundWorker.RunWorkerCompleted
         If Not IsCancelled Then
-            If AllPreprocessPath = "0" Then
+            If TargetSettingMode = "0" Then
                 PlotPredictionResults(CType(e.Result, String()))
             End If
             If AutoOpenResultFileFlag = "1" Then

@@ -56,11 +56,11 @@ Partial Public Class frmMain
     ''' <summary>
     ''' A VB array bound is the last index, so this array has three entries, indices 0 to 2.
     ''' </summary>
-    Dim AllTargetFilePaths(2) As String
+    Dim CharacteristicValues(2) As String
     ''' <summary>
     ''' Four entries, indices 0 to 3.
     ''' </summary>
-    Dim AllOrganizationFilePaths(3) As String
+    Dim MultiFitnessFactors(3) As String
     ''' <summary>
     ''' Eleven rows by four columns.
     ''' </summary>

@@ -21,52 +21,52 @@ Partial Public Class frmMain
             ' empty value defaults to "0". The choice made here decides the count passed at the
             ' end.
             If _initialParameters.GetTargetSettingMode <> "" Then
-                AllPreprocessPath = _initialParameters.GetTargetSettingMode
-                If AllPreprocessPath = "0" Then
+                TargetSettingMode = _initialParameters.GetTargetSettingMode
+                If TargetSettingMode = "0" Then
                     CurveRadioButton.Checked = True
                 Else
                     ValueRadioButton.Checked = True
                 End If
             Else
-                AllPreprocessPath = "0"
+                TargetSettingMode = "0"
                 CurveRadioButton.Checked = True
             End If
 
             '目標特性評価　特性曲線ファイルパス
             If _initialParameters.GetInitialCharacteristicCurveFilePath <> "" Then
-                AllSummaryPath = _initialParameters.GetInitialCharacteristicCurveFilePath
-                TargetDataFilePathTextBox.Text = AllSummaryPath
+                CharacteristicCurveFilePath = _initialParameters.GetInitialCharacteristicCurveFilePath
+                TargetDataFilePathTextBox.Text = CharacteristicCurveFilePath
             End If
 
             '目標特性値設定方法
-            AllPredictionModelPath = _initialParameters.GetInitialCharacteristicValueSettingMode
+            CharacteristicValueSettingMode = _initialParameters.GetInitialCharacteristicValueSettingMode
             ' Values other than "0", "1" or "2" leave the radio buttons as they are.
-            If AllPredictionModelPath = "0" Then
+            If CharacteristicValueSettingMode = "0" Then
                 ValueRadioButtonValue.Checked = True
-            ElseIf AllPredictionModelPath = "1" Then
+            ElseIf CharacteristicValueSettingMode = "1" Then
                 ValueRadioButtonMaxValue.Checked = True
-            ElseIf AllPredictionModelPath = "2" Then
+            ElseIf CharacteristicValueSettingMode = "2" Then
                 ValueRadioButtonMinValue.Checked = True
             End If
 
             '目標特性値
-            AllTargetFilePaths = _initialParameters.GetInitialCharacteristicValue
+            CharacteristicValues = _initialParameters.GetInitialCharacteristicValue
             ' Index 0 of the returned array is not used. The array must have at least 3 elements
             ' here and 4 for the fitness factors. Otherwise the exception skips all later
             ' settings.
-            CharacteristicValue1TextBox.Text = AllTargetFilePaths(1)
-            CharacteristicValue2TextBox.Text = AllTargetFilePaths(2)
+            CharacteristicValue1TextBox.Text = CharacteristicValues(1)
+            CharacteristicValue2TextBox.Text = CharacteristicValues(2)
 
             '多目的評価関数因子
-            AllOrganizationFilePaths = _initialParameters.GetInitialMultiFitnessEvaluationFactors()
-            MultiFitnessFactor1TextBox.Text = AllOrganizationFilePaths(1)
-            MultiFitnessFactor2TextBox.Text = AllOrganizationFilePaths(2)
-            MultiFitnessFactor3TextBox.Text = AllOrganizationFilePaths(3)
+            MultiFitnessFactors = _initialParameters.GetInitialMultiFitnessEvaluationFactors()
+            MultiFitnessFactor1TextBox.Text = MultiFitnessFactors(1)
+            MultiFitnessFactor2TextBox.Text = MultiFitnessFactors(2)
+            MultiFitnessFactor3TextBox.Text = MultiFitnessFactors(3)
 
             '正規化フラグ
             If _initialParameters.GetInitialNormalizedEvaluationFlag <> "" Then
-                GasPredictionModelPath = _initialParameters.GetInitialNormalizedEvaluationFlag
-                If GasPredictionModelPath = "1" Then
+                NormalizedEvaluationFlag = _initialParameters.GetInitialNormalizedEvaluationFlag
+                If NormalizedEvaluationFlag = "1" Then
                     NormalizedEvaluationCheckBox.Checked = True
                 Else
                     NormalizedEvaluationCheckBox.Checked = False
@@ -87,10 +87,9 @@ Partial Public Class frmMain
 
             '予測モデル目的変数数
             If _initialParameters.GetInitialPredictModelOutputVariableNumber <> "" Then
-                GasMaxGeneration = _initialParameters.GetInitialPredictModelOutputVariableNumber
-                ' A single output disables multi-objective evaluation. GasMaxGeneration holds the
-                ' output variable count here.
-                If GasMaxGeneration = 1 Then
+                OutputVariableNumber = _initialParameters.GetInitialPredictModelOutputVariableNumber
+                ' A single output variable disables multi-objective evaluation.
+                If OutputVariableNumber = 1 Then
                     SettingTargetValueGroupBox.Enabled = True
                     MultiFitnessEvaluationModeGroupBox.Enabled = False
                 Else
@@ -135,12 +134,12 @@ Partial Public Class frmMain
 
             'GAパラメータ
             If _initialParameters.GetInitialPopulationSize <> "" Then
-                GasResultPath = _initialParameters.GetInitialPopulationSize
-                PopulationSizeTextBox.Text = GasResultPath
+                PopulationSize = _initialParameters.GetInitialPopulationSize
+                PopulationSizeTextBox.Text = PopulationSize
             End If
             If _initialParameters.GetInitialMaxGenerationNumber <> "" Then
-                GasSearchLogPath = _initialParameters.GetInitialMaxGenerationNumber
-                MaxGenerationTextBox.Text = GasSearchLogPath
+                MaxGenerationNumber = _initialParameters.GetInitialMaxGenerationNumber
+                MaxGenerationTextBox.Text = MaxGenerationNumber
             End If
             If _initialParameters.GetInitialCrossoverRate <> "" Then
                 CrossoverRate = _initialParameters.GetInitialCrossoverRate
@@ -157,8 +156,8 @@ Partial Public Class frmMain
 
             'PREDICTモデルファイルパス
             If _initialParameters.GetInitialPredictModelFilePath <> "" Then
-                GasTargetDataPath = _initialParameters.GetInitialPredictModelFilePath
-                PredictModelFilePathTextBox.Text = GasTargetDataPath
+                PredictModelFilePath = _initialParameters.GetInitialPredictModelFilePath
+                PredictModelFilePathTextBox.Text = PredictModelFilePath
             End If
 
             'デフォルト結果ファイルの自動オープン
@@ -175,7 +174,7 @@ Partial Public Class frmMain
             CharacteristicCurveChart.Series.Clear()
             MessageLabel.Text = ""
 
-            If AllPreprocessPath = "0" Then
+            If TargetSettingMode = "0" Then
                 ' In curve mode UpdateParameterInputs gets one less than the input variable count.
                 ' For example, a model with 5 inputs gives 4 here, and 5 in value mode.
                 Call UpdateParameterInputs(_inputVariableCount - 1)
@@ -343,7 +342,7 @@ Partial Public Class frmMain
                     Else
                         Call ApplyVariableRanges(range)
                     End If
-                    GasTargetDataPath = PredictModelFilePathTextBox.Text
+                    PredictModelFilePath = PredictModelFilePathTextBox.Text
                     ' The input count and model path are updated even when the user declines the
                     ' overwrite.
                     _inputVariableCount = dh
@@ -360,9 +359,9 @@ Partial Public Class frmMain
 
             ' The output count is applied whatever ds returned, including when there are more than
             ' 10 inputs.
-            GasMaxGeneration = dt
+            OutputVariableNumber = dt
 
-            If GasMaxGeneration = 1 Then
+            If OutputVariableNumber = 1 Then
                 SettingTargetValueGroupBox.Enabled = True
                 CharacteristicValue1TextBox.Enabled = True
                 ' The second target value box is only usable when the model has more than one

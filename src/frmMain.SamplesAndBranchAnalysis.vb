@@ -174,12 +174,12 @@ Partial Public Class frmMain
                 MessageBoxButtons.OK, MessageBoxIcon.Error)
             Exit Sub
         End If
-        Me.AllSummaryPath = Me.TxtAllTargetDataFilePath.Text
-        Me.TargetDataFilePathTextBox.Text = Me.AllSummaryPath
+        Me.CharacteristicCurveFilePath = Me.TxtAllTargetDataFilePath.Text
+        Me.TargetDataFilePathTextBox.Text = Me.CharacteristicCurveFilePath
         ' Putting the caret at the end keeps the file name part of a long path visible.
         Me.TargetDataFilePathTextBox.SelectionStart = Me.TargetDataFilePathTextBox.Text.Length
-        Me.GasTargetDataPath = Me.TxtAllPredictModelFilePath.Text
-        Me.PredictModelFilePathTextBox.Text = Me.GasTargetDataPath
+        Me.PredictModelFilePath = Me.TxtAllPredictModelFilePath.Text
+        Me.PredictModelFilePathTextBox.Text = Me.PredictModelFilePath
         Me.PredictModelFilePathTextBox.SelectionStart = Me.PredictModelFilePathTextBox.Text.Length
 
         Dim predictModelFileRead As New PredictModelFileRead
@@ -187,19 +187,19 @@ Partial Public Class frmMain
         ' Bounds (10, 2) give indexes 0 to 10 by 0 to 2, so rows 1 to 10 can be addressed as
         ' UpdateParameterInputs expects.
         Dim strVariableRanges(10, 2) As String
-        predictModelFileRead.GetTrainingDataVariableRanges(Me.GasTargetDataPath, Me._inputVariableCount, strOutputNumber, strVariableRanges)
+        predictModelFileRead.GetTrainingDataVariableRanges(Me.PredictModelFilePath, Me._inputVariableCount, strOutputNumber, strVariableRanges)
         Me.ApplyVariableRanges(strVariableRanges)
-        ' An AllPreprocessPath of "0" selects the same reduced axis count as the reduced-range
+        ' A TargetSettingMode of "0" selects the same reduced axis count as the reduced-range
         ' radio button.
-        If Me.AllPreprocessPath = "0" Then
+        If Me.TargetSettingMode = "0" Then
             Me.UpdateParameterInputs(Me._inputVariableCount - 1)
         Else
             Me.UpdateParameterInputs(Me._inputVariableCount)
         End If
         ' The initial parameters are recorded only after the paths, the variable count and the
         ' ranges have all been applied.
-        _initialParameters.SetInitialCharacteristicCurveFilePath(Me.AllSummaryPath)
-        _initialParameters.SetInitialPredictModelFilePath(Me.GasTargetDataPath)
+        _initialParameters.SetInitialCharacteristicCurveFilePath(Me.CharacteristicCurveFilePath)
+        _initialParameters.SetInitialPredictModelFilePath(Me.PredictModelFilePath)
         _initialParameters.SetInitialPredictModelInputVariableNumber(CStr(Me._inputVariableCount))
         _initialParameters.SetInitialVariableRanges(Me._variableRanges)
     End Sub

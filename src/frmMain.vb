@@ -93,22 +93,22 @@ Partial Public Class frmMain
     Private ProcessedImageCount As Integer
     Private LogText As String
     Private PredictResultCode As Integer
-    Private AllPreprocessPath As String
-    Private AllSummaryPath As String
-    Private AllPredictionModelPath As String
-    Private GasPredictionModelPath As String
-    Private GasTargetDataPath As String
+    Private TargetSettingMode As String
+    Private CharacteristicCurveFilePath As String
+    Private CharacteristicValueSettingMode As String
+    Private NormalizedEvaluationFlag As String
+    Private PredictModelFilePath As String
     ''' <summary>
     ''' Zero until set. Any loop bounded by this count does nothing for zero.
     ''' </summary>
     Private _inputVariableCount As Integer
     ''' <summary>
-    ''' An Integer generation limit. Zero or a negative value gives a search loop bounded by it no
-    ''' iterations.
+    ''' The number of output variables of the PREDICT model. Only 2 asks for a second target
+    ''' value and the fitness factors.
     ''' </summary>
-    Private GasMaxGeneration As Integer
-    Private GasResultPath As String
-    Private GasSearchLogPath As String
+    Private OutputVariableNumber As Integer
+    Private PopulationSize As String
+    Private MaxGenerationNumber As String
     ''' <summary>
     ''' Rates are kept as text. With Option Strict Off, an implicit conversion to Double uses the
     ''' current culture. "0.5" parses as one half under a culture with a dot decimal separator, but
@@ -124,7 +124,7 @@ Partial Public Class frmMain
     Private AutoOpenResultFileFlag As String
 
     '逆解析用
-    Private GasStatusMessage As String
+    Private GasResultFilePath As String
 
     'Windows フォーム デザイナーで必要です。
     Private _components As System.ComponentModel.IContainer
