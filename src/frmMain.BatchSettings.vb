@@ -68,7 +68,7 @@ Partial Public Class frmMain
     ''' </summary>
     Private Sub ApplyDefaultOutputPath(ByVal sender As Object, ByVal e As System.EventArgs) Handles TwsRadio3d.CheckedChanged
         If TwsRadio3d.Checked Then
-            TxtAnalyze3DFolder.Text = ClassifierFilePath
+            TxtAnalyze3DFolder.Text = DefaultTwsOutput
         End If
     End Sub
 
@@ -291,8 +291,8 @@ Partial Public Class frmMain
         Dim classifierPath As String = ""
 
         ' Each run gets a new job id, which is shown in the label.
-        CurrentImagePath = AppHelpers.CreateJobId(-1, "A")
-        LblJobId.Text = CurrentImagePath
+        JobId = AppHelpers.CreateJobId(-1, "A")
+        LblJobId.Text = JobId
 
         Try
 
@@ -744,7 +744,7 @@ Partial Public Class frmMain
 
     Private Sub ValidateOutputFolder(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnAllOutDialogTws.Click
         If TxtAllOutputFolderTws.Text = "" Then
-            TxtAllOutputFolderTws.Text = ClassifierFilePath
+            TxtAllOutputFolderTws.Text = DefaultTwsOutput
         End If
 
         Dim selected As String = AppHelpers.SelectFolder(Me, TxtAllOutputFolderTws.Text)

@@ -33,7 +33,7 @@ Partial Public Class frmMain
             sizeOption = "size=" & minSize & "-" & maxSize
         End If
 
-        macroName = "measure_" + CurrentImagePath + ".txt"
+        macroName = "measure_" + JobId + ".txt"
 
         Try
 
@@ -193,7 +193,7 @@ Partial Public Class frmMain
             includeOption = "include "
         End If
 
-        macroName = "measure_" + CurrentImagePath + ".txt"
+        macroName = "measure_" + JobId + ".txt"
 
         Try
 
@@ -258,7 +258,7 @@ Partial Public Class frmMain
         AppHelpers.FindinImage(IO.Path.GetDirectoryName(imagePath), IO.Path.GetFileName(imagePath))
         Dim macroName As String = ""
 
-        macroName = "Newmacro_" + CurrentImagePath + ".txt"
+        macroName = "Newmacro_" + JobId + ".txt"
 
         Try
 
@@ -288,7 +288,7 @@ Partial Public Class frmMain
         'マクロスクリプトの作成
 
 
-        macroName = "TWSmacro_" + CurrentImagePath + ".txt"
+        macroName = "TWSmacro_" + JobId + ".txt"
 
         Try
 
@@ -298,11 +298,11 @@ Partial Public Class frmMain
 
             writer.WriteLine("run(""Image Sequence..."", ""open=[" + imagePath.Replace("\", "\\") + "] sort"");")
 
-            JobIdText = TxtPreprocess.Text
+            PreprocessMacroText = TxtPreprocess.Text
 
             ' The preprocessing text is inserted verbatim between opening the stack and starting
             ' the plugin.
-            writer.WriteLine(JobIdText)
+            writer.WriteLine(PreprocessMacroText)
 
             ' Plugin calls act on the open Trainable Weka Segmentation window, so they come after
             ' the plugin starts and after a 1 s wait.
@@ -531,7 +531,7 @@ Partial Public Class frmMain
         End If
 
         ' For example, "C:\img" gives "C:\img_out".
-        CurrentInputPath = InputFolderBox.Text & "_out"
+        FilterOutputFolder = InputFolderBox.Text & "_out"
 
         _progressPaused = False
         _isBusy = True
@@ -540,13 +540,13 @@ Partial Public Class frmMain
         OnBackgroundIdle()
 
 
-        _analysisThread = New System.Threading.Thread(AddressOf RunCommandInThread)
+        _filterThread = New System.Threading.Thread(AddressOf RunCommandInThread)
         ' A background thread does not keep the process alive after the form closes.
-        _analysisThread.IsBackground = True
+        _filterThread.IsBackground = True
 
         ' The thread receives the filter value, a space and the quoted input folder, e.g.
         ' filter.exe "C:\img". A missing selection concatenates as an empty string.
-        _analysisThread.Start(CboFilter2.SelectedValue & " """ & InputFolderBox.Text & """")
+        _filterThread.Start(CboFilter2.SelectedValue & " """ & InputFolderBox.Text & """")
 
     End Sub
 
@@ -757,7 +757,7 @@ Partial Public Class frmMain
         'マクロスクリプトの作成
 
 
-        macroName = "TWSmacroClassify_" + CurrentImagePath + ".txt"
+        macroName = "TWSmacroClassify_" + JobId + ".txt"
 
         Try
 
@@ -815,7 +815,7 @@ Partial Public Class frmMain
         'マクロスクリプトの作成
 
 
-        macroName = "Preprocess_macro_" + CurrentImagePath + ".txt"
+        macroName = "Preprocess_macro_" + JobId + ".txt"
 
         Try
 
@@ -825,9 +825,9 @@ Partial Public Class frmMain
 
             writer.WriteLine("run(""Image Sequence..."", ""open=[" + imagePath.Replace("\", "\\") + "]"");")
 
-            JobIdText = TxtPreprocess.Text
+            PreprocessMacroText = TxtPreprocess.Text
 
-            writer.WriteLine(JobIdText)
+            writer.WriteLine(PreprocessMacroText)
 
 
             ' Trailing space selects the save command, as in WriteClassifyMacro.
@@ -850,7 +850,7 @@ Partial Public Class frmMain
     Private Sub OnPreprocessOutputFolderChanged(sender As Object, e As EventArgs) Handles TwsOutputBrowseButton.Click
 
         If TwsOutputFolderBox.Text = "" Then
-            TwsOutputFolderBox.Text = ClassifierFilePath
+            TwsOutputFolderBox.Text = DefaultTwsOutput
         End If
 
 

@@ -359,7 +359,7 @@ Partial Public Class frmMain
     Private Sub OnCommandCompleted()
         ' フィルタ終了: 進捗の監視を止めて出力フォルダの画像を表示する
         StopProgressTimer()
-        LoadPreviewFolder(CurrentInputPath)
+        LoadPreviewFolder(FilterOutputFolder)
     End Sub
 
     ''' <summary>execute command and wait</summary>
@@ -387,13 +387,13 @@ Partial Public Class frmMain
     Private Sub OnBackgroundIdle()
         ' フィルタ実行中、出力フォルダのファイル数を 0.5 秒ごとに進捗バーへ反映する
         PrgExec.Maximum = ImageFileList.Count
-        _analysisTimer = New System.Threading.Timer(AddressOf UpdateProgressFromFolder, Nothing, 0, 500)
+        _filterProgressTimer = New System.Threading.Timer(AddressOf UpdateProgressFromFolder, Nothing, 0, 500)
     End Sub
 
     Private Sub StopProgressTimer()
         ' Passing -1 for both due time and period stops the timer without disposing it, so Change
-        ' can start it again. _analysisTimer must be created before this is called.
-        _analysisTimer.Change(-1, -1)
+        ' can start it again. _filterProgressTimer must be created before this is called.
+        _filterProgressTimer.Change(-1, -1)
     End Sub
     ''' <summary>
     ''' change image
@@ -607,13 +607,13 @@ Partial Public Class frmMain
 
     ''' <summary>
     ''' This runs as a thread pool timer callback, so the bar is updated through Invoke. Progress is
-    ''' the number of files now in CurrentInputPath, and nothing happens while _progressPaused is set.
+    ''' the number of files now in FilterOutputFolder, and nothing happens while _progressPaused is set.
     ''' </summary>
     Private Sub UpdateProgressFromFolder(ByVal state As Object)
 
         If _progressPaused Then Exit Sub
 
-        Dim folderPath As String = CurrentInputPath
+        Dim folderPath As String = FilterOutputFolder
         If Not System.IO.Directory.Exists(folderPath) Then
             Exit Sub
         End If

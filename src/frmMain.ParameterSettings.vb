@@ -261,7 +261,7 @@ Partial Public Class frmMain
 
     ''' <summary>
     ''' Blank folder and macro fields fall back to the Default values, and the TWS output folders
-    ''' fall back to ClassifierFilePath. The file is written as UTF-8 without a byte order mark and
+    ''' fall back to DefaultTwsOutput. The file is written as UTF-8 without a byte order mark and
     ''' replaces any existing file. Any exception is shown, and the file may be left unwritten.
     ''' </summary>
     Public Sub SaveParameterSettings(ByVal filepath As String, Optional blnCopySettings As Boolean = False, Optional SampleName As String = "")
@@ -309,7 +309,7 @@ Partial Public Class frmMain
                 If TwsOutputFolderBox.Text <> "" Then
                     .TWSOutput = TwsOutputFolderBox.Text
                 Else
-                    .TWSOutput = ClassifierFilePath
+                    .TWSOutput = DefaultTwsOutput
                 End If
 
                 .TWSClassifier = ClassifierComboBox2.Text
@@ -513,7 +513,7 @@ Partial Public Class frmMain
                 If TxtAllOutputFolderTws.Text <> "" Then
                     .AllTWSOutput = TxtAllOutputFolderTws.Text
                 Else
-                    .AllTWSOutput = ClassifierFilePath
+                    .AllTWSOutput = DefaultTwsOutput
                 End If
 
                 'AllUseAvizo92
@@ -767,7 +767,7 @@ Partial Public Class frmMain
         '各種パスの既定値
         DefaultInputFolder = AppHelpers.CdefInputImageFolder
         DefaultPreprocessOutput = AppHelpers.AppDirectory & "\" & TempAnalyzeFolder
-        ClassifierFilePath = AppHelpers.AppDirectory & "\temp\" & AnalyzeImageFolder
+        DefaultTwsOutput = AppHelpers.AppDirectory & "\temp\" & AnalyzeImageFolder
         DefaultCraftItOutput1 = AppHelpers.AppDirectory & "\temp\" & AnalyzeFukusoImageFolder
         DefaultCraftItOutput2 = DefaultCraftItOutput1
         DefaultPreprocessMacro = ""

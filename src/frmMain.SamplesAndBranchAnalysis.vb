@@ -258,10 +258,10 @@ Partial Public Class frmMain
         If Me._isLoadingSampleList = False Then
             '前の試料の設定値を保存
             If Me._saveOnSampleChange = True Then
-                ' LogText still holds the previously selected sample name, because it is updated
+                ' LastSampleName still holds the previously selected sample name, because it is updated
                 ' only at the end of this handler. This saves the old sample's settings before the
                 ' new sample's settings are read.
-                Call SaveParameterSettings(AppHelpers.GetSampleDirectory(Me.LogText) & "\MIPHA_settings.config", False, "")
+                Call SaveParameterSettings(AppHelpers.GetSampleDirectory(Me.LastSampleName) & "\MIPHA_settings.config", False, "")
             End If
 
             Call ReadParameterSettings(AppHelpers.GetSampleDirectory(CboSampleName.Text) & "\MIPHA_settings.config")
@@ -269,8 +269,8 @@ Partial Public Class frmMain
             Call ResetResultViews()
         End If
 
-        ' This runs even when loading is suppressed, so LogText always follows the combo text.
-        Me.LogText = CboSampleName.Text
+        ' This runs even when loading is suppressed, so LastSampleName always follows the combo text.
+        Me.LastSampleName = CboSampleName.Text
 
     End Sub
 

@@ -62,7 +62,7 @@ Partial Public Class frmMain
     ''' </summary>
     Private Const AllClasses2d3dBranchFileName As String = "AllClasses2d3d.branch.csv"
 
-    Private CurrentInputPath As String
+    Private FilterOutputFolder As String
 
     '各種パス
 
@@ -70,28 +70,28 @@ Partial Public Class frmMain
     Private DefaultCraftItOutput1 As String
     Private DefaultCraftItOutput2 As String
     Private DefaultPreprocessOutput As String
-    Private ClassifierFilePath As String
+    Private DefaultTwsOutput As String
     Private DefaultPreprocessMacro As String
-    Private CurrentImagePath As String
+    Private JobId As String
     ''' <summary>
     ''' Code running on this thread must not touch form controls directly. Use Invoke or BeginInvoke
     ''' on the form to reach the UI thread.
     ''' </summary>
-    Private _analysisThread As System.Threading.Thread
+    Private _filterThread As System.Threading.Thread
     ''' <summary>
     ''' System.Threading.Timer callbacks run on thread-pool threads, not the UI thread. Any control
     ''' touched from the callback has to be reached through Invoke or BeginInvoke. This field also
     ''' keeps the timer referenced; a Threading.Timer with no live reference can be
     ''' garbage-collected and stop firing.
     ''' </summary>
-    Private _analysisTimer As System.Threading.Timer
-    Private JobIdText As String
+    Private _filterProgressTimer As System.Threading.Timer
+    Private PreprocessMacroText As String
     ''' <summary>
     ''' Starts at zero. With ImageCountTotal it gives progress as ProcessedImageCount /
     ''' ImageCountTotal, for example 3 of 12 is 0.25.
     ''' </summary>
     Private ProcessedImageCount As Integer
-    Private LogText As String
+    Private LastSampleName As String
     Private PredictResultCode As Integer
     Private TargetSettingMode As String
     Private CharacteristicCurveFilePath As String
