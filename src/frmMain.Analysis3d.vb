@@ -66,7 +66,7 @@ Partial Public Class frmMain
                            TxtRangeVolMin.Text, TxtRangeVolMax.Text,
                            Chk3dEuler.CheckState, Chk3dBranchAnalysis.CheckState, Chk3dFeret.CheckState, FractaCheck.CheckState, CurvatureCheck.CheckState)
 
-        StartFijiProcess(scriptPath, AvizoAmiraPathTextBox.Text, ProcessWindowStyle.Normal)
+        StartAvizoAmiraProcess(scriptPath, AvizoAmiraPathTextBox.Text, ProcessWindowStyle.Normal)
         TimAnalyze3d.Start()
 
         If ChkOpenAfterAnalyse.Checked Then

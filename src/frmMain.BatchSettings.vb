@@ -573,7 +573,7 @@ Partial Public Class frmMain
                 scriptPath = GenerateScript(analyzeFolder, TxtAllAnalyzeCsvOutputFolder.Text, sizeX, sizeY, sizeZ, Convert.ToInt32(NudAllClassNumber.Value),
                               ChkAllFuta.Checked, ChkAllNonSmoothing.Checked, ChkAllNotDisplayAnalyzeResult.Checked, ChkAllNotGenerateSurf.Checked, ChkAllUseAvizo92.Checked, TxtAllRangeVolMin.Text, TxtAllRangeVolMax.Text,
                               ChkAll3dEuler.CheckState, ChkAllBranchAnalysis.CheckState, ChkAllFeret.CheckState, AllFractaCheck.CheckState, ChkAll3dCurvature.CheckState)
-                StartFijiProcess(scriptPath, TxtAllAvizoAmiraPath.Text, System.Diagnostics.ProcessWindowStyle.Minimized)
+                StartAvizoAmiraProcess(scriptPath, TxtAllAvizoAmiraPath.Text, System.Diagnostics.ProcessWindowStyle.Minimized)
 
                 Dim statisticsFile As String
                 ' This loop has no timeout. It runs until the statistics file exists and is no

@@ -377,7 +377,7 @@ Partial Public Class frmMain
 
     End Sub
 
-    Private Function StartFijiProcess(argumentFile As String, exePath As String, Optional windowStyle As System.Diagnostics.ProcessWindowStyle = ProcessWindowStyle.Normal) As System.Diagnostics.Process
+    Private Function StartAvizoAmiraProcess(argumentFile As String, exePath As String, Optional windowStyle As System.Diagnostics.ProcessWindowStyle = ProcessWindowStyle.Normal) As System.Diagnostics.Process
 
         Dim argumentPath As String = Environment.CurrentDirectory + "\WorkingDir\" + argumentFile
         Dim startInfo As New System.Diagnostics.ProcessStartInfo
@@ -465,23 +465,23 @@ Partial Public Class frmMain
 
     End Sub
 
-    Private Sub OnEnableControlsClick(sender As Object, e As EventArgs) Handles CkbPreview2.CheckedChanged
-        SetControlsEnabled2(True)
+    Private Sub OnPreviewCheckedChanged(sender As Object, e As EventArgs) Handles CkbPreview2.CheckedChanged
+        SetPreviewControlsEnabled(True)
     End Sub
 
-    Private Sub SetControlsEnabled2(enabled As Boolean)
+    Private Sub SetPreviewControlsEnabled(enabled As Boolean)
 
     End Sub
 
-    Private Sub OnImageIndexChanged(sender As Object, e As EventArgs) Handles CboFilter2.SelectedIndexChanged
+    Private Sub OnFilterSelectionChanged(sender As Object, e As EventArgs) Handles CboFilter2.SelectedIndexChanged
         If CkbPreview2.Checked = True AndAlso ImageFileList.Count > 0 Then
             ' ImageTrackBar2 is treated as 1-based: value 1 selects ImageFileList(0).
-            OnFolderLoaded(ImageFileList(ImageTrackBar2.Value - 1), True)
+            ShowFilterPreview(ImageFileList(ImageTrackBar2.Value - 1), True)
 
         End If
     End Sub
 
-    Private Sub OnOutputFolderChanged(sender As Object, e As EventArgs) Handles BtnOutDialog2.Click
+    Private Sub OnOutputFolderBrowse(sender As Object, e As EventArgs) Handles BtnOutDialog2.Click
 
         If TxtOutputFolder2.Text = "" Then
             TxtOutputFolder2.Text = DefaultCraftItOutput2
@@ -508,7 +508,7 @@ Partial Public Class frmMain
             TxtOutputFolder2.Text = selectedFolder
 
             If ImageFileList.Count > 0 Then
-                OnFolderLoaded(ImageFileList(ImageTrackBar2.Value - 1), True)
+                ShowFilterPreview(ImageFileList(ImageTrackBar2.Value - 1), True)
 
             End If
         End If
@@ -537,7 +537,7 @@ Partial Public Class frmMain
         _isBusy = True
 
 
-        OnBackgroundIdle()
+        StartProgressTimer()
 
 
         _filterThread = New System.Threading.Thread(AddressOf RunCommandInThread)
@@ -550,7 +550,7 @@ Partial Public Class frmMain
 
     End Sub
 
-    Private Sub OnRunFukusoAnalysisClick(sender As Object, e As EventArgs) Handles RunTwsButton2.Click
+    Private Sub OnRunTwsClick(sender As Object, e As EventArgs) Handles RunTwsButton2.Click
 
         If Not (AppHelpers.IsFolder(InputFolderBox.Text)) Then
             MsgBox("入力画像フォルダを指定してください。", MsgBoxStyle.Critical, "エラー")
@@ -847,7 +847,7 @@ Partial Public Class frmMain
 
     End Function
 
-    Private Sub OnPreprocessOutputFolderChanged(sender As Object, e As EventArgs) Handles TwsOutputBrowseButton.Click
+    Private Sub OnTwsOutputFolderBrowse(sender As Object, e As EventArgs) Handles TwsOutputBrowseButton.Click
 
         If TwsOutputFolderBox.Text = "" Then
             TwsOutputFolderBox.Text = DefaultTwsOutput
@@ -864,7 +864,7 @@ Partial Public Class frmMain
             End If
 
             ' Clears the previously selected folder before the text box is replaced, as in
-            ' OnOutputFolderChanged.
+            ' OnOutputFolderBrowse.
             If ClearImageFolder(TwsOutputFolderBox.Text, True) = False Then
                 TwsOutputFolderBox.Text = ""
             End If

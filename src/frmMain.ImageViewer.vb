@@ -384,7 +384,7 @@ Partial Public Class frmMain
 
     End Sub
 
-    Private Sub OnBackgroundIdle()
+    Private Sub StartProgressTimer()
         ' フィルタ実行中、出力フォルダのファイル数を 0.5 秒ごとに進捗バーへ反映する
         PrgExec.Maximum = ImageFileList.Count
         _filterProgressTimer = New System.Threading.Timer(AddressOf UpdateProgressFromFolder, Nothing, 0, 500)
@@ -415,7 +415,7 @@ Partial Public Class frmMain
     End Sub
 
     ''' <summary>change gamma value</summary>
-    Private Sub OnRateSliderScroll(ByVal sender As Object, ByVal e As EventArgs) Handles GammaTrackBar2.Scroll
+    Private Sub OnGammaSliderScroll(ByVal sender As Object, ByVal e As EventArgs) Handles GammaTrackBar2.Scroll
 
         ' The gamma track bar holds gamma times ten, so a value of 13 shows as "1.3" and the 0 to
         ' 20 range covers gamma 0.0 to 2.0.
@@ -473,10 +473,10 @@ Partial Public Class frmMain
 
     End Sub
 
-    Private Sub OnFolderLoaded(ByVal folderPath As String, ByVal flag As Boolean)
+    Private Sub ShowFilterPreview(ByVal imagePath As String, ByVal flag As Boolean)
         ' プレビュー: 選択中のフィルタを入力フォルダに実行し、表示中の画像と同じ名前の出力画像を表示する
         RunCommandAndWait(CboFilter2.SelectedValue, """" & InputFolderBox.Text & """")
-        ShowSingleImage(InputFolderBox.Text & "_out\" & IO.Path.GetFileName(folderPath))
+        ShowSingleImage(InputFolderBox.Text & "_out\" & IO.Path.GetFileName(imagePath))
     End Sub
 
     ''' <summary>image show(sample folder)</summary>
