@@ -26,7 +26,7 @@ Partial Public Class frmMain
 
         ' A maxSize of 0 means no upper bound. For example, min 10 and max 0 give
         ' "size=10-Infinity", and min 10 and max 500 give "size=10-500".
-        Dim sizeOption As String = 0
+        Dim sizeOption As String = ""
         If (maxSize = 0) Then
             sizeOption = "size=" & minSize & "-Infinity"
         Else

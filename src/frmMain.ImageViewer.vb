@@ -288,7 +288,7 @@ Partial Public Class frmMain
             Dim item As Hashtable = New Hashtable()
             ' combo_cd holds the full executable path and combo_text only the file name without
             ' extension.
-            item.Add("combo_cd", CStr(f))
+            item.Add("combo_cd", f)
             Dim fname As String = System.IO.Path.GetFileNameWithoutExtension(f)
             item.Add("combo_text", fname)
             comboItems.Add(item)
@@ -309,7 +309,7 @@ Partial Public Class frmMain
         Dim folders = System.IO.Directory.GetDirectories(AppHelpers.DataRootPath, "*", System.IO.SearchOption.TopDirectoryOnly)
         For Each folder As String In folders
             Dim item As Hashtable = New Hashtable()
-            item.Add("combo_cd", CStr(folder))
+            item.Add("combo_cd", folder)
             ' GetFileNameWithoutExtension drops everything after the last dot, so a folder named
             ' "set.01" is listed as "set".
             Dim fname As String = System.IO.Path.GetFileNameWithoutExtension(folder)
@@ -419,7 +419,7 @@ Partial Public Class frmMain
 
         ' The gamma track bar holds gamma times ten, so a value of 13 shows as "1.3" and the 0 to
         ' 20 range covers gamma 0.0 to 2.0.
-        GammaBox.Text = CStr(Integer.Parse(CStr(GammaTrackBar2.Value)) / 10.0)
+        GammaBox.Text = CStr(GammaTrackBar2.Value / 10.0)
         ShowImage(ImageTrackBar2.Value - 1, False)
 
     End Sub
@@ -515,9 +515,8 @@ Partial Public Class frmMain
     Private Sub ShowOverlayImage(ByVal filePath As String)
 
         Try
-            Dim imagePath = filePath
-            If IO.File.Exists(imagePath) Then
-                Dim baseImage As Image = clsImageControl.createImage(imagePath)
+            If IO.File.Exists(filePath) Then
+                Dim baseImage As Image = clsImageControl.createImage(filePath)
                 IscOutTws.showImage(baseImage)
 
                 'overlay
@@ -549,9 +548,7 @@ Partial Public Class frmMain
         ' The image keeps reading its stream while it is drawn, so it gets an in-memory copy of the
         ' file; the file itself is closed at once, also when decoding fails.
         Dim stream As New System.IO.MemoryStream(System.IO.File.ReadAllBytes(filePath))
-        Dim img As Image = Image.FromStream(stream)
-
-        Return img
+        Return Image.FromStream(stream)
 
     End Function
 
@@ -561,8 +558,7 @@ Partial Public Class frmMain
     Private Function GetFileNameWithExtension(ByVal filePath As String) As String
 
         ' Gives the file name with its extension and no folder part.
-        Dim fileName As String = System.IO.Path.GetFileNameWithoutExtension(filePath) & System.IO.Path.GetExtension(filePath)
-        Return fileName
+        Return System.IO.Path.GetFileNameWithoutExtension(filePath) & System.IO.Path.GetExtension(filePath)
     End Function
 
 #End Region
@@ -584,7 +580,7 @@ Partial Public Class frmMain
         GammaTrackBar2.Value = 10
         GammaTrackBar2.SmallChange = 1
         ' "1" matches the track bar value of 10.
-        GammaBox.Text = CStr(1)
+        GammaBox.Text = "1"
 
         WindowCenterTrackBar2.Minimum = 0
         WindowCenterTrackBar2.Maximum = 255
@@ -654,7 +650,7 @@ Partial Public Class frmMain
         End If
         ' Resetting the text raises TextChanged again; the reset value is always in range, so the
         ' second pass stops.
-        GammaBox.Text = CStr(Integer.Parse(CStr(GammaTrackBar2.Value)) / 10.0)
+        GammaBox.Text = CStr(GammaTrackBar2.Value / 10.0)
 
     End Sub
 
