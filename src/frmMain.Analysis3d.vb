@@ -33,7 +33,7 @@ Partial Public Class frmMain
             ' non-numeric text throws.
             sizeX = (IscOutForcedPreprocess.getImageWidth() - 1) * VoxelSizeXBox.Text
             sizeY = (IscOutForcedPreprocess.getImageHeight() - 1) * VoxelSizeYBox.Text
-            sizeZ = (BranchResultList.Count - 1) * VoxelSizeZBox.Text
+            sizeZ = (PreprocessedFileList.Count - 1) * VoxelSizeZBox.Text
 
         ElseIf Not PreprocessRadio3d.Checked AndAlso TwsRadio3d.Checked Then
 
@@ -66,12 +66,12 @@ Partial Public Class frmMain
                            TxtRangeVolMin.Text, TxtRangeVolMax.Text,
                            Chk3dEuler.CheckState, Chk3dBranchAnalysis.CheckState, Chk3dFeret.CheckState, FractaCheck.CheckState, CurvatureCheck.CheckState)
 
-        StartFijiProcess(scriptPath, AvizoAmiraPathTextBox.Text, ProcessWindowStyle.Normal)
+        StartAvizoAmiraProcess(scriptPath, AvizoAmiraPathTextBox.Text, ProcessWindowStyle.Normal)
         TimAnalyze3d.Start()
 
         If ChkOpenAfterAnalyse.Checked Then
             AppHelpers.OpenWithAssociatedApplication(TxtAnalyzeCsvOutputFolder3d.Text)
         End If
-        _analysisDone2 = True
+        _analysis3dDone = True
     End Sub
 End Class

@@ -68,7 +68,7 @@ Partial Public Class frmMain
     ''' </summary>
     Private Sub ApplyDefaultOutputPath(ByVal sender As Object, ByVal e As System.EventArgs) Handles TwsRadio3d.CheckedChanged
         If TwsRadio3d.Checked Then
-            TxtAnalyze3DFolder.Text = ClassifierFilePath
+            TxtAnalyze3DFolder.Text = DefaultTwsOutput
         End If
     End Sub
 
@@ -291,8 +291,8 @@ Partial Public Class frmMain
         Dim classifierPath As String = ""
 
         ' Each run gets a new job id, which is shown in the label.
-        CurrentImagePath = AppHelpers.CreateJobId(-1, "A")
-        LblJobId.Text = CurrentImagePath
+        JobId = AppHelpers.CreateJobId(-1, "A")
+        LblJobId.Text = JobId
 
         Try
 
@@ -359,7 +359,7 @@ Partial Public Class frmMain
                     End If
                     Call LoadOverlayFiles()
                     ' The trackbar is 1-based, so value 1 shows the first result.
-                    Call ShowPreviewImage(BranchResultList(ImageTrackBar2.Value - 1))
+                    Call ShowPreviewImage(PreprocessedFileList(ImageTrackBar2.Value - 1))
                 End If
                 StatusMessageLabel.Text = ""
             End If
@@ -544,7 +544,7 @@ Partial Public Class frmMain
                 If RbnAllCraftit.Checked Then
                     sizeX = (IscOutForcedPreprocess.getImageWidth() - 1) * TxtAllVoxelSizeX.Text
                     sizeY = (IscOutForcedPreprocess.getImageHeight() - 1) * TxtAllVoxelSizeY.Text
-                    sizeZ = (BranchResultList.Count - 1) * TxtAllVoxelSizeZ.Text
+                    sizeZ = (PreprocessedFileList.Count - 1) * TxtAllVoxelSizeZ.Text
                 Else
                     ' When neither source is selected, all three sizes stay at 0.
                     If Not RbnAllCraftit.Checked Then
@@ -573,7 +573,7 @@ Partial Public Class frmMain
                 scriptPath = GenerateScript(analyzeFolder, TxtAllAnalyzeCsvOutputFolder.Text, sizeX, sizeY, sizeZ, Convert.ToInt32(NudAllClassNumber.Value),
                               ChkAllFuta.Checked, ChkAllNonSmoothing.Checked, ChkAllNotDisplayAnalyzeResult.Checked, ChkAllNotGenerateSurf.Checked, ChkAllUseAvizo92.Checked, TxtAllRangeVolMin.Text, TxtAllRangeVolMax.Text,
                               ChkAll3dEuler.CheckState, ChkAllBranchAnalysis.CheckState, ChkAllFeret.CheckState, AllFractaCheck.CheckState, ChkAll3dCurvature.CheckState)
-                StartFijiProcess(scriptPath, TxtAllAvizoAmiraPath.Text, System.Diagnostics.ProcessWindowStyle.Minimized)
+                StartAvizoAmiraProcess(scriptPath, TxtAllAvizoAmiraPath.Text, System.Diagnostics.ProcessWindowStyle.Minimized)
 
                 Dim statisticsFile As String
                 ' This loop has no timeout. It runs until the statistics file exists and is no
@@ -744,7 +744,7 @@ Partial Public Class frmMain
 
     Private Sub ValidateOutputFolder(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnAllOutDialogTws.Click
         If TxtAllOutputFolderTws.Text = "" Then
-            TxtAllOutputFolderTws.Text = ClassifierFilePath
+            TxtAllOutputFolderTws.Text = DefaultTwsOutput
         End If
 
         Dim selected As String = AppHelpers.SelectFolder(Me, TxtAllOutputFolderTws.Text)

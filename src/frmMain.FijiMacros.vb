@@ -26,14 +26,14 @@ Partial Public Class frmMain
 
         ' A maxSize of 0 means no upper bound. For example, min 10 and max 0 give
         ' "size=10-Infinity", and min 10 and max 500 give "size=10-500".
-        Dim sizeOption As String = 0
+        Dim sizeOption As String = ""
         If (maxSize = 0) Then
             sizeOption = "size=" & minSize & "-Infinity"
         Else
             sizeOption = "size=" & minSize & "-" & maxSize
         End If
 
-        macroName = "measure_" + CurrentImagePath + ".txt"
+        macroName = "measure_" + JobId + ".txt"
 
         Try
 
@@ -193,7 +193,7 @@ Partial Public Class frmMain
             includeOption = "include "
         End If
 
-        macroName = "measure_" + CurrentImagePath + ".txt"
+        macroName = "measure_" + JobId + ".txt"
 
         Try
 
@@ -258,7 +258,7 @@ Partial Public Class frmMain
         AppHelpers.FindFirstFile(IO.Path.GetDirectoryName(imagePath), IO.Path.GetFileName(imagePath))
         Dim macroName As String = ""
 
-        macroName = "Newmacro_" + CurrentImagePath + ".txt"
+        macroName = "Newmacro_" + JobId + ".txt"
 
         Try
 
@@ -288,7 +288,7 @@ Partial Public Class frmMain
         'マクロスクリプトの作成
 
 
-        macroName = "TWSmacro_" + CurrentImagePath + ".txt"
+        macroName = "TWSmacro_" + JobId + ".txt"
 
         Try
 
@@ -298,11 +298,11 @@ Partial Public Class frmMain
 
             writer.WriteLine("run(""Image Sequence..."", ""open=[" + imagePath.Replace("\", "\\") + "] sort"");")
 
-            JobIdText = TxtPreprocess.Text
+            PreprocessMacroText = TxtPreprocess.Text
 
             ' The preprocessing text is inserted verbatim between opening the stack and starting
             ' the plugin.
-            writer.WriteLine(JobIdText)
+            writer.WriteLine(PreprocessMacroText)
 
             ' Plugin calls act on the open Trainable Weka Segmentation window, so they come after
             ' the plugin starts and after a 1 s wait.
@@ -377,7 +377,7 @@ Partial Public Class frmMain
 
     End Sub
 
-    Private Function StartFijiProcess(argumentFile As String, exePath As String, Optional windowStyle As System.Diagnostics.ProcessWindowStyle = ProcessWindowStyle.Normal) As System.Diagnostics.Process
+    Private Function StartAvizoAmiraProcess(argumentFile As String, exePath As String, Optional windowStyle As System.Diagnostics.ProcessWindowStyle = ProcessWindowStyle.Normal) As System.Diagnostics.Process
 
         Dim argumentPath As String = Environment.CurrentDirectory + "\WorkingDir\" + argumentFile
         Dim startInfo As New System.Diagnostics.ProcessStartInfo
@@ -465,23 +465,23 @@ Partial Public Class frmMain
 
     End Sub
 
-    Private Sub OnEnableControlsClick(sender As Object, e As EventArgs) Handles CkbPreview2.CheckedChanged
-        SetControlsEnabled2(True)
+    Private Sub OnPreviewCheckedChanged(sender As Object, e As EventArgs) Handles CkbPreview2.CheckedChanged
+        SetPreviewControlsEnabled(True)
     End Sub
 
-    Private Sub SetControlsEnabled2(enabled As Boolean)
+    Private Sub SetPreviewControlsEnabled(enabled As Boolean)
 
     End Sub
 
-    Private Sub OnImageIndexChanged(sender As Object, e As EventArgs) Handles CboFilter2.SelectedIndexChanged
+    Private Sub OnFilterSelectionChanged(sender As Object, e As EventArgs) Handles CboFilter2.SelectedIndexChanged
         If CkbPreview2.Checked = True AndAlso ImageFileList.Count > 0 Then
             ' ImageTrackBar2 is treated as 1-based: value 1 selects ImageFileList(0).
-            OnFolderLoaded(ImageFileList(ImageTrackBar2.Value - 1), True)
+            ShowFilterPreview(ImageFileList(ImageTrackBar2.Value - 1), True)
 
         End If
     End Sub
 
-    Private Sub OnOutputFolderChanged(sender As Object, e As EventArgs) Handles BtnOutDialog2.Click
+    Private Sub OnOutputFolderBrowse(sender As Object, e As EventArgs) Handles BtnOutDialog2.Click
 
         If TxtOutputFolder2.Text = "" Then
             TxtOutputFolder2.Text = DefaultCraftItOutput2
@@ -508,7 +508,7 @@ Partial Public Class frmMain
             TxtOutputFolder2.Text = selectedFolder
 
             If ImageFileList.Count > 0 Then
-                OnFolderLoaded(ImageFileList(ImageTrackBar2.Value - 1), True)
+                ShowFilterPreview(ImageFileList(ImageTrackBar2.Value - 1), True)
 
             End If
         End If
@@ -531,26 +531,26 @@ Partial Public Class frmMain
         End If
 
         ' For example, "C:\img" gives "C:\img_out".
-        CurrentInputPath = InputFolderBox.Text & "_out"
+        FilterOutputFolder = InputFolderBox.Text & "_out"
 
-        _isAnalyzing = False
+        _progressPaused = False
         _isBusy = True
 
 
-        OnBackgroundIdle()
+        StartProgressTimer()
 
 
-        _analysisThread = New System.Threading.Thread(AddressOf RunCommandInThread)
+        _filterThread = New System.Threading.Thread(AddressOf RunCommandInThread)
         ' A background thread does not keep the process alive after the form closes.
-        _analysisThread.IsBackground = True
+        _filterThread.IsBackground = True
 
         ' The thread receives the filter value, a space and the quoted input folder, e.g.
         ' filter.exe "C:\img". A missing selection concatenates as an empty string.
-        _analysisThread.Start(CboFilter2.SelectedValue & " """ & InputFolderBox.Text & """")
+        _filterThread.Start(CboFilter2.SelectedValue & " """ & InputFolderBox.Text & """")
 
     End Sub
 
-    Private Sub OnRunFukusoAnalysisClick(sender As Object, e As EventArgs) Handles RunTwsButton2.Click
+    Private Sub OnRunTwsClick(sender As Object, e As EventArgs) Handles RunTwsButton2.Click
 
         If Not (AppHelpers.IsFolder(InputFolderBox.Text)) Then
             MsgBox("入力画像フォルダを指定してください。", MsgBoxStyle.Critical, "エラー")
@@ -757,7 +757,7 @@ Partial Public Class frmMain
         'マクロスクリプトの作成
 
 
-        macroName = "TWSmacroClassify_" + CurrentImagePath + ".txt"
+        macroName = "TWSmacroClassify_" + JobId + ".txt"
 
         Try
 
@@ -815,7 +815,7 @@ Partial Public Class frmMain
         'マクロスクリプトの作成
 
 
-        macroName = "Preprocess_macro_" + CurrentImagePath + ".txt"
+        macroName = "Preprocess_macro_" + JobId + ".txt"
 
         Try
 
@@ -825,9 +825,9 @@ Partial Public Class frmMain
 
             writer.WriteLine("run(""Image Sequence..."", ""open=[" + imagePath.Replace("\", "\\") + "]"");")
 
-            JobIdText = TxtPreprocess.Text
+            PreprocessMacroText = TxtPreprocess.Text
 
-            writer.WriteLine(JobIdText)
+            writer.WriteLine(PreprocessMacroText)
 
 
             ' Trailing space selects the save command, as in WriteClassifyMacro.
@@ -847,10 +847,10 @@ Partial Public Class frmMain
 
     End Function
 
-    Private Sub OnPreprocessOutputFolderChanged(sender As Object, e As EventArgs) Handles TwsOutputBrowseButton.Click
+    Private Sub OnTwsOutputFolderBrowse(sender As Object, e As EventArgs) Handles TwsOutputBrowseButton.Click
 
         If TwsOutputFolderBox.Text = "" Then
-            TwsOutputFolderBox.Text = ClassifierFilePath
+            TwsOutputFolderBox.Text = DefaultTwsOutput
         End If
 
 
@@ -864,7 +864,7 @@ Partial Public Class frmMain
             End If
 
             ' Clears the previously selected folder before the text box is replaced, as in
-            ' OnOutputFolderChanged.
+            ' OnOutputFolderBrowse.
             If ClearImageFolder(TwsOutputFolderBox.Text, True) = False Then
                 TwsOutputFolderBox.Text = ""
             End If

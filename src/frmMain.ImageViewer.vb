@@ -9,58 +9,58 @@ Partial Public Class frmMain
     Private OutputFileList As ArrayList = New ArrayList()
     Private ResultRowList As ArrayList = New ArrayList()
     Private ClassFilePaths As ArrayList = New ArrayList()
-    Private ClassNameList As ArrayList = New ArrayList()
-    Private BranchResultList As ArrayList = New ArrayList()
-    Private AnalysisErrorList As ArrayList = New ArrayList()
+    Private PreprocessOutputFileList As ArrayList = New ArrayList()
+    Private PreprocessedFileList As ArrayList = New ArrayList()
+    Private PreviewFileList As ArrayList = New ArrayList()
     ''' <summary>
     ''' Starts as True, so the folder progress callback does nothing until an analysis clears it.
     ''' </summary>
-    Private _isAnalyzing As Boolean = True
+    Private _progressPaused As Boolean = True
     Private _isBusy As Boolean = False
     Private _analysisDone As Boolean = False
     Private _averageDone As Boolean = False
     Private ResultsPending As Boolean = False
     Private AnalysisRunning As Boolean = False
-    Private _analysisDone2 As Boolean = False
-    Private SelectedImagePaths() As String = {"0.996 0 0", "0.309 0.996 0.508", "0.773 0.461 0.996", "0.996 0.879 0.039", "0.328 0.883 0.996", "0.996 0.473 0.754"}
+    Private _analysis3dDone As Boolean = False
+    Private ClassColors() As String = {"0.996 0 0", "0.309 0.996 0.508", "0.773 0.461 0.996", "0.996 0.879 0.039", "0.328 0.883 0.996", "0.996 0.473 0.754"}
     Private _debugPrompted As Boolean = False
     ''' <summary>
     ''' Read once when the form is created, relative to the current directory. A missing file gives
     ''' a fixed placeholder time rather than an exception.
     ''' </summary>
     Private _analysisStartTime As DateTime = System.IO.File.GetLastWriteTime(".\\\WorkingDir\\Results.csv")
-    Dim _isDebugMode As Boolean = False
-    Dim _isRunning As Boolean = False
+    Dim _isLoadingSampleList As Boolean = False
+    Dim _saveOnSampleChange As Boolean = False
     Dim ImageCountTotal As Int32 = 0
-    Dim FolderPathCache As String = String.Empty
-    Dim FilePathCache As String = String.Empty
-    Dim CurrentIndex As Int32 = 1
+    Dim _characteristicsDataPath As String = String.Empty
+    Dim _predictionModelName As String = String.Empty
+    Dim _targetVariablesCount As Int32 = 1
     Dim _noiseSetting As String = "moderate"
     Dim _dataTransformSetting As String = "moderate"
     Dim _variableSelectionSetting As String = "comprehensive"
     Dim _networkSearchSetting As String = "comprehensive"
-    Dim ClassNumber As Int32 = 0
-    Dim AnalyzeFolderPath As String = "30"
-    Dim Analyze3dFolderPath As String = "Sigmoid"
-    Dim OutputCsvPath As String = "0.0005"
-    Dim OutputCsvPath3d As String = "0.0001"
-    Dim VoxelSizeText As String = "20.0"
-    Dim SkeletonPath As String = "1.0"
-    Dim SurfacePath As String = String.Empty
-    Dim AvizoExePath As String = String.Empty
-    Dim BranchCsvPath As String = String.Empty
+    Dim _outlierDetectionOffFlag As Int32 = 0
+    Dim _maxHiddenNodes As String = "30"
+    Dim _outputTransferFunction As String = "Sigmoid"
+    Dim _hiddenWeightDecay As String = "0.0005"
+    Dim _outputWeightDecay As String = "0.0001"
+    Dim _hiddenNoise As String = "20.0"
+    Dim _outputNoise As String = "1.0"
+    Dim _organizationDataPath As String = String.Empty
+    Dim _predictionModelPath As String = String.Empty
+    Dim _predictResultPath As String = String.Empty
     Dim BranchPointCount As Int32 = 0
-    Dim InverseAnalysisExePath As String = String.Empty
-    Dim AllInputPath As String = String.Empty
-    Dim AllOutputPath As String = String.Empty
+    Dim _modelReportText As String = String.Empty
+    Dim _modelReportPath As String = String.Empty
+    Dim _predictionFilePath As String = String.Empty
     ''' <summary>
     ''' A VB array bound is the last index, so this array has three entries, indices 0 to 2.
     ''' </summary>
-    Dim AllTargetFilePaths(2) As String
+    Dim CharacteristicValues(2) As String
     ''' <summary>
     ''' Four entries, indices 0 to 3.
     ''' </summary>
-    Dim AllOrganizationFilePaths(3) As String
+    Dim MultiFitnessFactors(3) As String
     ''' <summary>
     ''' Eleven rows by four columns.
     ''' </summary>
@@ -184,19 +184,19 @@ Partial Public Class frmMain
     ''' <summary>Load image in output folder</summary>
     Private Sub LoadResultFiles()
 
-        ClassNameList.Clear()
-        CollectFiles(TxtOutputFolderPreprocess.Text, "*.tif", ClassNameList)
-        CollectFiles(TxtOutputFolderPreprocess.Text, "*.tiff", ClassNameList)
-        CollectFiles(TxtOutputFolderPreprocess.Text, "*.jpg", ClassNameList)
-        CollectFiles(TxtOutputFolderPreprocess.Text, "*.jpeg", ClassNameList)
-        CollectFiles(TxtOutputFolderPreprocess.Text, "*.bmp", ClassNameList)
+        PreprocessOutputFileList.Clear()
+        CollectFiles(TxtOutputFolderPreprocess.Text, "*.tif", PreprocessOutputFileList)
+        CollectFiles(TxtOutputFolderPreprocess.Text, "*.tiff", PreprocessOutputFileList)
+        CollectFiles(TxtOutputFolderPreprocess.Text, "*.jpg", PreprocessOutputFileList)
+        CollectFiles(TxtOutputFolderPreprocess.Text, "*.jpeg", PreprocessOutputFileList)
+        CollectFiles(TxtOutputFolderPreprocess.Text, "*.bmp", PreprocessOutputFileList)
 
         If ImageFileList.Count > 0 Then
             ImageTrackBar2.Minimum = 1
             ImageTrackBar2.Maximum = ImageFileList.Count
             MaxImageCountLabel.Text = CStr(ImageFileList.Count)
             CurrentImageNoBox.Text = "1"
-            ClassNameList.Sort()
+            PreprocessOutputFileList.Sort()
         Else
             ImageTrackBar2.Minimum = 0
             ImageTrackBar2.Maximum = 0
@@ -208,21 +208,21 @@ Partial Public Class frmMain
 
     Private Sub LoadOverlayFiles()
 
-        BranchResultList.Clear()
+        PreprocessedFileList.Clear()
         Dim folderPath = AppHelpers.GetPreprocessFolder(CboSampleName.Text)
 
-        CollectFiles(folderPath, "*.tif", BranchResultList)
-        CollectFiles(folderPath, "*.tiff", BranchResultList)
-        CollectFiles(folderPath, "*.jpg", BranchResultList)
-        CollectFiles(folderPath, "*.jpeg", BranchResultList)
-        CollectFiles(folderPath, "*.bmp", BranchResultList)
+        CollectFiles(folderPath, "*.tif", PreprocessedFileList)
+        CollectFiles(folderPath, "*.tiff", PreprocessedFileList)
+        CollectFiles(folderPath, "*.jpg", PreprocessedFileList)
+        CollectFiles(folderPath, "*.jpeg", PreprocessedFileList)
+        CollectFiles(folderPath, "*.bmp", PreprocessedFileList)
 
         If ImageFileList.Count > 0 Then
             ImageTrackBar2.Minimum = 1
             ImageTrackBar2.Maximum = ImageFileList.Count
             MaxImageCountLabel.Text = CStr(ImageFileList.Count)
             CurrentImageNoBox.Text = "1"
-            BranchResultList.Sort()
+            PreprocessedFileList.Sort()
         Else
             ImageTrackBar2.Minimum = 0
             ImageTrackBar2.Maximum = 0
@@ -235,17 +235,17 @@ Partial Public Class frmMain
     ''' <summary>list image file in folder</summary>
     Private Sub LoadPreviewFolder(ByVal folderPath As String)
 
-        AnalysisErrorList.Clear()
-        CollectFiles(folderPath, "*.tif", AnalysisErrorList)
-        CollectFiles(folderPath, "*.tiff", AnalysisErrorList)
-        CollectFiles(folderPath, "*.jpg", AnalysisErrorList)
-        CollectFiles(folderPath, "*.jpeg", AnalysisErrorList)
-        CollectFiles(folderPath, "*.bmp", AnalysisErrorList)
+        PreviewFileList.Clear()
+        CollectFiles(folderPath, "*.tif", PreviewFileList)
+        CollectFiles(folderPath, "*.tiff", PreviewFileList)
+        CollectFiles(folderPath, "*.jpg", PreviewFileList)
+        CollectFiles(folderPath, "*.jpeg", PreviewFileList)
+        CollectFiles(folderPath, "*.bmp", PreviewFileList)
 
-        If AnalysisErrorList.Count > 0 Then
+        If PreviewFileList.Count > 0 Then
             ' Sorted so the first file shown is the first by name.
-            AnalysisErrorList.Sort()
-            ShowSingleImage(CStr(AnalysisErrorList(0)))
+            PreviewFileList.Sort()
+            ShowSingleImage(CStr(PreviewFileList(0)))
         End If
 
     End Sub
@@ -288,7 +288,7 @@ Partial Public Class frmMain
             Dim item As Hashtable = New Hashtable()
             ' combo_cd holds the full executable path and combo_text only the file name without
             ' extension.
-            item.Add("combo_cd", CStr(f))
+            item.Add("combo_cd", f)
             Dim fname As String = System.IO.Path.GetFileNameWithoutExtension(f)
             item.Add("combo_text", fname)
             comboItems.Add(item)
@@ -309,7 +309,7 @@ Partial Public Class frmMain
         Dim folders = System.IO.Directory.GetDirectories(AppHelpers.DataRootPath, "*", System.IO.SearchOption.TopDirectoryOnly)
         For Each folder As String In folders
             Dim item As Hashtable = New Hashtable()
-            item.Add("combo_cd", CStr(folder))
+            item.Add("combo_cd", folder)
             ' GetFileNameWithoutExtension drops everything after the last dot, so a folder named
             ' "set.01" is listed as "set".
             Dim fname As String = System.IO.Path.GetFileNameWithoutExtension(folder)
@@ -359,7 +359,7 @@ Partial Public Class frmMain
     Private Sub OnCommandCompleted()
         ' フィルタ終了: 進捗の監視を止めて出力フォルダの画像を表示する
         StopProgressTimer()
-        LoadPreviewFolder(CurrentInputPath)
+        LoadPreviewFolder(FilterOutputFolder)
     End Sub
 
     ''' <summary>execute command and wait</summary>
@@ -384,16 +384,16 @@ Partial Public Class frmMain
 
     End Sub
 
-    Private Sub OnBackgroundIdle()
+    Private Sub StartProgressTimer()
         ' フィルタ実行中、出力フォルダのファイル数を 0.5 秒ごとに進捗バーへ反映する
         PrgExec.Maximum = ImageFileList.Count
-        _analysisTimer = New System.Threading.Timer(AddressOf UpdateProgressFromFolder, Nothing, 0, 500)
+        _filterProgressTimer = New System.Threading.Timer(AddressOf UpdateProgressFromFolder, Nothing, 0, 500)
     End Sub
 
     Private Sub StopProgressTimer()
         ' Passing -1 for both due time and period stops the timer without disposing it, so Change
-        ' can start it again. _analysisTimer must be created before this is called.
-        _analysisTimer.Change(-1, -1)
+        ' can start it again. _filterProgressTimer must be created before this is called.
+        _filterProgressTimer.Change(-1, -1)
     End Sub
     ''' <summary>
     ''' change image
@@ -408,18 +408,18 @@ Partial Public Class frmMain
             ShowOverlayImage(CStr(ClassFilePaths(ImageTrackBar2.Value - 1)))
         End If
 
-        If BranchResultList.Count >= ImageTrackBar2.Value AndAlso ImageTrackBar2.Value >= 1 Then
-            ShowPreviewImage(CStr(BranchResultList(ImageTrackBar2.Value - 1)))
+        If PreprocessedFileList.Count >= ImageTrackBar2.Value AndAlso ImageTrackBar2.Value >= 1 Then
+            ShowPreviewImage(CStr(PreprocessedFileList(ImageTrackBar2.Value - 1)))
         End If
 
     End Sub
 
     ''' <summary>change gamma value</summary>
-    Private Sub OnRateSliderScroll(ByVal sender As Object, ByVal e As EventArgs) Handles GammaTrackBar2.Scroll
+    Private Sub OnGammaSliderScroll(ByVal sender As Object, ByVal e As EventArgs) Handles GammaTrackBar2.Scroll
 
         ' The gamma track bar holds gamma times ten, so a value of 13 shows as "1.3" and the 0 to
         ' 20 range covers gamma 0.0 to 2.0.
-        GammaBox.Text = CStr(Integer.Parse(CStr(GammaTrackBar2.Value)) / 10.0)
+        GammaBox.Text = CStr(GammaTrackBar2.Value / 10.0)
         ShowImage(ImageTrackBar2.Value - 1, False)
 
     End Sub
@@ -473,10 +473,10 @@ Partial Public Class frmMain
 
     End Sub
 
-    Private Sub OnFolderLoaded(ByVal folderPath As String, ByVal flag As Boolean)
+    Private Sub ShowFilterPreview(ByVal imagePath As String, ByVal flag As Boolean)
         ' プレビュー: 選択中のフィルタを入力フォルダに実行し、表示中の画像と同じ名前の出力画像を表示する
         RunCommandAndWait(CboFilter2.SelectedValue, """" & InputFolderBox.Text & """")
-        ShowSingleImage(InputFolderBox.Text & "_out\" & IO.Path.GetFileName(folderPath))
+        ShowSingleImage(InputFolderBox.Text & "_out\" & IO.Path.GetFileName(imagePath))
     End Sub
 
     ''' <summary>image show(sample folder)</summary>
@@ -515,9 +515,8 @@ Partial Public Class frmMain
     Private Sub ShowOverlayImage(ByVal filePath As String)
 
         Try
-            Dim imagePath = filePath
-            If IO.File.Exists(imagePath) Then
-                Dim baseImage As Image = clsImageControl.createImage(imagePath)
+            If IO.File.Exists(filePath) Then
+                Dim baseImage As Image = clsImageControl.createImage(filePath)
                 IscOutTws.showImage(baseImage)
 
                 'overlay
@@ -525,7 +524,7 @@ Partial Public Class frmMain
                 ' The overlay comes from the preprocessed list or from the input list, at the same
                 ' slider position as the base image.
                 If RbnOverrayPreprocess.Checked Then
-                    overlayImage = LoadImageFromFile(BranchResultList.Item(ImageTrackBar2.Value - 1))
+                    overlayImage = LoadImageFromFile(PreprocessedFileList.Item(ImageTrackBar2.Value - 1))
                 Else
                     overlayImage = LoadImageFromFile(ImageFileList.Item(ImageTrackBar2.Value - 1))
                 End If
@@ -549,9 +548,7 @@ Partial Public Class frmMain
         ' The image keeps reading its stream while it is drawn, so it gets an in-memory copy of the
         ' file; the file itself is closed at once, also when decoding fails.
         Dim stream As New System.IO.MemoryStream(System.IO.File.ReadAllBytes(filePath))
-        Dim img As Image = Image.FromStream(stream)
-
-        Return img
+        Return Image.FromStream(stream)
 
     End Function
 
@@ -561,8 +558,7 @@ Partial Public Class frmMain
     Private Function GetFileNameWithExtension(ByVal filePath As String) As String
 
         ' Gives the file name with its extension and no folder part.
-        Dim fileName As String = System.IO.Path.GetFileNameWithoutExtension(filePath) & System.IO.Path.GetExtension(filePath)
-        Return fileName
+        Return System.IO.Path.GetFileNameWithoutExtension(filePath) & System.IO.Path.GetExtension(filePath)
     End Function
 
 #End Region
@@ -584,7 +580,7 @@ Partial Public Class frmMain
         GammaTrackBar2.Value = 10
         GammaTrackBar2.SmallChange = 1
         ' "1" matches the track bar value of 10.
-        GammaBox.Text = CStr(1)
+        GammaBox.Text = "1"
 
         WindowCenterTrackBar2.Minimum = 0
         WindowCenterTrackBar2.Maximum = 255
@@ -607,13 +603,13 @@ Partial Public Class frmMain
 
     ''' <summary>
     ''' This runs as a thread pool timer callback, so the bar is updated through Invoke. Progress is
-    ''' the number of files now in CurrentInputPath, and nothing happens while _isAnalyzing is set.
+    ''' the number of files now in FilterOutputFolder, and nothing happens while _progressPaused is set.
     ''' </summary>
     Private Sub UpdateProgressFromFolder(ByVal state As Object)
 
-        If _isAnalyzing Then Exit Sub
+        If _progressPaused Then Exit Sub
 
-        Dim folderPath As String = CurrentInputPath
+        Dim folderPath As String = FilterOutputFolder
         If Not System.IO.Directory.Exists(folderPath) Then
             Exit Sub
         End If
@@ -654,7 +650,7 @@ Partial Public Class frmMain
         End If
         ' Resetting the text raises TextChanged again; the reset value is always in range, so the
         ' second pass stops.
-        GammaBox.Text = CStr(Integer.Parse(CStr(GammaTrackBar2.Value)) / 10.0)
+        GammaBox.Text = CStr(GammaTrackBar2.Value / 10.0)
 
     End Sub
 

@@ -90,7 +90,7 @@ Partial Public Class frmMain
                 LoadOverlayFiles()
 
                 'バグ修正用のGraph再描画処理追加
-                ShowPreviewImage(CStr(BranchResultList(ImageTrackBar2.Value - 1)))
+                ShowPreviewImage(CStr(PreprocessedFileList(ImageTrackBar2.Value - 1)))
                 ShowOverlayImage(CStr(ClassFilePaths(ImageTrackBar2.Value - 1)))
             End If
 
@@ -261,7 +261,7 @@ Partial Public Class frmMain
 
     ''' <summary>
     ''' Blank folder and macro fields fall back to the Default values, and the TWS output folders
-    ''' fall back to ClassifierFilePath. The file is written as UTF-8 without a byte order mark and
+    ''' fall back to DefaultTwsOutput. The file is written as UTF-8 without a byte order mark and
     ''' replaces any existing file. Any exception is shown, and the file may be left unwritten.
     ''' </summary>
     Public Sub SaveParameterSettings(ByVal filepath As String, Optional blnCopySettings As Boolean = False, Optional SampleName As String = "")
@@ -309,7 +309,7 @@ Partial Public Class frmMain
                 If TwsOutputFolderBox.Text <> "" Then
                     .TWSOutput = TwsOutputFolderBox.Text
                 Else
-                    .TWSOutput = ClassifierFilePath
+                    .TWSOutput = DefaultTwsOutput
                 End If
 
                 .TWSClassifier = ClassifierComboBox2.Text
@@ -513,7 +513,7 @@ Partial Public Class frmMain
                 If TxtAllOutputFolderTws.Text <> "" Then
                     .AllTWSOutput = TxtAllOutputFolderTws.Text
                 Else
-                    .AllTWSOutput = ClassifierFilePath
+                    .AllTWSOutput = DefaultTwsOutput
                 End If
 
                 'AllUseAvizo92
@@ -767,18 +767,18 @@ Partial Public Class frmMain
         '各種パスの既定値
         DefaultInputFolder = AppHelpers.CdefInputImageFolder
         DefaultPreprocessOutput = AppHelpers.AppDirectory & "\" & TempAnalyzeFolder
-        ClassifierFilePath = AppHelpers.AppDirectory & "\temp\" & AnalyzeImageFolder
+        DefaultTwsOutput = AppHelpers.AppDirectory & "\temp\" & AnalyzeImageFolder
         DefaultCraftItOutput1 = AppHelpers.AppDirectory & "\temp\" & AnalyzeFukusoImageFolder
         DefaultCraftItOutput2 = DefaultCraftItOutput1
         DefaultPreprocessMacro = ""
 
         '試料一覧を作り、最初の試料の設定を読み込む(一覧の作成中は設定の保存・読込をしない)
-        Me._isDebugMode = True
+        Me._isLoadingSampleList = True
         PopulateFolderCombo()
         If CboSampleName.Items.Count > 0 Then CboSampleName.SelectedIndex = 0
-        Me._isDebugMode = False
+        Me._isLoadingSampleList = False
         If CboSampleName.Items.Count > 0 Then OnSampleChanged(Nothing, Nothing)
-        Me._isRunning = True
+        Me._saveOnSampleChange = True
 
         LoadInitialSettings()
     End Sub

@@ -174,12 +174,12 @@ Partial Public Class frmMain
                 MessageBoxButtons.OK, MessageBoxIcon.Error)
             Exit Sub
         End If
-        Me.AllSummaryPath = Me.TxtAllTargetDataFilePath.Text
-        Me.TargetDataFilePathTextBox.Text = Me.AllSummaryPath
+        Me.CharacteristicCurveFilePath = Me.TxtAllTargetDataFilePath.Text
+        Me.TargetDataFilePathTextBox.Text = Me.CharacteristicCurveFilePath
         ' Putting the caret at the end keeps the file name part of a long path visible.
         Me.TargetDataFilePathTextBox.SelectionStart = Me.TargetDataFilePathTextBox.Text.Length
-        Me.GasTargetDataPath = Me.TxtAllPredictModelFilePath.Text
-        Me.PredictModelFilePathTextBox.Text = Me.GasTargetDataPath
+        Me.PredictModelFilePath = Me.TxtAllPredictModelFilePath.Text
+        Me.PredictModelFilePathTextBox.Text = Me.PredictModelFilePath
         Me.PredictModelFilePathTextBox.SelectionStart = Me.PredictModelFilePathTextBox.Text.Length
 
         Dim predictModelFileRead As New PredictModelFileRead
@@ -187,19 +187,19 @@ Partial Public Class frmMain
         ' Bounds (10, 2) give indexes 0 to 10 by 0 to 2, so rows 1 to 10 can be addressed as
         ' UpdateParameterInputs expects.
         Dim strVariableRanges(10, 2) As String
-        predictModelFileRead.GetTrainingDataVariableRanges(Me.GasTargetDataPath, Me._inputVariableCount, strOutputNumber, strVariableRanges)
+        predictModelFileRead.GetTrainingDataVariableRanges(Me.PredictModelFilePath, Me._inputVariableCount, strOutputNumber, strVariableRanges)
         Me.ApplyVariableRanges(strVariableRanges)
-        ' An AllPreprocessPath of "0" selects the same reduced axis count as the reduced-range
+        ' A TargetSettingMode of "0" selects the same reduced axis count as the reduced-range
         ' radio button.
-        If Me.AllPreprocessPath = "0" Then
+        If Me.TargetSettingMode = "0" Then
             Me.UpdateParameterInputs(Me._inputVariableCount - 1)
         Else
             Me.UpdateParameterInputs(Me._inputVariableCount)
         End If
         ' The initial parameters are recorded only after the paths, the variable count and the
         ' ranges have all been applied.
-        _initialParameters.SetInitialCharacteristicCurveFilePath(Me.AllSummaryPath)
-        _initialParameters.SetInitialPredictModelFilePath(Me.GasTargetDataPath)
+        _initialParameters.SetInitialCharacteristicCurveFilePath(Me.CharacteristicCurveFilePath)
+        _initialParameters.SetInitialPredictModelFilePath(Me.PredictModelFilePath)
         _initialParameters.SetInitialPredictModelInputVariableNumber(CStr(Me._inputVariableCount))
         _initialParameters.SetInitialVariableRanges(Me._variableRanges)
     End Sub
@@ -253,15 +253,15 @@ Partial Public Class frmMain
     ''' <param name="e"></param>
     ''' <remarks></remarks>
     Private Sub OnSampleChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CboSampleName.SelectedIndexChanged
-        ' While _isDebugMode is True, no settings are saved or loaded. This lets the combo be
+        ' While _isLoadingSampleList is True, no settings are saved or loaded. This lets the combo be
         ' filled without triggering sample switches.
-        If Me._isDebugMode = False Then
+        If Me._isLoadingSampleList = False Then
             '前の試料の設定値を保存
-            If Me._isRunning = True Then
-                ' LogText still holds the previously selected sample name, because it is updated
+            If Me._saveOnSampleChange = True Then
+                ' LastSampleName still holds the previously selected sample name, because it is updated
                 ' only at the end of this handler. This saves the old sample's settings before the
                 ' new sample's settings are read.
-                Call SaveParameterSettings(AppHelpers.GetSampleDirectory(Me.LogText) & "\MIPHA_settings.config", False, "")
+                Call SaveParameterSettings(AppHelpers.GetSampleDirectory(Me.LastSampleName) & "\MIPHA_settings.config", False, "")
             End If
 
             Call ReadParameterSettings(AppHelpers.GetSampleDirectory(CboSampleName.Text) & "\MIPHA_settings.config")
@@ -269,8 +269,8 @@ Partial Public Class frmMain
             Call ResetResultViews()
         End If
 
-        ' This runs even when loading is suppressed, so LogText always follows the combo text.
-        Me.LogText = CboSampleName.Text
+        ' This runs even when loading is suppressed, so LastSampleName always follows the combo text.
+        Me.LastSampleName = CboSampleName.Text
 
     End Sub
 
@@ -322,7 +322,7 @@ Partial Public Class frmMain
             Dim listDatas As New ArrayList
             ' Filling the combo can raise SelectedIndexChanged, and this flag keeps that event
             ' from saving or loading settings.
-            Me._isDebugMode = True
+            Me._isLoadingSampleList = True
             addData.Add("combo_cd", AppHelpers.GetSampleDirectory(input_sample_name))
             addData.Add("combo_text", input_sample_name)
             listDatas.Add(addData)
@@ -332,19 +332,19 @@ Partial Public Class frmMain
             Else
                 AppHelpers.AddComboBox(CboSampleName, listDatas)
             End If
-            Me._isDebugMode = False
+            Me._isLoadingSampleList = False
 
             ' With a single item there is no previous sample, so the handler is called directly
-            ' with _isRunning False and nothing is saved. Otherwise, setting Text selects the new
+            ' with _saveOnSampleChange False and nothing is saved. Otherwise, setting Text selects the new
             ' item, and the raised event saves the previous sample first.
             If CboSampleName.Items.Count = 1 Then
-                Me._isRunning = False
+                Me._saveOnSampleChange = False
                 OnSampleChanged(Nothing, Nothing)
             Else
                 CboSampleName.Text = input_sample_name
             End If
             ' From here on, every sample switch saves the settings of the sample being left.
-            Me._isRunning = True
+            Me._saveOnSampleChange = True
         End If
 
         '後処理

@@ -62,7 +62,7 @@ Partial Public Class frmMain
     ''' </summary>
     Private Const AllClasses2d3dBranchFileName As String = "AllClasses2d3d.branch.csv"
 
-    Private CurrentInputPath As String
+    Private FilterOutputFolder As String
 
     '各種パス
 
@@ -70,45 +70,45 @@ Partial Public Class frmMain
     Private DefaultCraftItOutput1 As String
     Private DefaultCraftItOutput2 As String
     Private DefaultPreprocessOutput As String
-    Private ClassifierFilePath As String
+    Private DefaultTwsOutput As String
     Private DefaultPreprocessMacro As String
-    Private CurrentImagePath As String
+    Private JobId As String
     ''' <summary>
     ''' Code running on this thread must not touch form controls directly. Use Invoke or BeginInvoke
     ''' on the form to reach the UI thread.
     ''' </summary>
-    Private _analysisThread As System.Threading.Thread
+    Private _filterThread As System.Threading.Thread
     ''' <summary>
     ''' System.Threading.Timer callbacks run on thread-pool threads, not the UI thread. Any control
     ''' touched from the callback has to be reached through Invoke or BeginInvoke. This field also
     ''' keeps the timer referenced; a Threading.Timer with no live reference can be
     ''' garbage-collected and stop firing.
     ''' </summary>
-    Private _analysisTimer As System.Threading.Timer
-    Private JobIdText As String
+    Private _filterProgressTimer As System.Threading.Timer
+    Private PreprocessMacroText As String
     ''' <summary>
     ''' Starts at zero. With ImageCountTotal it gives progress as ProcessedImageCount /
     ''' ImageCountTotal, for example 3 of 12 is 0.25.
     ''' </summary>
     Private ProcessedImageCount As Integer
-    Private LogText As String
-    Private SkeletonClassNumber As Integer
-    Private AllPreprocessPath As String
-    Private AllSummaryPath As String
-    Private AllPredictionModelPath As String
-    Private GasPredictionModelPath As String
-    Private GasTargetDataPath As String
+    Private LastSampleName As String
+    Private PredictResultCode As Integer
+    Private TargetSettingMode As String
+    Private CharacteristicCurveFilePath As String
+    Private CharacteristicValueSettingMode As String
+    Private NormalizedEvaluationFlag As String
+    Private PredictModelFilePath As String
     ''' <summary>
     ''' Zero until set. Any loop bounded by this count does nothing for zero.
     ''' </summary>
     Private _inputVariableCount As Integer
     ''' <summary>
-    ''' An Integer generation limit. Zero or a negative value gives a search loop bounded by it no
-    ''' iterations.
+    ''' The number of output variables of the PREDICT model. Only 2 asks for a second target
+    ''' value and the fitness factors.
     ''' </summary>
-    Private GasMaxGeneration As Integer
-    Private GasResultPath As String
-    Private GasSearchLogPath As String
+    Private OutputVariableNumber As Integer
+    Private PopulationSize As String
+    Private MaxGenerationNumber As String
     ''' <summary>
     ''' Rates are kept as text. With Option Strict Off, an implicit conversion to Double uses the
     ''' current culture. "0.5" parses as one half under a culture with a dot decimal separator, but
@@ -124,7 +124,7 @@ Partial Public Class frmMain
     Private AutoOpenResultFileFlag As String
 
     '逆解析用
-    Private GasStatusMessage As String
+    Private GasResultFilePath As String
 
     'Windows フォーム デザイナーで必要です。
     Private _components As System.ComponentModel.IContainer
@@ -626,7 +626,7 @@ Partial Public Class frmMain
     Friend WithEvents Check3dStandardDeviation As System.Windows.Forms.CheckBox
     Friend WithEvents Check3dAverage As System.Windows.Forms.CheckBox
     ''' <summary>
-    ''' Value is a Decimal. Converting it to an Integer such as SkeletonClassNumber rounds half to
+    ''' Value is a Decimal. Converting it to an Integer rounds half to
     ''' even under Option Strict Off.
     ''' </summary>
     Friend WithEvents SkelClassNumberUpDown As System.Windows.Forms.NumericUpDown
