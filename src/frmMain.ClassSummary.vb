@@ -294,7 +294,7 @@ Partial Public Class frmMain
     ''' Loads the chosen macro text into the single preprocessing box. The dialog only returns
     ''' existing files.
     ''' </summary>
-    Private Sub BrowseTextFileClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnImportMacro.Click
+    Private Sub ImportMacroClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnImportMacro.Click
         Dim openDialog As OpenFileDialog
         openDialog = New OpenFileDialog()
 
@@ -317,7 +317,7 @@ Partial Public Class frmMain
     ''' Same as the single-macro import, but fills the all-images preprocessing box and passes its
     ''' label.
     ''' </summary>
-    Private Sub BrowseTextFileWithLabelClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnAllImportMacro.Click
+    Private Sub ImportAllMacroClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnAllImportMacro.Click
         Dim openDialog As OpenFileDialog
         openDialog = New OpenFileDialog()
 
@@ -353,7 +353,7 @@ Partial Public Class frmMain
     ''' Rejects an output folder equal to the input folder. This is an exact string comparison of
     ''' the two paths.
     ''' </summary>
-    Private Sub SelectInputFolderClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnOutDialogPreprocess.Click
+    Private Sub BrowseOutputFolderPreprocess(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnOutDialogPreprocess.Click
         ' An empty output box is filled with the default preprocessing output before the folder
         ' dialog opens, so the dialog starts there.
         If TxtOutputFolderPreprocess.Text = "" Then
@@ -470,7 +470,7 @@ Partial Public Class frmMain
         PreprocessRadio3d.Checked = True
     End Sub
 
-    Private Sub ShowPreviousImageClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles OverlayTrackBar.Scroll
+    Private Sub OverlayTrackBar_Scroll(ByVal sender As Object, ByVal e As System.EventArgs) Handles OverlayTrackBar.Scroll
         ' The guard keeps the 1-based trackbar value within the list size before it is turned into
         ' a 0-based index.
         If ClassFilePaths.Count >= ImageTrackBar2.Value AndAlso ImageTrackBar2.Value >= 1 Then
