@@ -25,7 +25,7 @@ Partial Public Class frmMain
     ''' <summary>
     ''' 留意点　2次元画像生成(TWS 領域抽出)
     ''' </summary>
-    Private Sub RunButton_Click(ByVal sender As Object, ByVal e As EventArgs) Handles RunTwsClassifyButton2.Click
+    Private Sub RunTwsClassify_Click(ByVal sender As Object, ByVal e As EventArgs) Handles RunTwsClassifyButton2.Click
         Try
 
             If Not AppHelpers.IsValidFolder(InputFolderBox.Text) Then
@@ -96,7 +96,7 @@ Partial Public Class frmMain
 
             StatusMessageLabel.Text = ""
 
-            ' Checking TwsRadioButton2 fires OnCheckedChangedPanel, which enables ClassComboBox2
+            ' Checking TwsRadioButton2 fires TwsRadioButton2_CheckedChanged, which enables ClassComboBox2
             ' and shows GridPanel2.
             TwsRadioButton2.Checked = True
             TwsRadio3d.Checked = True
@@ -199,7 +199,7 @@ Partial Public Class frmMain
     End Sub
 
 
-    Private Sub OnCheckedChangedPanel(ByVal sender As Object, ByVal e As EventArgs) Handles TwsRadioButton2.CheckedChanged
+    Private Sub TwsRadioButton2_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles TwsRadioButton2.CheckedChanged
         ClassComboBox2.Enabled = TwsRadioButton2.Checked
         SetPanelVisible(TwsRadioButton2.Checked)
     End Sub
@@ -208,7 +208,7 @@ Partial Public Class frmMain
     ''' This keys off TwsRadioButton2, not CraftItRadioButton, so a change of the CraftIt choice recomputes
     ''' the TWS state.
     ''' </summary>
-    Private Sub OnCheckedChangedAnalysis(ByVal sender As Object, ByVal e As EventArgs) Handles CraftItRadioButton.CheckedChanged
+    Private Sub CraftItRadioButton_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles CraftItRadioButton.CheckedChanged
         ClassComboBox2.Enabled = TwsRadioButton2.Checked
         SetPanelVisible(TwsRadioButton2.Checked)
     End Sub
@@ -217,7 +217,7 @@ Partial Public Class frmMain
     ''' GridPanel2 is also set by the two handlers above. Whichever CheckedChanged event fires last
     ''' decides its visibility.
     ''' </summary>
-    Private Sub OnCheckedChangedOptions(ByVal sender As Object, ByVal e As EventArgs) Handles RbnPreprocess.CheckedChanged
+    Private Sub RbnPreprocess_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles RbnPreprocess.CheckedChanged
         SetPanelVisible(RbnPreprocess.Checked)
     End Sub
 
@@ -229,7 +229,7 @@ Partial Public Class frmMain
         End If
     End Sub
 
-    Private Sub RefreshResults_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub RefreshClassifiers_Click(ByVal sender As Object, ByVal e As EventArgs)
         LoadClassifierModels()
     End Sub
 
