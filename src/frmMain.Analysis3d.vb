@@ -9,7 +9,7 @@ Imports Microsoft.VisualBasic.FileIO.FileSystem
 
 Partial Public Class frmMain
 
-    Private Sub RunButtonClick(sender As System.Object, e As System.EventArgs) Handles Analyze3dButton.Click
+    Private Sub Run3dAnalysisClick(sender As System.Object, e As System.EventArgs) Handles Analyze3dButton.Click
 
         ' This check comes first so nothing is deleted when the output folder is invalid.
         If Not System.IO.Directory.Exists(TxtAnalyzeCsvOutputFolder3d.Text) Then

@@ -4,7 +4,7 @@ Imports System.Threading
 Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
 
-    Private Sub OnFirstFolderTimerTick(ByVal sender As Object, ByVal e As System.EventArgs) Handles TimAnalyze3d.Tick
+    Private Sub TimAnalyze3d_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles TimAnalyze3d.Tick
 
         If _analysisDone2 = True Then
             Dim summaryPath As String = Path.Combine(TxtAnalyzeCsvOutputFolder.Text, "AllClasses2d.csv")
@@ -29,7 +29,7 @@ Partial Public Class frmMain
 
     End Sub
 
-    Private Sub OnSecondFolderTimerTick(ByVal sender As Object, ByVal e As System.EventArgs) Handles TimAllAnalyze3d.Tick
+    Private Sub TimAllAnalyze3d_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles TimAllAnalyze3d.Tick
 
         If _analysisDone2 = True Then
             Dim summaryPath As String = Path.Combine(TxtAllAnalyzeCsvOutputFolder.Text, "AllClasses2d.csv")

@@ -113,7 +113,7 @@ Public Class FrmMainMembersTests
             form.CurvatureCheck.Checked = False
             ' The single 3D run's timer tick, once the MaterialStatistics file is there.
             GetType(frmMain).GetField("_analysisDone2", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(form, True)
-            Assert.Empty(CloseDialogsWhile(form, Sub() CallPrivate(form, "OnFirstFolderTimerTick", form.TimAnalyze3d, EventArgs.Empty)))
+            Assert.Empty(CloseDialogsWhile(form, Sub() CallPrivate(form, "TimAnalyze3d_Tick", form.TimAnalyze3d, EventArgs.Empty)))
         End Using
         Dim lines() As String = System.IO.File.ReadAllLines(Path.Combine(folder, "AllClasses2d3d.csv"), sjis)
         Assert.Equal(7, lines.Length)

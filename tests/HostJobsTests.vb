@@ -103,7 +103,7 @@ Public Class HostJobsTests
                 If File.Exists(statistics) Then Exit For
                 Threading.Thread.Sleep(200)
             Next
-            CallPrivate(f, "OnFirstFolderTimerTick", f.TimAnalyze3d, EventArgs.Empty)
+            CallPrivate(f, "TimAnalyze3d_Tick", f.TimAnalyze3d, EventArgs.Empty)
 
             ' 26-connected components and voxels per class: 1 of 127 (the centre pixel of the ring joins through
             ' slice 2), 4 of 21 (the two 2 x 2 blocks touch across slices), 4 of 12; of 160 voxels in all.
