@@ -447,16 +447,16 @@ Partial Public Class frmMain
         End If
         RecalculateScaledSizesShort(sender, e)
         IscOutForcedPreprocess.clearImage()
-        Dim singlePartScriptFolder As String = ""
-        Dim singlePartFilter As String = ""
-        Dim singlePardID As String = ""
-        singlePartFilter = AppHelpers.FindFileInFolder(InputFolderBox.Text, "*.*")
+        Dim macroName As String = ""
+        Dim imagePath As String = ""
+        Dim resultsPath As String = ""
+        imagePath = AppHelpers.FindFileInFolder(InputFolderBox.Text, "*.*")
         StatusMessageLabel.Text = "Fijiによる画像処理中です。"
-        singlePartScriptFolder = WritePreprocessMacro(singlePartFilter, TxtOutputFolderPreprocess.Text)
-        ' An empty folder path from WritePreprocessMacro means nothing is run and no preview is
+        macroName = WritePreprocessMacro(imagePath, TxtOutputFolderPreprocess.Text)
+        ' An empty macro name from WritePreprocessMacro means nothing is run and no preview is
         ' shown. The status is still cleared and the radio buttons are still set below.
-        If singlePartScriptFolder.Length > 0 Then
-            RunAnalysisMacroAndLoad(singlePartScriptFolder, singlePardID, TwsOutputFolderBox.Text, Nothing)
+        If macroName.Length > 0 Then
+            RunAnalysisMacroAndLoad(macroName, resultsPath, TwsOutputFolderBox.Text, Nothing)
 
             LoadOverlayFiles()
             ' The preview indexes BranchResultList after LoadOverlayFiles has run, using the

@@ -63,28 +63,28 @@ Partial Public Class frmMain
                 System.IO.Directory.CreateDirectory(AppHelpers.GetPreprocessFolder(CboSampleName.Text))
             End If
 
-            Dim output As String = ""
+            Dim macroName As String = ""
 
-            ' tmpbbb is never assigned and is passed empty to RunAnalysisMacroAndLoad.
-            Dim tmpaaa As String = ""
-            Dim tmpbbb As String = ""
+            ' resultsPath is never assigned and is passed empty to RunAnalysisMacroAndLoad.
+            Dim imagePath As String = ""
+            Dim resultsPath As String = ""
 
-            Dim tmp2dclass As String = ""
+            Dim classifierPath As String = ""
 
-            tmpaaa = AppHelpers.BuildFileMask(InputFolderBox.Text, "*.*")
+            imagePath = AppHelpers.BuildFileMask(InputFolderBox.Text, "*.*")
 
             ' With an empty classifier selection, this resolves to the classifier folder itself.
-            tmp2dclass = AppHelpers.AppFolder & "\classifier\" & Trim(ClassifierComboBox2.Text)
+            classifierPath = AppHelpers.AppFolder & "\classifier\" & Trim(ClassifierComboBox2.Text)
             StatusMessageLabel.Text = "TWSによる領域抽出中です。"
 
             'TWS の分類器で領域抽出をする。
-            output = WriteClassifyMacro(tmpaaa, TwsOutputFolderBox.Text, tmp2dclass, TxtPreprocess.Text, AppHelpers.GetPreprocessFolder(CboSampleName.Text))
+            macroName = WriteClassifyMacro(imagePath, TwsOutputFolderBox.Text, classifierPath, TxtPreprocess.Text, AppHelpers.GetPreprocessFolder(CboSampleName.Text))
 
             ' An empty result from WriteClassifyMacro skips loading and the preview redraw. The
             ' status label and radio buttons below are still reset.
-            If output.Length > 0 Then
+            If macroName.Length > 0 Then
                 '分類した情報をcsvに記載します
-                RunAnalysisMacroAndLoad(output, tmpbbb, TwsOutputFolderBox.Text, Nothing)
+                RunAnalysisMacroAndLoad(macroName, resultsPath, TwsOutputFolderBox.Text, Nothing)
 
                 'グラフをリセットする。
                 LoadOverlayFiles()
