@@ -162,19 +162,19 @@ Partial Public Class frmMain
         If blnShowDialogue AndAlso sfd.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
             Console.WriteLine(sfd.FileName)
             'OKボタンがクリックされたとき、選択されたファイル名を表示する
-            Dim sw4581 As New IO.StreamWriter(sfd.FileName, False, System.Text.Encoding.GetEncoding("SHIFT-JIS"))
+            Dim sw As New IO.StreamWriter(sfd.FileName, False, System.Text.Encoding.GetEncoding("SHIFT-JIS"))
 
             For i = 0 To grid.Rows.Count - 1
                 For j = 0 To grid.Columns.Count - 1
                     Dim sVal As String = ""
                     If (grid.Rows(i).Cells(j).Value IsNot Nothing) Then sVal = (grid.Rows(i).Cells(j).Value.ToString)
                     If (j < grid.Columns.Count - 1) Then sVal &= ","
-                    sw4581.Write(sVal)
+                    sw.Write(sVal)
                 Next
-                sw4581.Write(vbCrLf)
+                sw.Write(vbCrLf)
             Next
 
-            sw4581.Close()
+            sw.Close()
 
         ElseIf Not blnShowDialogue Then
 
@@ -818,13 +818,13 @@ Partial Public Class frmMain
                     ' wildcard writes each matching part file in turn into one output, in the
                     ' order cmd lists them. The total folder must already exist, or the redirect
                     ' fails.
-                    Dim dest As String = myDriveRoot &
+                    Dim commandLine As String = myDriveRoot &
                     "&& cd """ & AppHelpers.AppFolder & "\WorkingDir"" " &
                     "&& type *_respart.csv > """ & AppHelpers.AppFolder & "\WorkingDir\total\allres.csv"""
 
                     ' /c makes cmd exit when the command finishes, which is what lets WaitForExit
                     ' return.
-                    myProcess.StartInfo.Arguments = "/c " & dest
+                    myProcess.StartInfo.Arguments = "/c " & commandLine
                     myProcess.Start()
 
                     myProcess.WaitForExit()
@@ -860,11 +860,11 @@ Partial Public Class frmMain
                     myProcess.StartInfo.CreateNoWindow = True
 
                     Dim myDriveRoot As String = System.IO.Path.GetPathRoot(AppHelpers.AppFolder & "\WorkingDir").TrimEnd("\"c)
-                    Dim dest As String = myDriveRoot &
+                    Dim commandLine As String = myDriveRoot &
                     "&& cd """ & AppHelpers.AppFolder & "\WorkingDir"" " &
                     "&& type *_sumpart.csv_out > """ & AppHelpers.AppFolder & "\WorkingDir\total\allsum2d.csv"""
 
-                    myProcess.StartInfo.Arguments = "/c " & dest
+                    myProcess.StartInfo.Arguments = "/c " & commandLine
                     myProcess.Start()
 
                     myProcess.WaitForExit()
@@ -915,11 +915,11 @@ Partial Public Class frmMain
                     myProcess.StartInfo.CreateNoWindow = True
 
                     Dim myDriveRoot As String = System.IO.Path.GetPathRoot(AppHelpers.AppFolder & "\WorkingDir").TrimEnd("\"c)
-                    Dim dest As String = myDriveRoot &
+                    Dim commandLine As String = myDriveRoot &
                     "&& cd """ & AppHelpers.AppFolder & "\WorkingDir"" " &
                     "&& type *_respart.csv > """ & AppHelpers.AppFolder & "\WorkingDir\total\allres.csv"""
 
-                    myProcess.StartInfo.Arguments = "/c " & dest
+                    myProcess.StartInfo.Arguments = "/c " & commandLine
                     myProcess.Start()
 
                     myProcess.WaitForExit()
@@ -956,11 +956,11 @@ Partial Public Class frmMain
                     myProcess.StartInfo.CreateNoWindow = True
 
                     Dim myDriveRoot As String = System.IO.Path.GetPathRoot(AppHelpers.AppFolder & "\WorkingDir").TrimEnd("\"c)
-                    Dim dest As String = myDriveRoot &
+                    Dim commandLine As String = myDriveRoot &
                     "&& cd """ & AppHelpers.AppFolder & "\WorkingDir"" " &
                     "&& type *_sumpart.csv_out > """ & AppHelpers.AppFolder & "\WorkingDir\total\allsum2d.csv"""
 
-                    myProcess.StartInfo.Arguments = "/c " & dest
+                    myProcess.StartInfo.Arguments = "/c " & commandLine
                     myProcess.Start()
 
                     myProcess.WaitForExit()
@@ -989,12 +989,12 @@ Partial Public Class frmMain
     ''' <summary>
     ''' 2次元の解析結果のレイアウト
     ''' </summary>
-    ''' <param name="filepath"></param>
-    Private Sub WriteSummaryTemplate(ByVal filepath As String)
+    ''' <param name="folderPath"></param>
+    Private Sub WriteSummaryTemplate(ByVal folderPath As String)
         Try
             ' Overwrites AllClasses2d.csv in the given folder. The header has Japanese column
             ' names and is written in Shift-JIS, like the other CSV files here.
-            Dim data As New StreamWriter(Path.Combine(filepath, "AllClasses2d.csv"), False,
+            Dim data As New StreamWriter(Path.Combine(folderPath, "AllClasses2d.csv"), False,
                 System.Text.Encoding.GetEncoding("shift_jis"))
 
 
