@@ -20,7 +20,7 @@ Partial Public Class frmMain
         System.Threading.Thread.Sleep(500)
 
         Dim classCountCol As Integer
-        Dim totalAreaCol As Integer, avearageAreaCol As Integer
+        Dim totalAreaCol As Integer, averageAreaCol As Integer
         Dim averageCircCol As Integer, averageSolidityCol As Integer
         Dim majorCol As Integer, minorCol As Integer, angleCol As Integer
         Dim feretCol As Integer, feretAngleCol As Integer, minFeretCol As Integer
@@ -31,7 +31,7 @@ Partial Public Class frmMain
             For classIndex = 1 To 6
                 'foreach class, create a list to store massive 2d characteristics
                 Dim totalSingleClassTable As New Hashtable
-                Dim totalSingleClassColums As Integer = 0
+                Dim totalSingleClassRows As Integer = 0
                 Dim averageAreaList As New List(Of Double)
                 Dim averageCircList As New List(Of Double)
                 Dim averageSolidList As New List(Of Double)
@@ -47,15 +47,15 @@ Partial Public Class frmMain
                 ' Each class 1 to 6 must have its part file in WorkingDir. A missing or unreadable
                 ' file throws, the catch shows the message, and AllClasses2d.csv is not written
                 ' for any class.
-                Dim partFolderPath As String = AppHelpers.AppDirectory & "\WorkingDir\Class_" & classIndex & "_sumpart.csv"
+                Dim partFilePath As String = AppHelpers.AppDirectory & "\WorkingDir\Class_" & classIndex & "_sumpart.csv"
 
-                Using parsers As New TextFieldParser(partFolderPath, System.Text.Encoding.GetEncoding("Shift_JIS"))
+                Using parsers As New TextFieldParser(partFilePath, System.Text.Encoding.GetEncoding("Shift_JIS"))
                     parsers.TextFieldType = FieldType.Delimited
                     parsers.SetDelimiters(",")
                     Dim header As String() = parsers.ReadFields
                     classCountCol = FindIndexByPrefix(header, "Count")
                     totalAreaCol = FindIndexByPrefix(header, "Total Area")
-                    avearageAreaCol = FindIndexByPrefix(header, "%Area")
+                    averageAreaCol = FindIndexByPrefix(header, "%Area")
                     averageCircCol = FindIndexByPrefix(header, "Circ.")
                     averageSolidityCol = FindIndexByPrefix(header, "Solidity")
                     majorCol = FindIndexByPrefix(header, "Major")
@@ -72,8 +72,8 @@ Partial Public Class frmMain
                         If currentLine.Count > 6 Then
                             ' Index 0 counts as absent here, so a metric can never be read from the
                             ' first column of the part file, even if its header matches there.
-                            If avearageAreaCol > 0 Then
-                                AppHelpers.AddParsedValue(averageAreaList, currentLine(avearageAreaCol))
+                            If averageAreaCol > 0 Then
+                                AppHelpers.AddParsedValue(averageAreaList, currentLine(averageAreaCol))
                             End If
                             If averageCircCol > 0 Then
                                 AppHelpers.AddParsedValue(averageCircList, currentLine(averageCircCol))
@@ -105,7 +105,7 @@ Partial Public Class frmMain
                             If minFeretCol > 0 Then
                                 AppHelpers.AddParsedValue(average2dMinFeretList, currentLine(minFeretCol))
                             End If
-                            totalSingleClassColums += 1
+                            totalSingleClassRows += 1
                         End If
                     End While
                 End Using
