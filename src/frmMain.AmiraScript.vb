@@ -12,12 +12,12 @@ Partial Public Class frmMain
     ''' </summary>
     ''' <param name="filepath">画像ファイルが保存してあるフォルダパス</param>
     ''' <param name="resultFilePath">結果ファイルを保存するフォルダパス</param>
-    ''' <param name="spa">X方向のサイズ</param>
-    ''' <param name="spb">Y方向のサイズ</param>
-    ''' <param name="spc">Z方向のサイズ</param>
+    ''' <param name="sizeX">X方向のサイズ</param>
+    ''' <param name="sizeY">Y方向のサイズ</param>
+    ''' <param name="sizeZ">Z方向のサイズ</param>
     ''' <param name="Labels">ラベル数</param>
     ''' <param name="isCreateLabelData">ラベルデータ作成可否</param>
-    ''' <param name="fSmooth">スムージングのON/OFF</param>
+    ''' <param name="isNonSmoothing">スムージングのON/OFF</param>
     ''' <param name="isResultImageOnOff">画像表示設定</param>
     ''' <param name="isWaitApply">Applyボタン押下を待つか</param>
     ''' <param name="isFrameLine">境界面のみ表示設定</param>
@@ -32,9 +32,9 @@ Partial Public Class frmMain
     ''' <remarks></remarks>
     Private Function GenerateScript(ByVal filepath As String,
                                            ByVal resultFilePath As String,
-                                           ByVal spa As Double, ByVal spb As Double, ByVal spc As Double, ByVal Labels As Integer,
+                                           ByVal sizeX As Double, ByVal sizeY As Double, ByVal sizeZ As Double, ByVal Labels As Integer,
                                            ByVal isCreateLabelData As Boolean,
-                                           ByVal fSmooth As Boolean,
+                                           ByVal isNonSmoothing As Boolean,
                                            ByVal isResultImageOnOff As Boolean,
                                            ByVal isWaitApply As Boolean,
                                            ByVal isFrameLine As Boolean,
@@ -42,8 +42,8 @@ Partial Public Class frmMain
                                            ByVal isEulerNumber As Boolean, ByVal isSkeleton As Boolean, ByVal isLabelAnalysis As Boolean,
                                            ByVal isFractal As Boolean, ByVal isCurvature As Boolean) As String
 
-        Dim x1 As Double = CDbl(VoxelSizeXBox.Text)
-        Dim x2 As Double = CDbl(VoxelSizeYBox.Text)
+        Dim voxelSizeX As Double = CDbl(VoxelSizeXBox.Text)
+        Dim voxelSizeY As Double = CDbl(VoxelSizeYBox.Text)
 
         ' Returns only the file name. The file itself is under WorkingDir.
         Dim ScriptFileName As String = ""
@@ -96,9 +96,9 @@ Partial Public Class frmMain
             sw.WriteLine("set sImagefiles [lsort -dictionary $ofiles]")
             ' lindex with no index returns the whole list, so all sorted TIFFs load as one stack.
             sw.WriteLine("set imagefilestr [lindex $sImagefiles]")
-            ' spa, spb and spc are written in the invariant number format, because the Tcl command
+            ' sizeX, sizeY and sizeZ are written in the invariant number format, because the Tcl command
             ' needs a dot as the decimal separator whatever the culture.
-            sw.WriteLine("set Cmd ""load -tif +box 0 " & spa.ToString(Globalization.CultureInfo.InvariantCulture) & " 0 " & spb.ToString(Globalization.CultureInfo.InvariantCulture) & "  0 " & spc.ToString(Globalization.CultureInfo.InvariantCulture) & " +mode 2 $imagefilestr""")
+            sw.WriteLine("set Cmd ""load -tif +box 0 " & sizeX.ToString(Globalization.CultureInfo.InvariantCulture) & " 0 " & sizeY.ToString(Globalization.CultureInfo.InvariantCulture) & "  0 " & sizeZ.ToString(Globalization.CultureInfo.InvariantCulture) & " +mode 2 $imagefilestr""")
             sw.WriteLine("eval $Cmd")
 
             sw.WriteLine("set dir """ & filepath.Replace("\", "/") & """")
@@ -106,7 +106,7 @@ Partial Public Class frmMain
             sw.WriteLine("set ofiles [glob *.tif]")
             sw.WriteLine("set sfiles [lsort -dictionary $ofiles]")
             sw.WriteLine("set filestr [lindex $sfiles]")
-            sw.WriteLine("set Cmd ""load -tif +box 0 " & spa.ToString(Globalization.CultureInfo.InvariantCulture) & " 0 " & spb.ToString(Globalization.CultureInfo.InvariantCulture) & "  0 " & spc.ToString(Globalization.CultureInfo.InvariantCulture) & " +mode 2 $filestr""")
+            sw.WriteLine("set Cmd ""load -tif +box 0 " & sizeX.ToString(Globalization.CultureInfo.InvariantCulture) & " 0 " & sizeY.ToString(Globalization.CultureInfo.InvariantCulture) & "  0 " & sizeZ.ToString(Globalization.CultureInfo.InvariantCulture) & " +mode 2 $filestr""")
             sw.WriteLine("eval $Cmd")
             sw.WriteLine("create HxCastField ""Convert Image Type""")
 
@@ -200,7 +200,7 @@ Partial Public Class frmMain
                 sw.WriteLine("create HxGMC ""Generate Surface" & i & """")
                 sw.WriteLine("""Generate Surface" & i & """ data connect $resultName2")
                 sw.WriteLine("""Generate Surface" & i & """ fire")
-                If Not fSmooth Then
+                If Not isNonSmoothing Then
                     sw.WriteLine("""Generate Surface" & i & """ smoothing setIndex 0 3")
                 Else
                     sw.WriteLine("""Generate Surface" & i & """ smoothing setIndex 0 0")
@@ -226,7 +226,7 @@ Partial Public Class frmMain
                 sw.WriteLine("create HxGMC ""Generate Surface no border" & i & """")
                 sw.WriteLine("""Generate Surface no border" & i & """ data connect $resultName2")
                 sw.WriteLine("""Generate Surface no border" & i & """ fire")
-                If Not fSmooth Then
+                If Not isNonSmoothing Then
                     sw.WriteLine("""Generate Surface no border" & i & """ smoothing setIndex 0 3")
                 Else
                     sw.WriteLine("""Generate Surface no border" & i & """ smoothing setIndex 0 0")
