@@ -8,7 +8,7 @@ Partial Public Class frmMain
 
     Private Delegate Sub ThreadCompletedDelegate()
 
-    Private Delegate Sub delegate_Progless(cnt As Integer)
+    Private Delegate Sub ProgressValueDelegate(cnt As Integer)
 
 #Region "イベント"
 

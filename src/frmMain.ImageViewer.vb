@@ -620,7 +620,7 @@ Partial Public Class frmMain
 
         Dim fileCount = System.IO.Directory.GetFiles(folderPath).Length
 
-        Dim progressDelegate As New delegate_Progless(AddressOf SetProgressValue)
+        Dim progressDelegate As New ProgressValueDelegate(AddressOf SetProgressValue)
         PrgExec.Invoke(progressDelegate, New Object() {fileCount})
 
     End Sub
