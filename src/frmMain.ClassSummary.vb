@@ -189,8 +189,8 @@ Partial Public Class frmMain
                 totalAllClassesTable.Add(classIndex, totalSingleClassTable)
             Next
 
-            Dim singleContent As StreamWriter
-            singleContent = New StreamWriter(System.IO.Path.Combine(savePath, "AllClasses2d.csv"), False, System.Text.Encoding.GetEncoding("shift_jis"))
+            Dim writer As StreamWriter
+            writer = New StreamWriter(System.IO.Path.Combine(savePath, "AllClasses2d.csv"), False, System.Text.Encoding.GetEncoding("shift_jis"))
             ' The header and the data row below must be built from the same checkboxes in the same
             ' order. Adding, moving or gating one column on only one side shifts every later value
             ' under the wrong heading.
@@ -230,52 +230,52 @@ Partial Public Class frmMain
             End If
             ' TrimEnd drops the trailing comma left by the last appended column, so the header and
             ' each row end without an empty cell.
-            singleContent.Write(headerTextAll.TrimEnd(","))
-            singleContent.Write(vbCrLf)
+            writer.Write(headerTextAll.TrimEnd(","))
+            writer.Write(vbCrLf)
             For classIndex = 1 To 6
                 ' Keys were added as Integer in the first loop, and this loop also uses an
                 ' Integer, so the boxed keys match by value.
-                Dim itemCollects = totalAllClassesTable(classIndex)
+                Dim singleClassTable = totalAllClassesTable(classIndex)
                 Dim totalContent = "Class" & classIndex & ", "
-                totalContent = totalContent & itemCollects("2d_count") & ","
-                totalContent = totalContent & itemCollects("2d_area_total") & ","
-                totalContent = totalContent & itemCollects("2d_area_ave") & ","
+                totalContent = totalContent & singleClassTable("2d_count") & ","
+                totalContent = totalContent & singleClassTable("2d_area_total") & ","
+                totalContent = totalContent & singleClassTable("2d_area_ave") & ","
                 If Chk2dShape.Checked = True Then
-                    totalContent = totalContent & itemCollects("2d_circ_ave") & ","
-                    totalContent = totalContent & itemCollects("2d_solidity_ave") & ","
+                    totalContent = totalContent & singleClassTable("2d_circ_ave") & ","
+                    totalContent = totalContent & singleClassTable("2d_solidity_ave") & ","
                 End If
                 If Chk2dEllipse.Checked = True Then
-                    totalContent = totalContent & itemCollects("2d_major_ave") & ","
+                    totalContent = totalContent & singleClassTable("2d_major_ave") & ","
                     If Chk2dStandardDeviation.Checked = True Then
-                        totalContent = totalContent & itemCollects("2d_major_sd") & ","
+                        totalContent = totalContent & singleClassTable("2d_major_sd") & ","
                     End If
-                    totalContent = totalContent & itemCollects("2d_minor_ave") & ","
+                    totalContent = totalContent & singleClassTable("2d_minor_ave") & ","
                     If Chk2dStandardDeviation.Checked = True Then
-                        totalContent = totalContent & itemCollects("2d_minor_sd") & ","
+                        totalContent = totalContent & singleClassTable("2d_minor_sd") & ","
                     End If
-                    totalContent = totalContent & itemCollects("2d_angle_ave") & ","
+                    totalContent = totalContent & singleClassTable("2d_angle_ave") & ","
                     If Chk2dStandardDeviation.Checked = True Then
-                        totalContent = totalContent & itemCollects("2d_angle_sd") & ","
+                        totalContent = totalContent & singleClassTable("2d_angle_sd") & ","
                     End If
                 End If
                 If Chk2dFeret.Checked = True Then
-                    totalContent = totalContent & itemCollects("2d_feret_ave") & ","
+                    totalContent = totalContent & singleClassTable("2d_feret_ave") & ","
                     If Chk2dStandardDeviation.Checked = True Then
-                        totalContent = totalContent & itemCollects("2d_feret_sd") & ","
+                        totalContent = totalContent & singleClassTable("2d_feret_sd") & ","
                     End If
-                    totalContent = totalContent & itemCollects("2d_minferet_ave") & ","
+                    totalContent = totalContent & singleClassTable("2d_minferet_ave") & ","
                     If Chk2dStandardDeviation.Checked = True Then
-                        totalContent = totalContent & itemCollects("2d_minferet_sd") & ","
+                        totalContent = totalContent & singleClassTable("2d_minferet_sd") & ","
                     End If
-                    totalContent = totalContent & itemCollects("2d_feretangle_ave") & ","
+                    totalContent = totalContent & singleClassTable("2d_feretangle_ave") & ","
                     If Chk2dStandardDeviation.Checked = True Then
-                        totalContent = totalContent & itemCollects("2d_feretangle_sd") & ","
+                        totalContent = totalContent & singleClassTable("2d_feretangle_sd") & ","
                     End If
                 End If
-                singleContent.Write(totalContent.TrimEnd(","))
-                singleContent.Write(vbCrLf)
+                writer.Write(totalContent.TrimEnd(","))
+                writer.Write(vbCrLf)
             Next
-            singleContent.Close()
+            writer.Close()
             System.Threading.Thread.Sleep(800)
         Catch ex As Exception
             MsgBox(ex.Message)

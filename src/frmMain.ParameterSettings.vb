@@ -994,13 +994,13 @@ Partial Public Class frmMain
         Try
             ' Overwrites AllClasses2d.csv in the given folder. The header has Japanese column
             ' names and is written in Shift-JIS, like the other CSV files here.
-            Dim data As New StreamWriter(Path.Combine(folderPath, "AllClasses2d.csv"), False,
+            Dim writer As New StreamWriter(Path.Combine(folderPath, "AllClasses2d.csv"), False,
                 System.Text.Encoding.GetEncoding("shift_jis"))
 
 
             '相の頭情報
-            data.Write("Class,2D Count, 2D Area,2D %Areaの平均値,2D Circ.の平均値,2D Solidityの平均値, 楕円長径の平均値, 楕円長径の標準偏差, 楕円短径の平均値, 楕円短径の標準偏差, 楕円長径角度の平均値, 楕円長径角度の標準偏差, 最大フェレ径の平均値, 最大フェレ径の標準偏差, 最小フェレ径の平均値, 最小フェレ径の標準偏差, 最大フェレ径角度の平均値, 最大フェレ径角度の標準偏差")
-            data.Write(vbCrLf)
+            writer.Write("Class,2D Count, 2D Area,2D %Areaの平均値,2D Circ.の平均値,2D Solidityの平均値, 楕円長径の平均値, 楕円長径の標準偏差, 楕円短径の平均値, 楕円短径の標準偏差, 楕円長径角度の平均値, 楕円長径角度の標準偏差, 最大フェレ径の平均値, 最大フェレ径の標準偏差, 最小フェレ径の平均値, 最小フェレ径の標準偏差, 最大フェレ径角度の平均値, 最大フェレ径角度の標準偏差")
+            writer.Write(vbCrLf)
 
             ' Writes one row per class, Class1 to Class6. The highest matches the Class_6 part
             ' file that the result timers wait for.
@@ -1008,11 +1008,11 @@ Partial Public Class frmMain
 
                 ' Seventeen commas give 18 fields, matching the 18 header columns, so every value
                 ' cell starts empty.
-                data.Write("Class" & i & ",,,,,,,,,,,,,,,,,")
-                data.Write(vbCrLf)
+                writer.Write("Class" & i & ",,,,,,,,,,,,,,,,,")
+                writer.Write(vbCrLf)
             Next
 
-            data.Close()
+            writer.Close()
 
         Catch ex As Exception
             MsgBox(ex.Message)
