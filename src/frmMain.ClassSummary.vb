@@ -487,7 +487,7 @@ Partial Public Class frmMain
             AvizoAmiraPathTextBox.Text = "C:\Program Files"
         End If
         Dim selectedPath As String
-        selectedPath = AppHelpers.SelectFile(Me, AvizoAmiraDialogButton.Text, "Avizo.exe", "EXEファイル(*.exe)|*.exe", 2, "C:\")
+        selectedPath = AppHelpers.SelectFile(Me, AvizoAmiraDialogButton.Text, "Avizo.exe", "EXEファイル(*.exe)|*.exe", OpenFileDialogMode.FileOpen, "C:\")
         If selectedPath.Length > 0 Then
             AvizoAmiraPathTextBox.Text = selectedPath
         End If
