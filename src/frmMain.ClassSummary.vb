@@ -20,7 +20,7 @@ Partial Public Class frmMain
         System.Threading.Thread.Sleep(500)
 
         Dim classCountCol As Integer
-        Dim totalAreaCol As Integer, avearageAreaCol As Integer
+        Dim totalAreaCol As Integer, averageAreaCol As Integer
         Dim averageCircCol As Integer, averageSolidityCol As Integer
         Dim majorCol As Integer, minorCol As Integer, angleCol As Integer
         Dim feretCol As Integer, feretAngleCol As Integer, minFeretCol As Integer
@@ -31,7 +31,7 @@ Partial Public Class frmMain
             For classIndex = 1 To 6
                 'foreach class, create a list to store massive 2d characteristics
                 Dim totalSingleClassTable As New Hashtable
-                Dim totalSingleClassColums As Integer = 0
+                Dim totalSingleClassRows As Integer = 0
                 Dim averageAreaList As New List(Of Double)
                 Dim averageCircList As New List(Of Double)
                 Dim averageSolidList As New List(Of Double)
@@ -47,15 +47,15 @@ Partial Public Class frmMain
                 ' Each class 1 to 6 must have its part file in WorkingDir. A missing or unreadable
                 ' file throws, the catch shows the message, and AllClasses2d.csv is not written
                 ' for any class.
-                Dim partFolderPath As String = AppHelpers.AppDirectory & "\WorkingDir\Class_" & classIndex & "_sumpart.csv"
+                Dim partFilePath As String = AppHelpers.AppDirectory & "\WorkingDir\Class_" & classIndex & "_sumpart.csv"
 
-                Using parsers As New TextFieldParser(partFolderPath, System.Text.Encoding.GetEncoding("Shift_JIS"))
+                Using parsers As New TextFieldParser(partFilePath, System.Text.Encoding.GetEncoding("Shift_JIS"))
                     parsers.TextFieldType = FieldType.Delimited
                     parsers.SetDelimiters(",")
                     Dim header As String() = parsers.ReadFields
                     classCountCol = FindIndexByPrefix(header, "Count")
                     totalAreaCol = FindIndexByPrefix(header, "Total Area")
-                    avearageAreaCol = FindIndexByPrefix(header, "%Area")
+                    averageAreaCol = FindIndexByPrefix(header, "%Area")
                     averageCircCol = FindIndexByPrefix(header, "Circ.")
                     averageSolidityCol = FindIndexByPrefix(header, "Solidity")
                     majorCol = FindIndexByPrefix(header, "Major")
@@ -72,8 +72,8 @@ Partial Public Class frmMain
                         If currentLine.Count > 6 Then
                             ' Index 0 counts as absent here, so a metric can never be read from the
                             ' first column of the part file, even if its header matches there.
-                            If avearageAreaCol > 0 Then
-                                AppHelpers.AddParsedValue(averageAreaList, currentLine(avearageAreaCol))
+                            If averageAreaCol > 0 Then
+                                AppHelpers.AddParsedValue(averageAreaList, currentLine(averageAreaCol))
                             End If
                             If averageCircCol > 0 Then
                                 AppHelpers.AddParsedValue(averageCircList, currentLine(averageCircCol))
@@ -105,7 +105,7 @@ Partial Public Class frmMain
                             If minFeretCol > 0 Then
                                 AppHelpers.AddParsedValue(average2dMinFeretList, currentLine(minFeretCol))
                             End If
-                            totalSingleClassColums += 1
+                            totalSingleClassRows += 1
                         End If
                     End While
                 End Using
@@ -189,8 +189,8 @@ Partial Public Class frmMain
                 totalAllClassesTable.Add(classIndex, totalSingleClassTable)
             Next
 
-            Dim singleContent As StreamWriter
-            singleContent = New StreamWriter(System.IO.Path.Combine(savePath, "AllClasses2d.csv"), False, System.Text.Encoding.GetEncoding("shift_jis"))
+            Dim writer As StreamWriter
+            writer = New StreamWriter(System.IO.Path.Combine(savePath, "AllClasses2d.csv"), False, System.Text.Encoding.GetEncoding("shift_jis"))
             ' The header and the data row below must be built from the same checkboxes in the same
             ' order. Adding, moving or gating one column on only one side shifts every later value
             ' under the wrong heading.
@@ -230,52 +230,52 @@ Partial Public Class frmMain
             End If
             ' TrimEnd drops the trailing comma left by the last appended column, so the header and
             ' each row end without an empty cell.
-            singleContent.Write(headerTextAll.TrimEnd(","))
-            singleContent.Write(vbCrLf)
+            writer.Write(headerTextAll.TrimEnd(","))
+            writer.Write(vbCrLf)
             For classIndex = 1 To 6
                 ' Keys were added as Integer in the first loop, and this loop also uses an
                 ' Integer, so the boxed keys match by value.
-                Dim itemCollects = totalAllClassesTable(classIndex)
+                Dim singleClassTable = totalAllClassesTable(classIndex)
                 Dim totalContent = "Class" & classIndex & ", "
-                totalContent = totalContent & itemCollects("2d_count") & ","
-                totalContent = totalContent & itemCollects("2d_area_total") & ","
-                totalContent = totalContent & itemCollects("2d_area_ave") & ","
+                totalContent = totalContent & singleClassTable("2d_count") & ","
+                totalContent = totalContent & singleClassTable("2d_area_total") & ","
+                totalContent = totalContent & singleClassTable("2d_area_ave") & ","
                 If Chk2dShape.Checked = True Then
-                    totalContent = totalContent & itemCollects("2d_circ_ave") & ","
-                    totalContent = totalContent & itemCollects("2d_solidity_ave") & ","
+                    totalContent = totalContent & singleClassTable("2d_circ_ave") & ","
+                    totalContent = totalContent & singleClassTable("2d_solidity_ave") & ","
                 End If
                 If Chk2dEllipse.Checked = True Then
-                    totalContent = totalContent & itemCollects("2d_major_ave") & ","
+                    totalContent = totalContent & singleClassTable("2d_major_ave") & ","
                     If Chk2dStandardDeviation.Checked = True Then
-                        totalContent = totalContent & itemCollects("2d_major_sd") & ","
+                        totalContent = totalContent & singleClassTable("2d_major_sd") & ","
                     End If
-                    totalContent = totalContent & itemCollects("2d_minor_ave") & ","
+                    totalContent = totalContent & singleClassTable("2d_minor_ave") & ","
                     If Chk2dStandardDeviation.Checked = True Then
-                        totalContent = totalContent & itemCollects("2d_minor_sd") & ","
+                        totalContent = totalContent & singleClassTable("2d_minor_sd") & ","
                     End If
-                    totalContent = totalContent & itemCollects("2d_angle_ave") & ","
+                    totalContent = totalContent & singleClassTable("2d_angle_ave") & ","
                     If Chk2dStandardDeviation.Checked = True Then
-                        totalContent = totalContent & itemCollects("2d_angle_sd") & ","
+                        totalContent = totalContent & singleClassTable("2d_angle_sd") & ","
                     End If
                 End If
                 If Chk2dFeret.Checked = True Then
-                    totalContent = totalContent & itemCollects("2d_feret_ave") & ","
+                    totalContent = totalContent & singleClassTable("2d_feret_ave") & ","
                     If Chk2dStandardDeviation.Checked = True Then
-                        totalContent = totalContent & itemCollects("2d_feret_sd") & ","
+                        totalContent = totalContent & singleClassTable("2d_feret_sd") & ","
                     End If
-                    totalContent = totalContent & itemCollects("2d_minferet_ave") & ","
+                    totalContent = totalContent & singleClassTable("2d_minferet_ave") & ","
                     If Chk2dStandardDeviation.Checked = True Then
-                        totalContent = totalContent & itemCollects("2d_minferet_sd") & ","
+                        totalContent = totalContent & singleClassTable("2d_minferet_sd") & ","
                     End If
-                    totalContent = totalContent & itemCollects("2d_feretangle_ave") & ","
+                    totalContent = totalContent & singleClassTable("2d_feretangle_ave") & ","
                     If Chk2dStandardDeviation.Checked = True Then
-                        totalContent = totalContent & itemCollects("2d_feretangle_sd") & ","
+                        totalContent = totalContent & singleClassTable("2d_feretangle_sd") & ","
                     End If
                 End If
-                singleContent.Write(totalContent.TrimEnd(","))
-                singleContent.Write(vbCrLf)
+                writer.Write(totalContent.TrimEnd(","))
+                writer.Write(vbCrLf)
             Next
-            singleContent.Close()
+            writer.Close()
             System.Threading.Thread.Sleep(800)
         Catch ex As Exception
             MsgBox(ex.Message)
@@ -294,7 +294,7 @@ Partial Public Class frmMain
     ''' Loads the chosen macro text into the single preprocessing box. The dialog only returns
     ''' existing files.
     ''' </summary>
-    Private Sub BrowseTextFileClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnImportMacro.Click
+    Private Sub ImportMacroClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnImportMacro.Click
         Dim openDialog As OpenFileDialog
         openDialog = New OpenFileDialog()
 
@@ -317,7 +317,7 @@ Partial Public Class frmMain
     ''' Same as the single-macro import, but fills the all-images preprocessing box and passes its
     ''' label.
     ''' </summary>
-    Private Sub BrowseTextFileWithLabelClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnAllImportMacro.Click
+    Private Sub ImportAllMacroClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnAllImportMacro.Click
         Dim openDialog As OpenFileDialog
         openDialog = New OpenFileDialog()
 
@@ -353,7 +353,7 @@ Partial Public Class frmMain
     ''' Rejects an output folder equal to the input folder. This is an exact string comparison of
     ''' the two paths.
     ''' </summary>
-    Private Sub SelectInputFolderClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnOutDialogPreprocess.Click
+    Private Sub BrowseOutputFolderPreprocess(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnOutDialogPreprocess.Click
         ' An empty output box is filled with the default preprocessing output before the folder
         ' dialog opens, so the dialog starts there.
         If TxtOutputFolderPreprocess.Text = "" Then
@@ -447,16 +447,16 @@ Partial Public Class frmMain
         End If
         RecalculateScaledSizesShort(sender, e)
         IscOutForcedPreprocess.clearImage()
-        Dim singlePartScriptFolder As String = ""
-        Dim singlePartFilter As String = ""
-        Dim singlePardID As String = ""
-        singlePartFilter = AppHelpers.FindFileInFolder(InputFolderBox.Text, "*.*")
+        Dim macroName As String = ""
+        Dim imagePath As String = ""
+        Dim resultsPath As String = ""
+        imagePath = AppHelpers.FindFileInFolder(InputFolderBox.Text, "*.*")
         StatusMessageLabel.Text = "Fijiによる画像処理中です。"
-        singlePartScriptFolder = WritePreprocessMacro(singlePartFilter, TxtOutputFolderPreprocess.Text)
-        ' An empty folder path from WritePreprocessMacro means nothing is run and no preview is
+        macroName = WritePreprocessMacro(imagePath, TxtOutputFolderPreprocess.Text)
+        ' An empty macro name from WritePreprocessMacro means nothing is run and no preview is
         ' shown. The status is still cleared and the radio buttons are still set below.
-        If singlePartScriptFolder.Length > 0 Then
-            RunAnalysisMacroAndLoad(singlePartScriptFolder, singlePardID, TwsOutputFolderBox.Text, Nothing)
+        If macroName.Length > 0 Then
+            RunAnalysisMacroAndLoad(macroName, resultsPath, TwsOutputFolderBox.Text, Nothing)
 
             LoadOverlayFiles()
             ' The preview indexes PreprocessedFileList after LoadOverlayFiles has run, using the
@@ -470,7 +470,7 @@ Partial Public Class frmMain
         PreprocessRadio3d.Checked = True
     End Sub
 
-    Private Sub ShowPreviousImageClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles OverlayTrackBar.Scroll
+    Private Sub OverlayTrackBar_Scroll(ByVal sender As Object, ByVal e As System.EventArgs) Handles OverlayTrackBar.Scroll
         ' The guard keeps the 1-based trackbar value within the list size before it is turned into
         ' a 0-based index.
         If ClassFilePaths.Count >= ImageTrackBar2.Value AndAlso ImageTrackBar2.Value >= 1 Then
@@ -487,7 +487,7 @@ Partial Public Class frmMain
             AvizoAmiraPathTextBox.Text = "C:\Program Files"
         End If
         Dim selectedPath As String
-        selectedPath = AppHelpers.SelectFile(Me, AvizoAmiraDialogButton.Text, "Avizo.exe", "EXEファイル(*.exe)|*.exe", 2, "C:\")
+        selectedPath = AppHelpers.SelectFile(Me, AvizoAmiraDialogButton.Text, "Avizo.exe", "EXEファイル(*.exe)|*.exe", OpenFileDialogMode.FileOpen, "C:\")
         If selectedPath.Length > 0 Then
             AvizoAmiraPathTextBox.Text = selectedPath
         End If

@@ -25,7 +25,7 @@ Partial Public Class frmMain
     ''' <summary>
     ''' 留意点　2次元画像生成(TWS 領域抽出)
     ''' </summary>
-    Private Sub RunButton_Click(ByVal sender As Object, ByVal e As EventArgs) Handles RunTwsClassifyButton2.Click
+    Private Sub RunTwsClassify_Click(ByVal sender As Object, ByVal e As EventArgs) Handles RunTwsClassifyButton2.Click
         Try
 
             If Not AppHelpers.IsValidFolder(InputFolderBox.Text) Then
@@ -63,28 +63,28 @@ Partial Public Class frmMain
                 System.IO.Directory.CreateDirectory(AppHelpers.GetPreprocessFolder(CboSampleName.Text))
             End If
 
-            Dim output As String = ""
+            Dim macroName As String = ""
 
-            ' tmpbbb is never assigned and is passed empty to RunAnalysisMacroAndLoad.
-            Dim tmpaaa As String = ""
-            Dim tmpbbb As String = ""
+            ' resultsPath is never assigned and is passed empty to RunAnalysisMacroAndLoad.
+            Dim imagePath As String = ""
+            Dim resultsPath As String = ""
 
-            Dim tmp2dclass As String = ""
+            Dim classifierPath As String = ""
 
-            tmpaaa = AppHelpers.FindFirstFile(InputFolderBox.Text, "*.*")
+            imagePath = AppHelpers.FindFirstFile(InputFolderBox.Text, "*.*")
 
             ' With an empty classifier selection, this resolves to the classifier folder itself.
-            tmp2dclass = AppHelpers.AppFolder & "\classifier\" & Trim(ClassifierComboBox2.Text)
+            classifierPath = AppHelpers.AppFolder & "\classifier\" & Trim(ClassifierComboBox2.Text)
             StatusMessageLabel.Text = "TWSによる領域抽出中です。"
 
             'TWS の分類器で領域抽出をする。
-            output = WriteClassifyMacro(tmpaaa, TwsOutputFolderBox.Text, tmp2dclass, TxtPreprocess.Text, AppHelpers.GetPreprocessFolder(CboSampleName.Text))
+            macroName = WriteClassifyMacro(imagePath, TwsOutputFolderBox.Text, classifierPath, TxtPreprocess.Text, AppHelpers.GetPreprocessFolder(CboSampleName.Text))
 
             ' An empty result from WriteClassifyMacro skips loading and the preview redraw. The
             ' status label and radio buttons below are still reset.
-            If output.Length > 0 Then
+            If macroName.Length > 0 Then
                 '分類した情報をcsvに記載します
-                RunAnalysisMacroAndLoad(output, tmpbbb, TwsOutputFolderBox.Text, Nothing)
+                RunAnalysisMacroAndLoad(macroName, resultsPath, TwsOutputFolderBox.Text, Nothing)
 
                 'グラフをリセットする。
                 LoadOverlayFiles()
@@ -96,7 +96,7 @@ Partial Public Class frmMain
 
             StatusMessageLabel.Text = ""
 
-            ' Checking TwsRadioButton2 fires OnCheckedChangedPanel, which enables ClassComboBox2
+            ' Checking TwsRadioButton2 fires TwsRadioButton2_CheckedChanged, which enables ClassComboBox2
             ' and shows GridPanel2.
             TwsRadioButton2.Checked = True
             TwsRadio3d.Checked = True
@@ -162,19 +162,19 @@ Partial Public Class frmMain
         If blnShowDialogue AndAlso sfd.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
             Console.WriteLine(sfd.FileName)
             'OKボタンがクリックされたとき、選択されたファイル名を表示する
-            Dim sw4581 As New IO.StreamWriter(sfd.FileName, False, System.Text.Encoding.GetEncoding("SHIFT-JIS"))
+            Dim sw As New IO.StreamWriter(sfd.FileName, False, System.Text.Encoding.GetEncoding("SHIFT-JIS"))
 
             For i = 0 To grid.Rows.Count - 1
                 For j = 0 To grid.Columns.Count - 1
                     Dim sVal As String = ""
                     If (grid.Rows(i).Cells(j).Value IsNot Nothing) Then sVal = (grid.Rows(i).Cells(j).Value.ToString)
                     If (j < grid.Columns.Count - 1) Then sVal &= ","
-                    sw4581.Write(sVal)
+                    sw.Write(sVal)
                 Next
-                sw4581.Write(vbCrLf)
+                sw.Write(vbCrLf)
             Next
 
-            sw4581.Close()
+            sw.Close()
 
         ElseIf Not blnShowDialogue Then
 
@@ -199,7 +199,7 @@ Partial Public Class frmMain
     End Sub
 
 
-    Private Sub OnCheckedChangedPanel(ByVal sender As Object, ByVal e As EventArgs) Handles TwsRadioButton2.CheckedChanged
+    Private Sub TwsRadioButton2_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles TwsRadioButton2.CheckedChanged
         ClassComboBox2.Enabled = TwsRadioButton2.Checked
         SetPanelVisible(TwsRadioButton2.Checked)
     End Sub
@@ -208,7 +208,7 @@ Partial Public Class frmMain
     ''' This keys off TwsRadioButton2, not CraftItRadioButton, so a change of the CraftIt choice recomputes
     ''' the TWS state.
     ''' </summary>
-    Private Sub OnCheckedChangedAnalysis(ByVal sender As Object, ByVal e As EventArgs) Handles CraftItRadioButton.CheckedChanged
+    Private Sub CraftItRadioButton_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles CraftItRadioButton.CheckedChanged
         ClassComboBox2.Enabled = TwsRadioButton2.Checked
         SetPanelVisible(TwsRadioButton2.Checked)
     End Sub
@@ -217,7 +217,7 @@ Partial Public Class frmMain
     ''' GridPanel2 is also set by the two handlers above. Whichever CheckedChanged event fires last
     ''' decides its visibility.
     ''' </summary>
-    Private Sub OnCheckedChangedOptions(ByVal sender As Object, ByVal e As EventArgs) Handles RbnPreprocess.CheckedChanged
+    Private Sub RbnPreprocess_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles RbnPreprocess.CheckedChanged
         SetPanelVisible(RbnPreprocess.Checked)
     End Sub
 
@@ -229,7 +229,7 @@ Partial Public Class frmMain
         End If
     End Sub
 
-    Private Sub RefreshResults_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub RefreshClassifiers_Click(ByVal sender As Object, ByVal e As EventArgs)
         LoadClassifierModels()
     End Sub
 
@@ -818,13 +818,13 @@ Partial Public Class frmMain
                     ' wildcard writes each matching part file in turn into one output, in the
                     ' order cmd lists them. The total folder must already exist, or the redirect
                     ' fails.
-                    Dim dest As String = myDriveRoot &
+                    Dim commandLine As String = myDriveRoot &
                     "&& cd """ & AppHelpers.AppFolder & "\WorkingDir"" " &
                     "&& type *_respart.csv > """ & AppHelpers.AppFolder & "\WorkingDir\total\allres.csv"""
 
                     ' /c makes cmd exit when the command finishes, which is what lets WaitForExit
                     ' return.
-                    myProcess.StartInfo.Arguments = "/c " & dest
+                    myProcess.StartInfo.Arguments = "/c " & commandLine
                     myProcess.Start()
 
                     myProcess.WaitForExit()
@@ -860,11 +860,11 @@ Partial Public Class frmMain
                     myProcess.StartInfo.CreateNoWindow = True
 
                     Dim myDriveRoot As String = System.IO.Path.GetPathRoot(AppHelpers.AppFolder & "\WorkingDir").TrimEnd("\"c)
-                    Dim dest As String = myDriveRoot &
+                    Dim commandLine As String = myDriveRoot &
                     "&& cd """ & AppHelpers.AppFolder & "\WorkingDir"" " &
                     "&& type *_sumpart.csv_out > """ & AppHelpers.AppFolder & "\WorkingDir\total\allsum2d.csv"""
 
-                    myProcess.StartInfo.Arguments = "/c " & dest
+                    myProcess.StartInfo.Arguments = "/c " & commandLine
                     myProcess.Start()
 
                     myProcess.WaitForExit()
@@ -915,11 +915,11 @@ Partial Public Class frmMain
                     myProcess.StartInfo.CreateNoWindow = True
 
                     Dim myDriveRoot As String = System.IO.Path.GetPathRoot(AppHelpers.AppFolder & "\WorkingDir").TrimEnd("\"c)
-                    Dim dest As String = myDriveRoot &
+                    Dim commandLine As String = myDriveRoot &
                     "&& cd """ & AppHelpers.AppFolder & "\WorkingDir"" " &
                     "&& type *_respart.csv > """ & AppHelpers.AppFolder & "\WorkingDir\total\allres.csv"""
 
-                    myProcess.StartInfo.Arguments = "/c " & dest
+                    myProcess.StartInfo.Arguments = "/c " & commandLine
                     myProcess.Start()
 
                     myProcess.WaitForExit()
@@ -956,11 +956,11 @@ Partial Public Class frmMain
                     myProcess.StartInfo.CreateNoWindow = True
 
                     Dim myDriveRoot As String = System.IO.Path.GetPathRoot(AppHelpers.AppFolder & "\WorkingDir").TrimEnd("\"c)
-                    Dim dest As String = myDriveRoot &
+                    Dim commandLine As String = myDriveRoot &
                     "&& cd """ & AppHelpers.AppFolder & "\WorkingDir"" " &
                     "&& type *_sumpart.csv_out > """ & AppHelpers.AppFolder & "\WorkingDir\total\allsum2d.csv"""
 
-                    myProcess.StartInfo.Arguments = "/c " & dest
+                    myProcess.StartInfo.Arguments = "/c " & commandLine
                     myProcess.Start()
 
                     myProcess.WaitForExit()
@@ -989,18 +989,18 @@ Partial Public Class frmMain
     ''' <summary>
     ''' 2次元の解析結果のレイアウト
     ''' </summary>
-    ''' <param name="filepath"></param>
-    Private Sub WriteSummaryTemplate(ByVal filepath As String)
+    ''' <param name="folderPath"></param>
+    Private Sub WriteSummaryTemplate(ByVal folderPath As String)
         Try
             ' Overwrites AllClasses2d.csv in the given folder. The header has Japanese column
             ' names and is written in Shift-JIS, like the other CSV files here.
-            Dim data As New StreamWriter(Path.Combine(filepath, "AllClasses2d.csv"), False,
+            Dim writer As New StreamWriter(Path.Combine(folderPath, "AllClasses2d.csv"), False,
                 System.Text.Encoding.GetEncoding("shift_jis"))
 
 
             '相の頭情報
-            data.Write("Class,2D Count, 2D Area,2D %Areaの平均値,2D Circ.の平均値,2D Solidityの平均値, 楕円長径の平均値, 楕円長径の標準偏差, 楕円短径の平均値, 楕円短径の標準偏差, 楕円長径角度の平均値, 楕円長径角度の標準偏差, 最大フェレ径の平均値, 最大フェレ径の標準偏差, 最小フェレ径の平均値, 最小フェレ径の標準偏差, 最大フェレ径角度の平均値, 最大フェレ径角度の標準偏差")
-            data.Write(vbCrLf)
+            writer.Write("Class,2D Count, 2D Area,2D %Areaの平均値,2D Circ.の平均値,2D Solidityの平均値, 楕円長径の平均値, 楕円長径の標準偏差, 楕円短径の平均値, 楕円短径の標準偏差, 楕円長径角度の平均値, 楕円長径角度の標準偏差, 最大フェレ径の平均値, 最大フェレ径の標準偏差, 最小フェレ径の平均値, 最小フェレ径の標準偏差, 最大フェレ径角度の平均値, 最大フェレ径角度の標準偏差")
+            writer.Write(vbCrLf)
 
             ' Writes one row per class, Class1 to Class6. The highest matches the Class_6 part
             ' file that the result timers wait for.
@@ -1008,11 +1008,11 @@ Partial Public Class frmMain
 
                 ' Seventeen commas give 18 fields, matching the 18 header columns, so every value
                 ' cell starts empty.
-                data.Write("Class" & i & ",,,,,,,,,,,,,,,,,")
-                data.Write(vbCrLf)
+                writer.Write("Class" & i & ",,,,,,,,,,,,,,,,,")
+                writer.Write(vbCrLf)
             Next
 
-            data.Close()
+            writer.Close()
 
         Catch ex As Exception
             MsgBox(ex.Message)
