@@ -96,27 +96,27 @@ Partial Public Class frmMain
     ''' The voxel sizes on the 2D tab and the 3D tab mirror each other. Each box copies to its
     ''' partner when it loses focus, so the last edit wins.
     ''' </summary>
-    Private Sub CopyTextBoxValue1(ByVal sender As Object, ByVal e As System.EventArgs) Handles VoxelSizeXBox.LostFocus
+    Private Sub CopyVoxelSizeXTo3d(ByVal sender As Object, ByVal e As System.EventArgs) Handles VoxelSizeXBox.LostFocus
         TxtVoxelSize3dX.Text = VoxelSizeXBox.Text
     End Sub
 
-    Private Sub CopyTextBoxValue2(ByVal sender As Object, ByVal e As System.EventArgs) Handles VoxelSizeYBox.LostFocus
+    Private Sub CopyVoxelSizeYTo3d(ByVal sender As Object, ByVal e As System.EventArgs) Handles VoxelSizeYBox.LostFocus
         TxtVoxelSize3dY.Text = VoxelSizeYBox.Text
     End Sub
 
-    Private Sub CopyTextBoxValue3(ByVal sender As Object, ByVal e As System.EventArgs) Handles VoxelSizeZBox.LostFocus
+    Private Sub CopyVoxelSizeZTo3d(ByVal sender As Object, ByVal e As System.EventArgs) Handles VoxelSizeZBox.LostFocus
         TxtVoxelSize3dZ.Text = VoxelSizeZBox.Text
     End Sub
 
-    Private Sub CopyTextBoxValue4(ByVal sender As Object, ByVal e As System.EventArgs) Handles TxtVoxelSize3dX.LostFocus
+    Private Sub CopyVoxelSize3dXTo2d(ByVal sender As Object, ByVal e As System.EventArgs) Handles TxtVoxelSize3dX.LostFocus
         VoxelSizeXBox.Text = TxtVoxelSize3dX.Text
     End Sub
 
-    Private Sub CopyTextBoxValue5(ByVal sender As Object, ByVal e As System.EventArgs) Handles TxtVoxelSize3dY.LostFocus
+    Private Sub CopyVoxelSize3dYTo2d(ByVal sender As Object, ByVal e As System.EventArgs) Handles TxtVoxelSize3dY.LostFocus
         VoxelSizeYBox.Text = TxtVoxelSize3dY.Text
     End Sub
 
-    Private Sub CopyTextBoxValue6(ByVal sender As Object, ByVal e As System.EventArgs) Handles TxtVoxelSize3dZ.LostFocus
+    Private Sub CopyVoxelSize3dZTo2d(ByVal sender As Object, ByVal e As System.EventArgs) Handles TxtVoxelSize3dZ.LostFocus
         VoxelSizeZBox.Text = TxtVoxelSize3dZ.Text
     End Sub
 
@@ -200,11 +200,11 @@ Partial Public Class frmMain
     ''' <summary>
     ''' The 2D and 3D CSV output folders are kept equal in both directions.
     ''' </summary>
-    Private Sub CopyTextBoxValue7(ByVal sender As Object, ByVal e As System.EventArgs) Handles TxtAnalyzeCsvOutputFolder.LostFocus
+    Private Sub CopyCsvOutputFolderTo3d(ByVal sender As Object, ByVal e As System.EventArgs) Handles TxtAnalyzeCsvOutputFolder.LostFocus
         TxtAnalyzeCsvOutputFolder3d.Text = TxtAnalyzeCsvOutputFolder.Text
     End Sub
 
-    Private Sub CopyTextBoxValue8(ByVal sender As Object, ByVal e As System.EventArgs) Handles TxtAnalyzeCsvOutputFolder3d.LostFocus
+    Private Sub CopyCsvOutputFolder3dTo2d(ByVal sender As Object, ByVal e As System.EventArgs) Handles TxtAnalyzeCsvOutputFolder3d.LostFocus
         TxtAnalyzeCsvOutputFolder.Text = TxtAnalyzeCsvOutputFolder3d.Text
     End Sub
 
