@@ -256,7 +256,7 @@ Partial Public Class frmMain
 
     End Sub
 
-    Private Sub UpdateStepToggle1(ByVal sender As Object, ByVal e As System.EventArgs) Handles ChkAllProcess.CheckedChanged
+    Private Sub UpdateProcessStepToggle(ByVal sender As Object, ByVal e As System.EventArgs) Handles ChkAllProcess.CheckedChanged
         ' CheckState converts to Boolean. Unchecked is False, and Checked or Indeterminate is
         ' True.
         GrpAllProcess.Enabled = ChkAllProcess.CheckState
@@ -268,7 +268,7 @@ Partial Public Class frmMain
 
     End Sub
 
-    Private Sub UpdateStepToggle2(ByVal sender As Object, ByVal e As System.EventArgs) Handles ChkAll2dAnalysis.CheckedChanged
+    Private Sub Update2dAnalysisStepToggle(ByVal sender As Object, ByVal e As System.EventArgs) Handles ChkAll2dAnalysis.CheckedChanged
         GrpAll2dAnalysis.Enabled = ChkAll2dAnalysis.CheckState
         If ChkAll2dAnalysis.CheckState = CheckState.Checked Then
             ChkAll2dAnalysis.BackColor = Color.GreenYellow
@@ -707,7 +707,7 @@ Partial Public Class frmMain
         End If
     End Sub
 
-    Private Sub UpdateStepToggle3(ByVal sender As Object, ByVal e As System.EventArgs) Handles ChkAll3dAnalysis.CheckedChanged
+    Private Sub Update3dAnalysisStepToggle(ByVal sender As Object, ByVal e As System.EventArgs) Handles ChkAll3dAnalysis.CheckedChanged
         GrpAll3dAnalysis.Enabled = ChkAll3dAnalysis.CheckState
         If ChkAll3dAnalysis.CheckState = CheckState.Checked Then
             ChkAll3dAnalysis.BackColor = Color.GreenYellow
