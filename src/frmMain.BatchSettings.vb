@@ -160,7 +160,7 @@ Partial Public Class frmMain
 
     End Sub
 
-    Private Sub BrowseInputFolder(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnAnalyzeOutFolderDialog.Click
+    Private Sub BrowseCsvOutputFolder(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnAnalyzeOutFolderDialog.Click
         If TxtAnalyzeCsvOutputFolder.Text = "" Then
             Dim folder As String
 
@@ -179,7 +179,7 @@ Partial Public Class frmMain
 
     End Sub
 
-    Private Sub BrowseOutputFolder(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnAnalyzeOutFolderDialog3d.Click
+    Private Sub BrowseCsvOutputFolder3d(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnAnalyzeOutFolderDialog3d.Click
         If TxtAnalyzeCsvOutputFolder3d.Text = "" Then
             Dim folder As String
 
