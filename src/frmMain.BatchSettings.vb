@@ -716,7 +716,7 @@ Partial Public Class frmMain
         End If
     End Sub
 
-    Private Sub ValidateInputFolder(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnAllOutDialogPreprocess.Click
+    Private Sub BrowseBatchPreprocessOutputFolder(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnAllOutDialogPreprocess.Click
         If TxtAllOutputFolderPreprocess.Text = "" Then
             TxtAllOutputFolderPreprocess.Text = DefaultPreprocessOutput
         End If
@@ -742,14 +742,14 @@ Partial Public Class frmMain
         End If
     End Sub
 
-    Private Sub ValidateOutputFolder(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnAllOutDialogTws.Click
+    Private Sub BrowseBatchTwsOutputFolder(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnAllOutDialogTws.Click
         If TxtAllOutputFolderTws.Text = "" Then
             TxtAllOutputFolderTws.Text = ClassifierFilePath
         End If
 
         Dim selected As String = AppHelpers.SelectFolder(Me, TxtAllOutputFolderTws.Text)
         If selected.Length > 0 Then
-            ' The same input/output check as ValidateInputFolder, for the TWS output.
+            ' The same input/output check as BrowseBatchPreprocessOutputFolder, for the TWS output.
             If selected = InputFolderBox.Text Then
                 MsgBox("入力画像フォルダと出力画像フォルダは同じフォルダを指定できません。", MsgBoxStyle.Critical, "エラー")
                 Exit Sub
