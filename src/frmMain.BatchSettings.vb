@@ -767,7 +767,7 @@ Partial Public Class frmMain
 
     End Sub
 
-    Private Sub BrowseWorkingFolder2(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnAllAnalyzeOutFolderDialog.Click
+    Private Sub BrowseBatchCsvOutputFolder(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnAllAnalyzeOutFolderDialog.Click
         If TxtAllAnalyzeCsvOutputFolder.Text = "" Then
             Dim folder As String
 

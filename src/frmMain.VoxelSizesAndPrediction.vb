@@ -192,7 +192,7 @@ Partial Public Class frmMain
     ''' <summary>
     ''' An empty folder box starts at the user's Documents folder.
     ''' </summary>
-    Private Sub BrowseWorkingFolder(ByVal sender As Object, ByVal e As EventArgs) Handles BtnAllAnalyzeFolderDialog.Click
+    Private Sub BrowseBatchAnalyzeFolder(ByVal sender As Object, ByVal e As EventArgs) Handles BtnAllAnalyzeFolderDialog.Click
         Dim selected As String
         If Me.TxtAllAnalyzeFolder.Text = "" Then
             Dim x As String = System.Environment.GetFolderPath(
