@@ -84,7 +84,7 @@ Partial Public Class frmMain
         End If
     End Sub
 
-    Private Sub BrowseFolderForTextBox(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnAnalyze3DDialog.Click
+    Private Sub BrowseAnalyze3DFolder(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnAnalyze3DDialog.Click
         Dim folder As String = AppHelpers.SelectFolder(Me, TxtAnalyze3DFolder.Text)
         If folder.Length > 0 Then
             TxtAnalyze3DFolder.Text = folder

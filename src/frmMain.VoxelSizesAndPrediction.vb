@@ -78,7 +78,7 @@ Partial Public Class frmMain
         End If
     End Sub
 
-    Private Sub BrowseSecondInverseAnalysisExe(ByVal sender As Object, ByVal e As EventArgs) Handles BtnAllInverseAnalysisDialog.Click
+    Private Sub BrowseBatchInverseAnalysisExe(ByVal sender As Object, ByVal e As EventArgs) Handles BtnAllInverseAnalysisDialog.Click
         ' Same seeding and empty-result rule as the first inverse-analysis browse.
         If Me.TxtAllInverseAnalysisExe.Text = String.Empty Then
             Me.TxtAllInverseAnalysisExe.Text = "C:\Program Files"
