@@ -66,19 +66,19 @@ Partial Public Class frmMain
     ''' <summary>
     ''' Each source radio button fills the 3D folder box with that source's default output folder.
     ''' </summary>
-    Private Sub ApplyDefaultOutputPath(ByVal sender As Object, ByVal e As System.EventArgs) Handles TwsRadio3d.CheckedChanged
+    Private Sub UseTwsOutputFor3d(ByVal sender As Object, ByVal e As System.EventArgs) Handles TwsRadio3d.CheckedChanged
         If TwsRadio3d.Checked Then
             TxtAnalyze3DFolder.Text = ClassifierFilePath
         End If
     End Sub
 
-    Private Sub ApplyDefaultInputPath(ByVal sender As Object, ByVal e As System.EventArgs) Handles PreprocessRadio3d.CheckedChanged
+    Private Sub UsePreprocessOutputFor3d(ByVal sender As Object, ByVal e As System.EventArgs) Handles PreprocessRadio3d.CheckedChanged
         If PreprocessRadio3d.Checked Then
             TxtAnalyze3DFolder.Text = DefaultPreprocessOutput
         End If
     End Sub
 
-    Private Sub ApplyDefaultTempPath(ByVal sender As Object, ByVal e As System.EventArgs) Handles CraftIt3dRadioButton.CheckedChanged
+    Private Sub UseCraftItOutputFor3d(ByVal sender As Object, ByVal e As System.EventArgs) Handles CraftIt3dRadioButton.CheckedChanged
         If CraftIt3dRadioButton.Checked Then
             TxtAnalyze3DFolder.Text = DefaultCraftItOutput1
         End If
