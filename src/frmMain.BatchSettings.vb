@@ -46,7 +46,7 @@ Partial Public Class frmMain
         Next
     End Function
 
-    Private Sub OpenSliceFromCounter(ByVal sender As Object, ByVal e As System.EventArgs) Handles RbnOverrayPreprocess.CheckedChanged
+    Private Sub RbnOverrayPreprocess_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles RbnOverrayPreprocess.CheckedChanged
         ' The trackbar value is 1-based. When it exceeds the number of class files, or is 0 with
         ' no images, nothing is shown. For example, value 3 shows item 2.
         If ClassFilePaths.Count < ImageTrackBar2.Value OrElse ImageTrackBar2.Value < 1 Then
@@ -55,8 +55,8 @@ Partial Public Class frmMain
         End If
     End Sub
 
-    Private Sub OpenSliceFromButton(ByVal sender As Object, ByVal e As System.EventArgs) Handles RbnOverrayOriginal.CheckedChanged
-        ' Same 1-based guard as OpenSliceFromCounter.
+    Private Sub RbnOverrayOriginal_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles RbnOverrayOriginal.CheckedChanged
+        ' Same 1-based guard as RbnOverrayPreprocess_CheckedChanged.
         If ClassFilePaths.Count < ImageTrackBar2.Value OrElse ImageTrackBar2.Value < 1 Then
         Else
             ShowOverlayImage(ClassFilePaths(ImageTrackBar2.Value - 1))
