@@ -671,11 +671,11 @@ Partial Public Class frmMain
     ''' <summary>
     ''' With WebBrowser1, the page opens inside the form. The next handler passes Nothing instead.
     ''' </summary>
-    Private Sub OpenResultFolderFiltered(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnDigits.Click
+    Private Sub OpenUriInForm(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnDigits.Click
         OpenUrl(TxtUri.Text, WebBrowser1)
     End Sub
 
-    Private Sub OpenResultFolder(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnDigitsOnBrowser.Click
+    Private Sub OpenUriInDefaultBrowser(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnDigitsOnBrowser.Click
         OpenUrl(TxtUri.Text, Nothing)
     End Sub
 
