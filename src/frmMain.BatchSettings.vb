@@ -683,7 +683,7 @@ Partial Public Class frmMain
     ''' CraftIT and TWS exclude each other. Unchecking the other box fires its own handler, which
     ''' disables its panel.
     ''' </summary>
-    Private Sub ToggleClassifierOption(ByVal sender As Object, ByVal e As System.EventArgs) Handles ChkAllCraftIT.CheckedChanged
+    Private Sub ToggleBatchCraftIT(ByVal sender As Object, ByVal e As System.EventArgs) Handles ChkAllCraftIT.CheckedChanged
         If ChkAllCraftIT.CheckState = CheckState.Checked Then
             PnlAllCraftIT.Enabled = True
             ChkAllTWS.CheckState = CheckState.Unchecked
@@ -694,9 +694,9 @@ Partial Public Class frmMain
 
 
     ''' <summary>
-    ''' This mirrors ToggleClassifierOption, and it also colours the box to show its state.
+    ''' This mirrors ToggleBatchCraftIT, and it also colours the box to show its state.
     ''' </summary>
-    Private Sub ToggleSecondaryOption(ByVal sender As Object, ByVal e As System.EventArgs) Handles ChkAllTWS.CheckedChanged
+    Private Sub ToggleBatchTws(ByVal sender As Object, ByVal e As System.EventArgs) Handles ChkAllTWS.CheckedChanged
         If ChkAllTWS.CheckState = CheckState.Checked Then
             PnlAllTWS.Enabled = True
             ChkAllCraftIT.CheckState = CheckState.Unchecked
