@@ -186,7 +186,7 @@ Partial Public Class frmMain
         Me.AnalyzeResultTimer2.Stop()
     End Sub
 
-    Private Sub OnEmptyEventOne(ByVal sender As Object, ByVal e As EventArgs) Handles AnalyzeTimer2.Disposed
+    Private Sub AnalyzeTimer2_Disposed(ByVal sender As Object, ByVal e As EventArgs) Handles AnalyzeTimer2.Disposed
     End Sub
 
     ''' <summary>
@@ -454,7 +454,7 @@ Partial Public Class frmMain
         AppHelpers.OpenWithAssociatedApplication("http://www.lab.example/3DAI/MIPHA/index.html")
     End Sub
 
-    Private Sub OnEmptyEventTwo(ByVal sender As Object, ByVal e As EventArgs) Handles InfoLabel.Click
+    Private Sub InfoLabel_Click(ByVal sender As Object, ByVal e As EventArgs) Handles InfoLabel.Click
     End Sub
 
     Private Sub OnEmptyStatusMessage(ByVal message As String)
