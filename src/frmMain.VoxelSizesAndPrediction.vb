@@ -382,7 +382,7 @@ Partial Public Class frmMain
     ''' The classifier list is reloaded first, and then the selection is cleared so no entry from
     ''' the old list stays chosen.
     ''' </summary>
-    Private Sub ResetFirstSelection(ByVal sender As Object, ByVal e As EventArgs) Handles BtnUpdateClassifier.Click
+    Private Sub ReloadClassifierList(ByVal sender As Object, ByVal e As EventArgs) Handles BtnUpdateClassifier.Click
         LoadClassifierModels()
         Me.ClassifierComboBox2.SelectedIndex = -1
     End Sub
@@ -390,7 +390,7 @@ Partial Public Class frmMain
     ''' <summary>
     ''' Same reload-then-clear order for the batch tab's classifier box.
     ''' </summary>
-    Private Sub ResetSecondSelection(ByVal sender As Object, ByVal e As EventArgs) Handles BtnAllUpdateClassifier.Click
+    Private Sub ReloadBatchClassifierList(ByVal sender As Object, ByVal e As EventArgs) Handles BtnAllUpdateClassifier.Click
         LoadClassifierModels()
         Me.CboAllClassifier.SelectedIndex = -1
     End Sub
