@@ -235,7 +235,7 @@ Partial Public Class frmMain
     ''' TxtPreprocessedWidth therefore still sends the batch boxes back to the originals in the
     ''' catch, even though their own width was valid.
     ''' </summary>
-    Private Sub UpdateAllScaledSizes(ByVal sender As Object, ByVal e As EventArgs) Handles OriginalVoxelSizeXTextBox.LostFocus
+    Private Sub UpdateScaledSizesFromOriginalX(ByVal sender As Object, ByVal e As EventArgs) Handles OriginalVoxelSizeXTextBox.LostFocus
         Try
             Me.TxtAllVoxelSizeX.Text = Format((CDbl(Me.OriginalVoxelSizeXTextBox.Text) * (Me.IscIn.getImageWidth / CDbl(Me.TxtAllPreprocessedWidth.Text))), "0.####")
             Me.TxtAllVoxelSizeY.Text = Format((CDbl(Me.TxtOriginalVoxelSizeY.Text) * (Me.IscIn.getImageWidth / CDbl(Me.TxtAllPreprocessedWidth.Text))), "0.####")
@@ -256,7 +256,7 @@ Partial Public Class frmMain
         End Try
     End Sub
 
-    Private Sub UpdateScaledSizesWithCopy(ByVal sender As Object, ByVal e As EventArgs) Handles TxtOriginalVoxelSizeY.LostFocus
+    Private Sub UpdateScaledSizesFromOriginalY(ByVal sender As Object, ByVal e As EventArgs) Handles TxtOriginalVoxelSizeY.LostFocus
         Try
             Me.TxtAllVoxelSizeX.Text = Format((CDbl(Me.OriginalVoxelSizeXTextBox.Text) * (Me.IscIn.getImageWidth / CDbl(Me.TxtAllPreprocessedWidth.Text))), "0.####")
             Me.TxtAllVoxelSizeY.Text = Format((CDbl(Me.TxtOriginalVoxelSizeY.Text) * (Me.IscIn.getImageWidth / CDbl(Me.TxtAllPreprocessedWidth.Text))), "0.####")
@@ -280,7 +280,7 @@ Partial Public Class frmMain
     ''' <summary>
     ''' Z is copied as typed into all three Z boxes, because only X and Y scale with width.
     ''' </summary>
-    Private Sub UpdateScaledSizesPartial(ByVal sender As Object, ByVal e As EventArgs) Handles TxtOriginalVoxelSizeX.LostFocus
+    Private Sub UpdateScaledSizesFromOriginalZ(ByVal sender As Object, ByVal e As EventArgs) Handles TxtOriginalVoxelSizeX.LostFocus
         Try
             Me.TxtAllVoxelSizeX.Text = Format((CDbl(Me.OriginalVoxelSizeXTextBox.Text) * (Me.IscIn.getImageWidth / CDbl(Me.TxtAllPreprocessedWidth.Text))), "0.####")
             Me.TxtAllVoxelSizeY.Text = Format((CDbl(Me.TxtOriginalVoxelSizeY.Text) * (Me.IscIn.getImageWidth / CDbl(Me.TxtAllPreprocessedWidth.Text))), "0.####")
