@@ -445,7 +445,7 @@ Partial Public Class frmMain
         If ValidateNumericValue(TxtPreprocessedWidth.Text, "前処理後のWidth") = False Then
             Exit Sub
         End If
-        RecalculateScaledSizesShort(sender, e)
+        RecalculateTabScaledVoxelSizes(sender, e)
         IscOutForcedPreprocess.clearImage()
         Dim singlePartScriptFolder As String = ""
         Dim singlePartFilter As String = ""

@@ -157,7 +157,7 @@ Partial Public Class frmMain
         End If
 
         UpdateScaledVoxelSizes()
-        UpdateScaledSizesShort()
+        UpdateTabScaledVoxelSizes()
 
     End Sub
 

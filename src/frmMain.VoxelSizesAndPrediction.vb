@@ -304,15 +304,15 @@ Partial Public Class frmMain
         End Try
     End Sub
 
-    Private Sub RecalculateScaledSizesShort(ByVal sender As Object, ByVal e As EventArgs) Handles TxtPreprocessedWidth.LostFocus
-        UpdateScaledSizesShort()
+    Private Sub RecalculateTabScaledVoxelSizes(ByVal sender As Object, ByVal e As EventArgs) Handles TxtPreprocessedWidth.LostFocus
+        UpdateTabScaledVoxelSizes()
     End Sub
 
     ''' <summary>
     ''' This uses only the per-tab width. The batch tab scales with its own width in
     ''' UpdateScaledVoxelSizes.
     ''' </summary>
-    Private Sub UpdateScaledSizesShort()
+    Private Sub UpdateTabScaledVoxelSizes()
         Try
             Me.VoxelSizeXBox.Text = Format((CDbl(Me.OriginalVoxelSizeXTextBox.Text) * (Me.IscIn.getImageWidth / CDbl(Me.TxtPreprocessedWidth.Text))), "0.####")
             Me.VoxelSizeYBox.Text = Format((CDbl(Me.TxtOriginalVoxelSizeY.Text) * (Me.IscIn.getImageWidth / CDbl(Me.TxtPreprocessedWidth.Text))), "0.####")
