@@ -195,9 +195,9 @@ Partial Public Class frmMain
     Private Sub BrowseBatchAnalyzeFolder(ByVal sender As Object, ByVal e As EventArgs) Handles BtnAllAnalyzeFolderDialog.Click
         Dim selected As String
         If Me.TxtAllAnalyzeFolder.Text = "" Then
-            Dim x As String = System.Environment.GetFolderPath(
+            Dim folder As String = System.Environment.GetFolderPath(
                 System.Environment.SpecialFolder.Personal)
-            Me.TxtAllAnalyzeFolder.Text = x
+            Me.TxtAllAnalyzeFolder.Text = folder
         End If
         selected = AppHelpers.SelectFolder(Me, Me.TxtAllAnalyzeFolder.Text)
         If selected.Length > 0 Then
