@@ -431,7 +431,7 @@ Partial Public Class frmMain
     ''' The input folder must exist. The results CSV path sits under AppHelpers.CdefInputImageFolder
     ''' in WorkingDir.
     ''' </summary>
-    Private Sub RunAnalysis(ByVal sender As Object, ByVal e As EventArgs) Handles BtnNewMacro.Click
+    Private Sub RecordNewMacro(ByVal sender As Object, ByVal e As EventArgs) Handles BtnNewMacro.Click
         If (Not AppHelpers.FolderExists(Me.InputFolderBox.Text)) Then
             MsgBox("入力画像フォルダを指定してください。", MsgBoxStyle.Critical, "エラー")
             Exit Sub
