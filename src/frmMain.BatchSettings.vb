@@ -139,7 +139,7 @@ Partial Public Class frmMain
             TxtExcelExe.Text = "C:\Program Files"
         End If
         ' An empty box is seeded first, so the dialog opens at a real folder.
-        Dim selected As String = AppHelpers.SelectOpenFile(Me, TxtExcelExe.Text, "excel.exe", "EXEファイル(*.exe)|*.exe", 2, "C:\")
+        Dim selected As String = AppHelpers.SelectOpenFile(Me, TxtExcelExe.Text, "excel.exe", "EXEファイル(*.exe)|*.exe", OpenFileDialogMode.FileOpen, "C:\")
         If selected.Length > 0 Then
             TxtExcelExe.Text = selected
         End If
@@ -153,7 +153,7 @@ Partial Public Class frmMain
                     Environment.SpecialFolder.Personal)
             TxtExcelData.Text = folder
         End If
-        Dim selected As String = AppHelpers.SelectOpenFile(Me, TxtExcelData.Text, "", "CSVファイル(*.csv)|*.csv|すべてのファイル(*.*)|*.*", 2, "C:\")
+        Dim selected As String = AppHelpers.SelectOpenFile(Me, TxtExcelData.Text, "", "CSVファイル(*.csv)|*.csv|すべてのファイル(*.*)|*.*", OpenFileDialogMode.FileOpen, "C:\")
         If selected.Length > 0 Then
             TxtExcelData.Text = selected
         End If
@@ -225,7 +225,7 @@ Partial Public Class frmMain
     ''' Settings are saved under the application folder by default.
     ''' </summary>
     Private Sub SaveSettingsFile(ByVal sender As Object, ByVal e As System.EventArgs) Handles SaveSettingsToolStripMenuItem.Click
-        Dim selected As String = AppHelpers.SelectSaveFile(Me, AppHelpers.AppDirectory, "", "設定ファイル(*.config)|*.config|すべてのファイル(*.*)|*.*", 1)
+        Dim selected As String = AppHelpers.SelectSaveFile(Me, AppHelpers.AppDirectory, "", "設定ファイル(*.config)|*.config|すべてのファイル(*.*)|*.*", OpenFileDialogMode.FileSave)
         If selected.Length > 0 Then
             SaveParameterSettings(selected, False, "")
         End If

@@ -72,7 +72,7 @@ Partial Public Class frmMain
         If Me.TxtInverseAnalysisExe.Text = String.Empty Then
             Me.TxtInverseAnalysisExe.Text = "C:\Program Files"
         End If
-        Dim selected As String = AppHelpers.SelectFile(Me, Me.TxtInverseAnalysisExe.Text, "InverseAnalysis.exe", "EXEファイル(*.exe)|*.exe", 2, "C:\")                          'OpenFileDialogクラス
+        Dim selected As String = AppHelpers.SelectFile(Me, Me.TxtInverseAnalysisExe.Text, "InverseAnalysis.exe", "EXEファイル(*.exe)|*.exe", OpenFileDialogMode.FileOpen, "C:\")                          'OpenFileDialogクラス
         If selected.Length > 0 Then
             Me.TxtInverseAnalysisExe.Text = selected
         End If
@@ -83,7 +83,7 @@ Partial Public Class frmMain
         If Me.TxtAllInverseAnalysisExe.Text = String.Empty Then
             Me.TxtAllInverseAnalysisExe.Text = "C:\Program Files"
         End If
-        Dim selected As String = AppHelpers.SelectFile(Me, Me.TxtAllInverseAnalysisExe.Text, "InverseAnalysis.exe", "EXEファイル(*.exe)|*.exe", 2, "C:\")                          'OpenFileDialogクラス
+        Dim selected As String = AppHelpers.SelectFile(Me, Me.TxtAllInverseAnalysisExe.Text, "InverseAnalysis.exe", "EXEファイル(*.exe)|*.exe", OpenFileDialogMode.FileOpen, "C:\")                          'OpenFileDialogクラス
         If selected.Length > 0 Then
             Me.TxtAllInverseAnalysisExe.Text = selected
         End If
@@ -421,7 +421,7 @@ Partial Public Class frmMain
         If Me.TxtAllAvizoAmiraPath.Text = String.Empty Then
             Me.TxtAllAvizoAmiraPath.Text = "C:\Program Files"
         End If
-        Dim selected As String = AppHelpers.SelectFile(Me, Me.TxtAllAvizoAmiraPath.Text, "Avizo.exe", "EXEファイル(*.exe)|*.exe", 2, "C:\")                          'OpenFileDialogクラス
+        Dim selected As String = AppHelpers.SelectFile(Me, Me.TxtAllAvizoAmiraPath.Text, "Avizo.exe", "EXEファイル(*.exe)|*.exe", OpenFileDialogMode.FileOpen, "C:\")                          'OpenFileDialogクラス
         If selected.Length > 0 Then
             Me.TxtAllAvizoAmiraPath.Text = selected
         End If
@@ -522,17 +522,17 @@ Partial Public Class frmMain
 
     '特性推定・推定モデル作成のファイル参照
     Private Sub BrowsePredictionModelFile(ByVal sender As Object, ByVal e As EventArgs) Handles PredictionModelFileSelectButton.Click
-        Dim selected As String = AppHelpers.SelectOpenFile(Me, Me.PredictionModelFilePathTextBox.Text, "", "推定モデル|*.npr", 2)
+        Dim selected As String = AppHelpers.SelectOpenFile(Me, Me.PredictionModelFilePathTextBox.Text, "", "推定モデル|*.npr", OpenFileDialogMode.FileOpen)
         If selected.Length > 0 Then Me.PredictionModelFilePathTextBox.Text = selected
     End Sub
 
     Private Sub BrowseOrganizationDataFile(ByVal sender As Object, ByVal e As EventArgs) Handles OrganizationDataFileSelectButton.Click
-        Dim selected As String = AppHelpers.SelectOpenFile(Me, Me.OrganizationDataFilePathTextBox.Text, "", "組織データ|*.csv", 2)
+        Dim selected As String = AppHelpers.SelectOpenFile(Me, Me.OrganizationDataFilePathTextBox.Text, "", "組織データ|*.csv", OpenFileDialogMode.FileOpen)
         If selected.Length > 0 Then Me.OrganizationDataFilePathTextBox.Text = selected
     End Sub
 
     Private Sub BrowseOrganizationCharacteristicsDataFile(ByVal sender As Object, ByVal e As EventArgs) Handles OrganizationCharacteristicsDataFileSelectButton.Click
-        Dim selected As String = AppHelpers.SelectOpenFile(Me, Me.OrganizationCharacteristicsDataFilePathTextBox.Text, "", "組織特性データ|*.csv", 2)
+        Dim selected As String = AppHelpers.SelectOpenFile(Me, Me.OrganizationCharacteristicsDataFilePathTextBox.Text, "", "組織特性データ|*.csv", OpenFileDialogMode.FileOpen)
         If selected.Length > 0 Then Me.OrganizationCharacteristicsDataFilePathTextBox.Text = selected
     End Sub
 
