@@ -46,7 +46,7 @@ Partial Public Class frmMain
         Next
     End Function
 
-    Private Sub OpenSliceFromCounter(ByVal sender As Object, ByVal e As System.EventArgs) Handles RbnOverrayPreprocess.CheckedChanged
+    Private Sub RbnOverrayPreprocess_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles RbnOverrayPreprocess.CheckedChanged
         ' The trackbar value is 1-based. When it exceeds the number of class files, or is 0 with
         ' no images, nothing is shown. For example, value 3 shows item 2.
         If ClassFilePaths.Count < ImageTrackBar2.Value OrElse ImageTrackBar2.Value < 1 Then
@@ -55,8 +55,8 @@ Partial Public Class frmMain
         End If
     End Sub
 
-    Private Sub OpenSliceFromButton(ByVal sender As Object, ByVal e As System.EventArgs) Handles RbnOverrayOriginal.CheckedChanged
-        ' Same 1-based guard as OpenSliceFromCounter.
+    Private Sub RbnOverrayOriginal_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles RbnOverrayOriginal.CheckedChanged
+        ' Same 1-based guard as RbnOverrayPreprocess_CheckedChanged.
         If ClassFilePaths.Count < ImageTrackBar2.Value OrElse ImageTrackBar2.Value < 1 Then
         Else
             ShowOverlayImage(ClassFilePaths(ImageTrackBar2.Value - 1))
@@ -66,25 +66,25 @@ Partial Public Class frmMain
     ''' <summary>
     ''' Each source radio button fills the 3D folder box with that source's default output folder.
     ''' </summary>
-    Private Sub ApplyDefaultOutputPath(ByVal sender As Object, ByVal e As System.EventArgs) Handles TwsRadio3d.CheckedChanged
+    Private Sub UseTwsOutputFor3d(ByVal sender As Object, ByVal e As System.EventArgs) Handles TwsRadio3d.CheckedChanged
         If TwsRadio3d.Checked Then
             TxtAnalyze3DFolder.Text = DefaultTwsOutput
         End If
     End Sub
 
-    Private Sub ApplyDefaultInputPath(ByVal sender As Object, ByVal e As System.EventArgs) Handles PreprocessRadio3d.CheckedChanged
+    Private Sub UsePreprocessOutputFor3d(ByVal sender As Object, ByVal e As System.EventArgs) Handles PreprocessRadio3d.CheckedChanged
         If PreprocessRadio3d.Checked Then
             TxtAnalyze3DFolder.Text = DefaultPreprocessOutput
         End If
     End Sub
 
-    Private Sub ApplyDefaultTempPath(ByVal sender As Object, ByVal e As System.EventArgs) Handles CraftIt3dRadioButton.CheckedChanged
+    Private Sub UseCraftItOutputFor3d(ByVal sender As Object, ByVal e As System.EventArgs) Handles CraftIt3dRadioButton.CheckedChanged
         If CraftIt3dRadioButton.Checked Then
             TxtAnalyze3DFolder.Text = DefaultCraftItOutput1
         End If
     End Sub
 
-    Private Sub BrowseFolderForTextBox(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnAnalyze3DDialog.Click
+    Private Sub BrowseAnalyze3DFolder(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnAnalyze3DDialog.Click
         Dim folder As String = AppHelpers.SelectFolder(Me, TxtAnalyze3DFolder.Text)
         If folder.Length > 0 Then
             TxtAnalyze3DFolder.Text = folder
@@ -96,27 +96,27 @@ Partial Public Class frmMain
     ''' The voxel sizes on the 2D tab and the 3D tab mirror each other. Each box copies to its
     ''' partner when it loses focus, so the last edit wins.
     ''' </summary>
-    Private Sub CopyTextBoxValue1(ByVal sender As Object, ByVal e As System.EventArgs) Handles VoxelSizeXBox.LostFocus
+    Private Sub CopyVoxelSizeXTo3d(ByVal sender As Object, ByVal e As System.EventArgs) Handles VoxelSizeXBox.LostFocus
         TxtVoxelSize3dX.Text = VoxelSizeXBox.Text
     End Sub
 
-    Private Sub CopyTextBoxValue2(ByVal sender As Object, ByVal e As System.EventArgs) Handles VoxelSizeYBox.LostFocus
+    Private Sub CopyVoxelSizeYTo3d(ByVal sender As Object, ByVal e As System.EventArgs) Handles VoxelSizeYBox.LostFocus
         TxtVoxelSize3dY.Text = VoxelSizeYBox.Text
     End Sub
 
-    Private Sub CopyTextBoxValue3(ByVal sender As Object, ByVal e As System.EventArgs) Handles VoxelSizeZBox.LostFocus
+    Private Sub CopyVoxelSizeZTo3d(ByVal sender As Object, ByVal e As System.EventArgs) Handles VoxelSizeZBox.LostFocus
         TxtVoxelSize3dZ.Text = VoxelSizeZBox.Text
     End Sub
 
-    Private Sub CopyTextBoxValue4(ByVal sender As Object, ByVal e As System.EventArgs) Handles TxtVoxelSize3dX.LostFocus
+    Private Sub CopyVoxelSize3dXTo2d(ByVal sender As Object, ByVal e As System.EventArgs) Handles TxtVoxelSize3dX.LostFocus
         VoxelSizeXBox.Text = TxtVoxelSize3dX.Text
     End Sub
 
-    Private Sub CopyTextBoxValue5(ByVal sender As Object, ByVal e As System.EventArgs) Handles TxtVoxelSize3dY.LostFocus
+    Private Sub CopyVoxelSize3dYTo2d(ByVal sender As Object, ByVal e As System.EventArgs) Handles TxtVoxelSize3dY.LostFocus
         VoxelSizeYBox.Text = TxtVoxelSize3dY.Text
     End Sub
 
-    Private Sub CopyTextBoxValue6(ByVal sender As Object, ByVal e As System.EventArgs) Handles TxtVoxelSize3dZ.LostFocus
+    Private Sub CopyVoxelSize3dZTo2d(ByVal sender As Object, ByVal e As System.EventArgs) Handles TxtVoxelSize3dZ.LostFocus
         VoxelSizeZBox.Text = TxtVoxelSize3dZ.Text
     End Sub
 
@@ -139,7 +139,7 @@ Partial Public Class frmMain
             TxtExcelExe.Text = "C:\Program Files"
         End If
         ' An empty box is seeded first, so the dialog opens at a real folder.
-        Dim selected As String = AppHelpers.SelectOpenFile(Me, TxtExcelExe.Text, "excel.exe", "EXEファイル(*.exe)|*.exe", 2, "C:\")
+        Dim selected As String = AppHelpers.SelectOpenFile(Me, TxtExcelExe.Text, "excel.exe", "EXEファイル(*.exe)|*.exe", OpenFileDialogMode.FileOpen, "C:\")
         If selected.Length > 0 Then
             TxtExcelExe.Text = selected
         End If
@@ -153,14 +153,14 @@ Partial Public Class frmMain
                     Environment.SpecialFolder.Personal)
             TxtExcelData.Text = folder
         End If
-        Dim selected As String = AppHelpers.SelectOpenFile(Me, TxtExcelData.Text, "", "CSVファイル(*.csv)|*.csv|すべてのファイル(*.*)|*.*", 2, "C:\")
+        Dim selected As String = AppHelpers.SelectOpenFile(Me, TxtExcelData.Text, "", "CSVファイル(*.csv)|*.csv|すべてのファイル(*.*)|*.*", OpenFileDialogMode.FileOpen, "C:\")
         If selected.Length > 0 Then
             TxtExcelData.Text = selected
         End If
 
     End Sub
 
-    Private Sub BrowseInputFolder(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnAnalyzeOutFolderDialog.Click
+    Private Sub BrowseCsvOutputFolder(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnAnalyzeOutFolderDialog.Click
         If TxtAnalyzeCsvOutputFolder.Text = "" Then
             Dim folder As String
 
@@ -179,7 +179,7 @@ Partial Public Class frmMain
 
     End Sub
 
-    Private Sub BrowseOutputFolder(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnAnalyzeOutFolderDialog3d.Click
+    Private Sub BrowseCsvOutputFolder3d(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnAnalyzeOutFolderDialog3d.Click
         If TxtAnalyzeCsvOutputFolder3d.Text = "" Then
             Dim folder As String
 
@@ -200,11 +200,11 @@ Partial Public Class frmMain
     ''' <summary>
     ''' The 2D and 3D CSV output folders are kept equal in both directions.
     ''' </summary>
-    Private Sub CopyTextBoxValue7(ByVal sender As Object, ByVal e As System.EventArgs) Handles TxtAnalyzeCsvOutputFolder.LostFocus
+    Private Sub CopyCsvOutputFolderTo3d(ByVal sender As Object, ByVal e As System.EventArgs) Handles TxtAnalyzeCsvOutputFolder.LostFocus
         TxtAnalyzeCsvOutputFolder3d.Text = TxtAnalyzeCsvOutputFolder.Text
     End Sub
 
-    Private Sub CopyTextBoxValue8(ByVal sender As Object, ByVal e As System.EventArgs) Handles TxtAnalyzeCsvOutputFolder3d.LostFocus
+    Private Sub CopyCsvOutputFolder3dTo2d(ByVal sender As Object, ByVal e As System.EventArgs) Handles TxtAnalyzeCsvOutputFolder3d.LostFocus
         TxtAnalyzeCsvOutputFolder.Text = TxtAnalyzeCsvOutputFolder3d.Text
     End Sub
 
@@ -225,7 +225,7 @@ Partial Public Class frmMain
     ''' Settings are saved under the application folder by default.
     ''' </summary>
     Private Sub SaveSettingsFile(ByVal sender As Object, ByVal e As System.EventArgs) Handles SaveSettingsToolStripMenuItem.Click
-        Dim selected As String = AppHelpers.SelectSaveFile(Me, AppHelpers.AppDirectory, "", "設定ファイル(*.config)|*.config|すべてのファイル(*.*)|*.*", 1)
+        Dim selected As String = AppHelpers.SelectSaveFile(Me, AppHelpers.AppDirectory, "", "設定ファイル(*.config)|*.config|すべてのファイル(*.*)|*.*", OpenFileDialogMode.FileSave)
         If selected.Length > 0 Then
             SaveParameterSettings(selected, False, "")
         End If
@@ -256,7 +256,7 @@ Partial Public Class frmMain
 
     End Sub
 
-    Private Sub UpdateStepToggle1(ByVal sender As Object, ByVal e As System.EventArgs) Handles ChkAllProcess.CheckedChanged
+    Private Sub UpdateProcessStepToggle(ByVal sender As Object, ByVal e As System.EventArgs) Handles ChkAllProcess.CheckedChanged
         ' CheckState converts to Boolean. Unchecked is False, and Checked or Indeterminate is
         ' True.
         GrpAllProcess.Enabled = ChkAllProcess.CheckState
@@ -268,7 +268,7 @@ Partial Public Class frmMain
 
     End Sub
 
-    Private Sub UpdateStepToggle2(ByVal sender As Object, ByVal e As System.EventArgs) Handles ChkAll2dAnalysis.CheckedChanged
+    Private Sub Update2dAnalysisStepToggle(ByVal sender As Object, ByVal e As System.EventArgs) Handles ChkAll2dAnalysis.CheckedChanged
         GrpAll2dAnalysis.Enabled = ChkAll2dAnalysis.CheckState
         If ChkAll2dAnalysis.CheckState = CheckState.Checked Then
             ChkAll2dAnalysis.BackColor = Color.GreenYellow
@@ -671,11 +671,11 @@ Partial Public Class frmMain
     ''' <summary>
     ''' With WebBrowser1, the page opens inside the form. The next handler passes Nothing instead.
     ''' </summary>
-    Private Sub OpenResultFolderFiltered(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnDigits.Click
+    Private Sub OpenUriInForm(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnDigits.Click
         OpenUrl(TxtUri.Text, WebBrowser1)
     End Sub
 
-    Private Sub OpenResultFolder(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnDigitsOnBrowser.Click
+    Private Sub OpenUriInDefaultBrowser(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnDigitsOnBrowser.Click
         OpenUrl(TxtUri.Text, Nothing)
     End Sub
 
@@ -683,7 +683,7 @@ Partial Public Class frmMain
     ''' CraftIT and TWS exclude each other. Unchecking the other box fires its own handler, which
     ''' disables its panel.
     ''' </summary>
-    Private Sub ToggleClassifierOption(ByVal sender As Object, ByVal e As System.EventArgs) Handles ChkAllCraftIT.CheckedChanged
+    Private Sub ToggleBatchCraftIT(ByVal sender As Object, ByVal e As System.EventArgs) Handles ChkAllCraftIT.CheckedChanged
         If ChkAllCraftIT.CheckState = CheckState.Checked Then
             PnlAllCraftIT.Enabled = True
             ChkAllTWS.CheckState = CheckState.Unchecked
@@ -694,9 +694,9 @@ Partial Public Class frmMain
 
 
     ''' <summary>
-    ''' This mirrors ToggleClassifierOption, and it also colours the box to show its state.
+    ''' This mirrors ToggleBatchCraftIT, and it also colours the box to show its state.
     ''' </summary>
-    Private Sub ToggleSecondaryOption(ByVal sender As Object, ByVal e As System.EventArgs) Handles ChkAllTWS.CheckedChanged
+    Private Sub ToggleBatchTws(ByVal sender As Object, ByVal e As System.EventArgs) Handles ChkAllTWS.CheckedChanged
         If ChkAllTWS.CheckState = CheckState.Checked Then
             PnlAllTWS.Enabled = True
             ChkAllCraftIT.CheckState = CheckState.Unchecked
@@ -707,7 +707,7 @@ Partial Public Class frmMain
         End If
     End Sub
 
-    Private Sub UpdateStepToggle3(ByVal sender As Object, ByVal e As System.EventArgs) Handles ChkAll3dAnalysis.CheckedChanged
+    Private Sub Update3dAnalysisStepToggle(ByVal sender As Object, ByVal e As System.EventArgs) Handles ChkAll3dAnalysis.CheckedChanged
         GrpAll3dAnalysis.Enabled = ChkAll3dAnalysis.CheckState
         If ChkAll3dAnalysis.CheckState = CheckState.Checked Then
             ChkAll3dAnalysis.BackColor = Color.GreenYellow
@@ -716,7 +716,7 @@ Partial Public Class frmMain
         End If
     End Sub
 
-    Private Sub ValidateInputFolder(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnAllOutDialogPreprocess.Click
+    Private Sub BrowseBatchPreprocessOutputFolder(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnAllOutDialogPreprocess.Click
         If TxtAllOutputFolderPreprocess.Text = "" Then
             TxtAllOutputFolderPreprocess.Text = DefaultPreprocessOutput
         End If
@@ -742,14 +742,14 @@ Partial Public Class frmMain
         End If
     End Sub
 
-    Private Sub ValidateOutputFolder(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnAllOutDialogTws.Click
+    Private Sub BrowseBatchTwsOutputFolder(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnAllOutDialogTws.Click
         If TxtAllOutputFolderTws.Text = "" Then
             TxtAllOutputFolderTws.Text = DefaultTwsOutput
         End If
 
         Dim selected As String = AppHelpers.SelectFolder(Me, TxtAllOutputFolderTws.Text)
         If selected.Length > 0 Then
-            ' The same input/output check as ValidateInputFolder, for the TWS output.
+            ' The same input/output check as BrowseBatchPreprocessOutputFolder, for the TWS output.
             If selected = InputFolderBox.Text Then
                 MsgBox("入力画像フォルダと出力画像フォルダは同じフォルダを指定できません。", MsgBoxStyle.Critical, "エラー")
                 Exit Sub
@@ -767,7 +767,7 @@ Partial Public Class frmMain
 
     End Sub
 
-    Private Sub BrowseWorkingFolder2(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnAllAnalyzeOutFolderDialog.Click
+    Private Sub BrowseBatchCsvOutputFolder(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnAllAnalyzeOutFolderDialog.Click
         If TxtAllAnalyzeCsvOutputFolder.Text = "" Then
             Dim folder As String
 

@@ -72,18 +72,18 @@ Partial Public Class frmMain
         If Me.TxtInverseAnalysisExe.Text = String.Empty Then
             Me.TxtInverseAnalysisExe.Text = "C:\Program Files"
         End If
-        Dim selected As String = AppHelpers.SelectFile(Me, Me.TxtInverseAnalysisExe.Text, "InverseAnalysis.exe", "EXEファイル(*.exe)|*.exe", 2, "C:\")                          'OpenFileDialogクラス
+        Dim selected As String = AppHelpers.SelectFile(Me, Me.TxtInverseAnalysisExe.Text, "InverseAnalysis.exe", "EXEファイル(*.exe)|*.exe", OpenFileDialogMode.FileOpen, "C:\")                          'OpenFileDialogクラス
         If selected.Length > 0 Then
             Me.TxtInverseAnalysisExe.Text = selected
         End If
     End Sub
 
-    Private Sub BrowseSecondInverseAnalysisExe(ByVal sender As Object, ByVal e As EventArgs) Handles BtnAllInverseAnalysisDialog.Click
+    Private Sub BrowseBatchInverseAnalysisExe(ByVal sender As Object, ByVal e As EventArgs) Handles BtnAllInverseAnalysisDialog.Click
         ' Same seeding and empty-result rule as the first inverse-analysis browse.
         If Me.TxtAllInverseAnalysisExe.Text = String.Empty Then
             Me.TxtAllInverseAnalysisExe.Text = "C:\Program Files"
         End If
-        Dim selected As String = AppHelpers.SelectFile(Me, Me.TxtAllInverseAnalysisExe.Text, "InverseAnalysis.exe", "EXEファイル(*.exe)|*.exe", 2, "C:\")                          'OpenFileDialogクラス
+        Dim selected As String = AppHelpers.SelectFile(Me, Me.TxtAllInverseAnalysisExe.Text, "InverseAnalysis.exe", "EXEファイル(*.exe)|*.exe", OpenFileDialogMode.FileOpen, "C:\")                          'OpenFileDialogクラス
         If selected.Length > 0 Then
             Me.TxtAllInverseAnalysisExe.Text = selected
         End If
@@ -186,18 +186,18 @@ Partial Public Class frmMain
         Me.AnalyzeResultTimer2.Stop()
     End Sub
 
-    Private Sub OnEmptyEventOne(ByVal sender As Object, ByVal e As EventArgs) Handles AnalyzeTimer2.Disposed
+    Private Sub AnalyzeTimer2_Disposed(ByVal sender As Object, ByVal e As EventArgs) Handles AnalyzeTimer2.Disposed
     End Sub
 
     ''' <summary>
     ''' An empty folder box starts at the user's Documents folder.
     ''' </summary>
-    Private Sub BrowseWorkingFolder(ByVal sender As Object, ByVal e As EventArgs) Handles BtnAllAnalyzeFolderDialog.Click
+    Private Sub BrowseBatchAnalyzeFolder(ByVal sender As Object, ByVal e As EventArgs) Handles BtnAllAnalyzeFolderDialog.Click
         Dim selected As String
         If Me.TxtAllAnalyzeFolder.Text = "" Then
-            Dim x As String = System.Environment.GetFolderPath(
+            Dim folder As String = System.Environment.GetFolderPath(
                 System.Environment.SpecialFolder.Personal)
-            Me.TxtAllAnalyzeFolder.Text = x
+            Me.TxtAllAnalyzeFolder.Text = folder
         End If
         selected = AppHelpers.SelectFolder(Me, Me.TxtAllAnalyzeFolder.Text)
         If selected.Length > 0 Then
@@ -235,7 +235,7 @@ Partial Public Class frmMain
     ''' TxtPreprocessedWidth therefore still sends the batch boxes back to the originals in the
     ''' catch, even though their own width was valid.
     ''' </summary>
-    Private Sub UpdateAllScaledSizes(ByVal sender As Object, ByVal e As EventArgs) Handles OriginalVoxelSizeXTextBox.LostFocus
+    Private Sub UpdateScaledSizesFromOriginalX(ByVal sender As Object, ByVal e As EventArgs) Handles OriginalVoxelSizeXTextBox.LostFocus
         Try
             Me.TxtAllVoxelSizeX.Text = Format((CDbl(Me.OriginalVoxelSizeXTextBox.Text) * (Me.IscIn.getImageWidth / CDbl(Me.TxtAllPreprocessedWidth.Text))), "0.####")
             Me.TxtAllVoxelSizeY.Text = Format((CDbl(Me.TxtOriginalVoxelSizeY.Text) * (Me.IscIn.getImageWidth / CDbl(Me.TxtAllPreprocessedWidth.Text))), "0.####")
@@ -256,7 +256,7 @@ Partial Public Class frmMain
         End Try
     End Sub
 
-    Private Sub UpdateScaledSizesWithCopy(ByVal sender As Object, ByVal e As EventArgs) Handles TxtOriginalVoxelSizeY.LostFocus
+    Private Sub UpdateScaledSizesFromOriginalY(ByVal sender As Object, ByVal e As EventArgs) Handles TxtOriginalVoxelSizeY.LostFocus
         Try
             Me.TxtAllVoxelSizeX.Text = Format((CDbl(Me.OriginalVoxelSizeXTextBox.Text) * (Me.IscIn.getImageWidth / CDbl(Me.TxtAllPreprocessedWidth.Text))), "0.####")
             Me.TxtAllVoxelSizeY.Text = Format((CDbl(Me.TxtOriginalVoxelSizeY.Text) * (Me.IscIn.getImageWidth / CDbl(Me.TxtAllPreprocessedWidth.Text))), "0.####")
@@ -280,7 +280,7 @@ Partial Public Class frmMain
     ''' <summary>
     ''' Z is copied as typed into all three Z boxes, because only X and Y scale with width.
     ''' </summary>
-    Private Sub UpdateScaledSizesPartial(ByVal sender As Object, ByVal e As EventArgs) Handles TxtOriginalVoxelSizeX.LostFocus
+    Private Sub UpdateScaledSizesFromOriginalZ(ByVal sender As Object, ByVal e As EventArgs) Handles TxtOriginalVoxelSizeX.LostFocus
         Try
             Me.TxtAllVoxelSizeX.Text = Format((CDbl(Me.OriginalVoxelSizeXTextBox.Text) * (Me.IscIn.getImageWidth / CDbl(Me.TxtAllPreprocessedWidth.Text))), "0.####")
             Me.TxtAllVoxelSizeY.Text = Format((CDbl(Me.TxtOriginalVoxelSizeY.Text) * (Me.IscIn.getImageWidth / CDbl(Me.TxtAllPreprocessedWidth.Text))), "0.####")
@@ -304,15 +304,15 @@ Partial Public Class frmMain
         End Try
     End Sub
 
-    Private Sub RecalculateScaledSizesShort(ByVal sender As Object, ByVal e As EventArgs) Handles TxtPreprocessedWidth.LostFocus
-        UpdateScaledSizesShort()
+    Private Sub RecalculateTabScaledVoxelSizes(ByVal sender As Object, ByVal e As EventArgs) Handles TxtPreprocessedWidth.LostFocus
+        UpdateTabScaledVoxelSizes()
     End Sub
 
     ''' <summary>
     ''' This uses only the per-tab width. The batch tab scales with its own width in
     ''' UpdateScaledVoxelSizes.
     ''' </summary>
-    Private Sub UpdateScaledSizesShort()
+    Private Sub UpdateTabScaledVoxelSizes()
         Try
             Me.VoxelSizeXBox.Text = Format((CDbl(Me.OriginalVoxelSizeXTextBox.Text) * (Me.IscIn.getImageWidth / CDbl(Me.TxtPreprocessedWidth.Text))), "0.####")
             Me.VoxelSizeYBox.Text = Format((CDbl(Me.TxtOriginalVoxelSizeY.Text) * (Me.IscIn.getImageWidth / CDbl(Me.TxtPreprocessedWidth.Text))), "0.####")
@@ -382,7 +382,7 @@ Partial Public Class frmMain
     ''' The classifier list is reloaded first, and then the selection is cleared so no entry from
     ''' the old list stays chosen.
     ''' </summary>
-    Private Sub ResetFirstSelection(ByVal sender As Object, ByVal e As EventArgs) Handles BtnUpdateClassifier.Click
+    Private Sub ReloadClassifierList(ByVal sender As Object, ByVal e As EventArgs) Handles BtnUpdateClassifier.Click
         LoadClassifierModels()
         Me.ClassifierComboBox2.SelectedIndex = -1
     End Sub
@@ -390,7 +390,7 @@ Partial Public Class frmMain
     ''' <summary>
     ''' Same reload-then-clear order for the batch tab's classifier box.
     ''' </summary>
-    Private Sub ResetSecondSelection(ByVal sender As Object, ByVal e As EventArgs) Handles BtnAllUpdateClassifier.Click
+    Private Sub ReloadBatchClassifierList(ByVal sender As Object, ByVal e As EventArgs) Handles BtnAllUpdateClassifier.Click
         LoadClassifierModels()
         Me.CboAllClassifier.SelectedIndex = -1
     End Sub
@@ -421,7 +421,7 @@ Partial Public Class frmMain
         If Me.TxtAllAvizoAmiraPath.Text = String.Empty Then
             Me.TxtAllAvizoAmiraPath.Text = "C:\Program Files"
         End If
-        Dim selected As String = AppHelpers.SelectFile(Me, Me.TxtAllAvizoAmiraPath.Text, "Avizo.exe", "EXEファイル(*.exe)|*.exe", 2, "C:\")                          'OpenFileDialogクラス
+        Dim selected As String = AppHelpers.SelectFile(Me, Me.TxtAllAvizoAmiraPath.Text, "Avizo.exe", "EXEファイル(*.exe)|*.exe", OpenFileDialogMode.FileOpen, "C:\")                          'OpenFileDialogクラス
         If selected.Length > 0 Then
             Me.TxtAllAvizoAmiraPath.Text = selected
         End If
@@ -431,7 +431,7 @@ Partial Public Class frmMain
     ''' The input folder must exist. The results CSV path sits under AppHelpers.CdefInputImageFolder
     ''' in WorkingDir.
     ''' </summary>
-    Private Sub RunAnalysis(ByVal sender As Object, ByVal e As EventArgs) Handles BtnNewMacro.Click
+    Private Sub RecordNewMacro(ByVal sender As Object, ByVal e As EventArgs) Handles BtnNewMacro.Click
         If (Not AppHelpers.FolderExists(Me.InputFolderBox.Text)) Then
             MsgBox("入力画像フォルダを指定してください。", MsgBoxStyle.Critical, "エラー")
             Exit Sub
@@ -454,7 +454,7 @@ Partial Public Class frmMain
         AppHelpers.OpenWithAssociatedApplication("http://www.lab.example/3DAI/MIPHA/index.html")
     End Sub
 
-    Private Sub OnEmptyEventTwo(ByVal sender As Object, ByVal e As EventArgs) Handles InfoLabel.Click
+    Private Sub InfoLabel_Click(ByVal sender As Object, ByVal e As EventArgs) Handles InfoLabel.Click
     End Sub
 
     Private Sub OnEmptyStatusMessage(ByVal message As String)
@@ -522,17 +522,17 @@ Partial Public Class frmMain
 
     '特性推定・推定モデル作成のファイル参照
     Private Sub BrowsePredictionModelFile(ByVal sender As Object, ByVal e As EventArgs) Handles PredictionModelFileSelectButton.Click
-        Dim selected As String = AppHelpers.SelectOpenFile(Me, Me.PredictionModelFilePathTextBox.Text, "", "推定モデル|*.npr", 2)
+        Dim selected As String = AppHelpers.SelectOpenFile(Me, Me.PredictionModelFilePathTextBox.Text, "", "推定モデル|*.npr", OpenFileDialogMode.FileOpen)
         If selected.Length > 0 Then Me.PredictionModelFilePathTextBox.Text = selected
     End Sub
 
     Private Sub BrowseOrganizationDataFile(ByVal sender As Object, ByVal e As EventArgs) Handles OrganizationDataFileSelectButton.Click
-        Dim selected As String = AppHelpers.SelectOpenFile(Me, Me.OrganizationDataFilePathTextBox.Text, "", "組織データ|*.csv", 2)
+        Dim selected As String = AppHelpers.SelectOpenFile(Me, Me.OrganizationDataFilePathTextBox.Text, "", "組織データ|*.csv", OpenFileDialogMode.FileOpen)
         If selected.Length > 0 Then Me.OrganizationDataFilePathTextBox.Text = selected
     End Sub
 
     Private Sub BrowseOrganizationCharacteristicsDataFile(ByVal sender As Object, ByVal e As EventArgs) Handles OrganizationCharacteristicsDataFileSelectButton.Click
-        Dim selected As String = AppHelpers.SelectOpenFile(Me, Me.OrganizationCharacteristicsDataFilePathTextBox.Text, "", "組織特性データ|*.csv", 2)
+        Dim selected As String = AppHelpers.SelectOpenFile(Me, Me.OrganizationCharacteristicsDataFilePathTextBox.Text, "", "組織特性データ|*.csv", OpenFileDialogMode.FileOpen)
         If selected.Length > 0 Then Me.OrganizationCharacteristicsDataFilePathTextBox.Text = selected
     End Sub
 
