@@ -29,7 +29,7 @@ Partial Public Class frmMain
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
     ''' <remarks></remarks>
-    Private Sub OnFullRangeSelected(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ValueRadioButton.CheckedChanged
+    Private Sub ValueRadioButton_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ValueRadioButton.CheckedChanged
         TargetDataFileSelectionButton.Enabled = False
 
         SettingTargetValueGroupBox.Enabled = True
@@ -43,13 +43,13 @@ Partial Public Class frmMain
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
     ''' <remarks></remarks>
-    Private Sub OnReducedRangeSelected(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CurveRadioButton.CheckedChanged
+    Private Sub CurveRadioButton_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CurveRadioButton.CheckedChanged
         TargetDataFileSelectionButton.Enabled = True
 
         SettingTargetValueGroupBox.Enabled = False
 
-        ' Reduced range offers one axis fewer than full range. For example, with 5 inputs, rows 1
-        ' to 4 can become editable and row 5 is disabled.
+        ' A curve target offers one axis fewer than a value target. For example, with 5 inputs,
+        ' rows 1 to 4 can become editable and row 5 is disabled.
         UpdateParameterInputs(Me._inputVariableCount - 1)
     End Sub
 
@@ -154,7 +154,7 @@ Partial Public Class frmMain
         End If
     End Sub
 
-    Private Sub OnRefreshClicked(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ResultFileOutputButton.Click
+    Private Sub ResultFileOutputButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ResultFileOutputButton.Click
         OpenResultFile()
     End Sub
 
@@ -189,8 +189,8 @@ Partial Public Class frmMain
         Dim strVariableRanges(10, 2) As String
         predictModelFileRead.GetTrainingDataVariableRanges(Me.GasTargetDataPath, Me._inputVariableCount, strOutputNumber, strVariableRanges)
         Me.ApplyVariableRanges(strVariableRanges)
-        ' An AllPreprocessPath of "0" selects the same reduced axis count as the reduced-range
-        ' radio button.
+        ' An AllPreprocessPath of "0" selects the same reduced axis count as the curve radio
+        ' button.
         If Me.AllPreprocessPath = "0" Then
             Me.UpdateParameterInputs(Me._inputVariableCount - 1)
         Else
