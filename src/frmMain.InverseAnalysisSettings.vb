@@ -311,27 +311,27 @@ Partial Public Class frmMain
 
             Dim predictModelFileRead As New PredictModelFileRead
             Dim range(10, 2) As String
-            Dim ds As Integer = 0
-            Dim dh As Integer
-            Dim dt As Integer
-            ' The comment below treats a return of 0 as a successful read. dh receives the input
-            ' count, dt receives the output count, and range is filled as (row, column) with rows
-            ' 1 to 10.
-            ds = predictModelFileRead.GetTrainingDataVariableRanges(PredictModelFilePathTextBox.Text, dh, dt, range)
+            Dim readStatus As Integer = 0
+            Dim inputCount As Integer
+            Dim outputCount As Integer
+            ' The comment below treats a return of 0 as a successful read. inputCount receives the
+            ' input count, outputCount receives the output count, and range is filled as (row,
+            ' column) with rows 1 to 10.
+            readStatus = predictModelFileRead.GetTrainingDataVariableRanges(PredictModelFilePathTextBox.Text, inputCount, outputCount, range)
 
             'PREDICTモデルファイル記載の説明変数個数が10を越えるとき(変数制限にかかるとき)
-            If dh > 10 Then
+            If inputCount > 10 Then
                 MsgBox("予測モデルの説明変数の数が上限の10を超えるため、学習を行った範囲で探索します。")
-                _inputVariableCount = dh
+                _inputVariableCount = inputCount
                 SettingVariableGroupBox.Enabled = False
             Else
                 SettingVariableGroupBox.Enabled = True
                 'PREDICTモデルファイルを読み込み、ファイル記載の変数数を取得出来たとき
-                If ds = 0 Then
+                If readStatus = 0 Then
                     ' The user is asked before overwriting only when the input count matches and
                     ' at least one minimum or maximum box is filled. Otherwise the ranges are
                     ' overwritten without asking.
-                    If dh = _inputVariableCount And HasVariableRanges() Then
+                    If inputCount = _inputVariableCount And HasVariableRanges() Then
 
                         If MessageBox.Show("説明変数が既に設定されています。読み込んだモデルファイルからの情報を上書きしますか？", "説明変数の設定確認", MessageBoxButtons.YesNo,
                                         MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1) = Windows.Forms.DialogResult.Yes Then
@@ -346,11 +346,11 @@ Partial Public Class frmMain
                     GasTargetDataPath = PredictModelFilePathTextBox.Text
                     ' The input count and model path are updated even when the user declines the
                     ' overwrite.
-                    _inputVariableCount = dh
+                    _inputVariableCount = inputCount
 
                     If CurveRadioButton.Checked = True Then
-                        ' This uses the same count rule as at start-up: curve mode passes dh - 1
-                        ' and value mode passes dh.
+                        ' This uses the same count rule as at start-up: curve mode passes
+                        ' inputCount - 1 and value mode passes inputCount.
                         Call UpdateParameterInputs(_inputVariableCount - 1)
                     Else
                         Call UpdateParameterInputs(_inputVariableCount)
@@ -358,9 +358,9 @@ Partial Public Class frmMain
                 End If
             End If
 
-            ' The output count is applied whatever ds returned, including when there are more than
-            ' 10 inputs.
-            GasMaxGeneration = dt
+            ' The output count is applied whatever the read returned, including when there are
+            ' more than 10 inputs.
+            GasMaxGeneration = outputCount
 
             If GasMaxGeneration = 1 Then
                 SettingTargetValueGroupBox.Enabled = True

@@ -183,11 +183,11 @@ Partial Public Class frmMain
         Me.PredictModelFilePathTextBox.SelectionStart = Me.PredictModelFilePathTextBox.Text.Length
 
         Dim predictModelFileRead As New PredictModelFileRead
-        Dim strOutputNumber As Integer
+        Dim outputCount As Integer
         ' Bounds (10, 2) give indexes 0 to 10 by 0 to 2, so rows 1 to 10 can be addressed as
         ' UpdateParameterInputs expects.
         Dim strVariableRanges(10, 2) As String
-        predictModelFileRead.GetTrainingDataVariableRanges(Me.GasTargetDataPath, Me._inputVariableCount, strOutputNumber, strVariableRanges)
+        predictModelFileRead.GetTrainingDataVariableRanges(Me.GasTargetDataPath, Me._inputVariableCount, outputCount, strVariableRanges)
         Me.ApplyVariableRanges(strVariableRanges)
         ' An AllPreprocessPath of "0" selects the same reduced axis count as the curve radio
         ' button.
