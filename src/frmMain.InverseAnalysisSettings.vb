@@ -232,7 +232,7 @@ Partial Public Class frmMain
         Dim x1() As Single = Nothing
         Dim y1() As Single = Nothing
         Dim y2() As Single = Nothing
-        Dim y_name As String = ""
+        Dim x_name As String = ""
         Dim target_name As String = ""
         Dim extra_name As String = ""
         Dim Cols As Integer
@@ -253,7 +253,7 @@ Partial Public Class frmMain
                         ' Returning here still runs the Finally block, so the reader is closed.
                         Return
                     Else
-                        y_name = strArray(0)
+                        x_name = strArray(0)
                         target_name = strArray(1)
                         If Cols = 2 Then
                             extra_name = strArray(2)
@@ -281,9 +281,9 @@ Partial Public Class frmMain
             ' i > 1 means at least one data row was read. A file with only a header draws nothing.
             If i > 1 Then
                 If Cols = 1 Then
-                    Call PlotTargetCurve(x1, y1, y_name, target_name)
+                    Call PlotTargetCurve(x1, y1, x_name, target_name)
                 Else
-                    Call PlotTargetCurveWithSecondaryAxis(x1, y1, y2, y_name, target_name, extra_name)
+                    Call PlotTargetCurveWithSecondaryAxis(x1, y1, y2, x_name, target_name, extra_name)
                 End If
             End If
         Catch ex As Exception
