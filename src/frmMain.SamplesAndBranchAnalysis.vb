@@ -398,7 +398,7 @@ Partial Public Class frmMain
         Dim strFile As String = ""
         Dim strSavePath As String = ""
         Dim konpon As Double
-        Dim mtp As Double
+        Dim mergeDist As Double
 
         If System.IO.File.Exists(TxtSpatialGraphFilepath.Text) = False Then
             MsgBox("SpatialGraphファイルを指定して下さい。", MsgBoxStyle.Critical, "エラー")
@@ -417,8 +417,8 @@ Partial Public Class frmMain
             Exit Sub
         End If
 
-        ' Double.Parse at the mtp assignment throws on text it cannot read, so the numeric check
-        ' has to come first.
+        ' Double.Parse at the mergeDist assignment throws on text it cannot read, so the numeric
+        ' check has to come first.
         If AppHelpers.IsNumeric(TxtMergeDist.Text) = False Then
             MsgBox("分岐点結合距離は数値を入力してください。", MsgBoxStyle.Critical, "エラー")
             Exit Sub
@@ -439,11 +439,11 @@ Partial Public Class frmMain
         StatusMessageLabel.Text = "分岐点解析実行"
 
         Dim objSgMesh As New clsSGAmiraMesh
-        konpon = Double.Parse(CStr(0))
-        mtp = Double.Parse(TxtMergeDist.Text)
+        konpon = 0
+        mergeDist = Double.Parse(TxtMergeDist.Text)
         ' If setSpatialGraph returns False, the method exits and the status label keeps showing
         ' the running message.
-        If objSgMesh.setSpatialGraph(strFile, konpon, mtp, False) = False Then
+        If objSgMesh.setSpatialGraph(strFile, konpon, mergeDist, False) = False Then
             Exit Sub
         End If
 
