@@ -523,12 +523,12 @@ Partial Public Class frmMain
     ''' <summary>
     ''' AllClasses2d3d.csvに分岐点数を付加してAllClasses2d3d.branch.csvに出力する
     ''' </summary>
-    ''' <param name="fileName"></param>
+    ''' <param name="resultDirectory"></param>
     ''' <param name="branchDensity"></param>
     ''' <param name="Low">開始分岐点(例：3)</param>
     ''' <param name="High">上限分岐点(例：6)</param>
     ''' <remarks></remarks>
-    Private Sub WriteBranchCountCsv(ByVal fileName As String, branchDensity As Dictionary(Of Integer, Integer), ByVal Low As Integer,
+    Private Sub WriteBranchCountCsv(ByVal resultDirectory As String, branchDensity As Dictionary(Of Integer, Integer), ByVal Low As Integer,
                                     ByVal High As Integer)
 
         '分岐点データ追記
@@ -538,11 +538,11 @@ Partial Public Class frmMain
             Dim num As Integer = CInt(Microsoft.VisualBasic.Right(System.IO.Path.GetFileNameWithoutExtension(TxtSpatialGraphFilepath.Text), 1))
 
             '既存ファイルから行を取得し、末尾に追記
-            fs = New System.IO.StreamReader(System.IO.Path.Combine(fileName, "AllClasses2d3d.csv"),
+            fs = New System.IO.StreamReader(System.IO.Path.Combine(resultDirectory, "AllClasses2d3d.csv"),
                                            System.Text.Encoding.GetEncoding("shift_jis"))
             ' The first line is the header. The branch column titles are appended to it.
             Dim line As String = fs.ReadLine()
-            Dim fsOutFile As New System.IO.StreamWriter(System.IO.Path.Combine(fileName, "AllClasses2d3d.branch.csv"), False, System.Text.Encoding.GetEncoding("shift_jis"))
+            Dim fsOutFile As New System.IO.StreamWriter(System.IO.Path.Combine(resultDirectory, "AllClasses2d3d.branch.csv"), False, System.Text.Encoding.GetEncoding("shift_jis"))
             Dim titleString As String = ""   'ヘッダー
             Dim dataString As String = ""   'ヘッダーの値
 
