@@ -7,20 +7,20 @@ Partial Public Class frmMain
     ''' <summary>
     ''' Predictモードの時入力待ちにする処理
     ''' </summary>
-    ''' <param name="bln"></param>
+    ''' <param name="enable"></param>
     ''' <remarks></remarks>
-    Private Sub SetControlsEnabled(ByVal bln As Boolean)
-        Me.SettingTargetBox.Enabled = bln
+    Private Sub SetControlsEnabled(ByVal enable As Boolean)
+        Me.SettingTargetBox.Enabled = enable
         ' There are only ten variable rows, so with more than ten inputs this group keeps whatever
         ' enabled state it already had.
         If Me._inputVariableCount <= 10 Then
-            Me.SettingVariableGroupBox.Enabled = bln
+            Me.SettingVariableGroupBox.Enabled = enable
         End If
-        Me.ModelSelectionBox.Enabled = bln
-        Me.GAParameterGroupBox.Enabled = bln
-        Me.GasAutoOpenResultFileCheckBox.Enabled = bln
-        Me.ResultFileOutputButton.Enabled = bln
-        Me.GaSearchEndButton.Enabled = bln
+        Me.ModelSelectionBox.Enabled = enable
+        Me.GAParameterGroupBox.Enabled = enable
+        Me.GasAutoOpenResultFileCheckBox.Enabled = enable
+        Me.ResultFileOutputButton.Enabled = enable
+        Me.GaSearchEndButton.Enabled = enable
     End Sub
 
     ''' <summary>
