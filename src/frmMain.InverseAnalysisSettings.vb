@@ -231,7 +231,7 @@ Partial Public Class frmMain
         Dim x1() As Single = Nothing
         Dim y1() As Single = Nothing
         Dim y2() As Single = Nothing
-        Dim y_name As String = ""
+        Dim x_name As String = ""
         Dim target_name As String = ""
         Dim extra_name As String = ""
         Dim Cols As Integer
@@ -252,7 +252,7 @@ Partial Public Class frmMain
                         ' Returning here still runs the Finally block, so the reader is closed.
                         Return
                     Else
-                        y_name = strArray(0)
+                        x_name = strArray(0)
                         target_name = strArray(1)
                         If Cols = 2 Then
                             extra_name = strArray(2)
@@ -280,9 +280,9 @@ Partial Public Class frmMain
             ' i > 1 means at least one data row was read. A file with only a header draws nothing.
             If i > 1 Then
                 If Cols = 1 Then
-                    Call PlotTargetCurve(x1, y1, y_name, target_name)
+                    Call PlotTargetCurve(x1, y1, x_name, target_name)
                 Else
-                    Call PlotTargetCurveWithSecondaryAxis(x1, y1, y2, y_name, target_name, extra_name)
+                    Call PlotTargetCurveWithSecondaryAxis(x1, y1, y2, x_name, target_name, extra_name)
                 End If
             End If
         Catch ex As Exception
@@ -310,27 +310,27 @@ Partial Public Class frmMain
 
             Dim predictModelFileRead As New PredictModelFileRead
             Dim range(10, 2) As String
-            Dim ds As Integer = 0
-            Dim dh As Integer
-            Dim dt As Integer
-            ' The comment below treats a return of 0 as a successful read. dh receives the input
-            ' count, dt receives the output count, and range is filled as (row, column) with rows
-            ' 1 to 10.
-            ds = predictModelFileRead.GetTrainingDataVariableRanges(PredictModelFilePathTextBox.Text, dh, dt, range)
+            Dim readStatus As Integer = 0
+            Dim inputCount As Integer
+            Dim outputCount As Integer
+            ' The comment below treats a return of 0 as a successful read. inputCount receives the
+            ' input count, outputCount receives the output count, and range is filled as (row,
+            ' column) with rows 1 to 10.
+            readStatus = predictModelFileRead.GetTrainingDataVariableRanges(PredictModelFilePathTextBox.Text, inputCount, outputCount, range)
 
             'PREDICTモデルファイル記載の説明変数個数が10を越えるとき(変数制限にかかるとき)
-            If dh > 10 Then
+            If inputCount > 10 Then
                 MsgBox("予測モデルの説明変数の数が上限の10を超えるため、学習を行った範囲で探索します。")
-                _inputVariableCount = dh
+                _inputVariableCount = inputCount
                 SettingVariableGroupBox.Enabled = False
             Else
                 SettingVariableGroupBox.Enabled = True
                 'PREDICTモデルファイルを読み込み、ファイル記載の変数数を取得出来たとき
-                If ds = 0 Then
+                If readStatus = 0 Then
                     ' The user is asked before overwriting only when the input count matches and
                     ' at least one minimum or maximum box is filled. Otherwise the ranges are
                     ' overwritten without asking.
-                    If dh = _inputVariableCount And HasVariableRanges() Then
+                    If inputCount = _inputVariableCount And HasVariableRanges() Then
 
                         If MessageBox.Show("説明変数が既に設定されています。読み込んだモデルファイルからの情報を上書きしますか？", "説明変数の設定確認", MessageBoxButtons.YesNo,
                                         MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1) = Windows.Forms.DialogResult.Yes Then
@@ -345,11 +345,11 @@ Partial Public Class frmMain
                     PredictModelFilePath = PredictModelFilePathTextBox.Text
                     ' The input count and model path are updated even when the user declines the
                     ' overwrite.
-                    _inputVariableCount = dh
+                    _inputVariableCount = inputCount
 
                     If CurveRadioButton.Checked = True Then
-                        ' This uses the same count rule as at start-up: curve mode passes dh - 1
-                        ' and value mode passes dh.
+                        ' This uses the same count rule as at start-up: curve mode passes
+                        ' inputCount - 1 and value mode passes inputCount.
                         Call UpdateParameterInputs(_inputVariableCount - 1)
                     Else
                         Call UpdateParameterInputs(_inputVariableCount)
@@ -357,9 +357,9 @@ Partial Public Class frmMain
                 End If
             End If
 
-            ' The output count is applied whatever ds returned, including when there are more than
-            ' 10 inputs.
-            OutputVariableNumber = dt
+            ' The output count is applied whatever the read returned, including when there are
+            ' more than 10 inputs.
+            OutputVariableNumber = outputCount
 
             If OutputVariableNumber = 1 Then
                 SettingTargetValueGroupBox.Enabled = True

@@ -7,20 +7,20 @@ Partial Public Class frmMain
     ''' <summary>
     ''' Predictモードの時入力待ちにする処理
     ''' </summary>
-    ''' <param name="bln"></param>
+    ''' <param name="enable"></param>
     ''' <remarks></remarks>
-    Private Sub SetControlsEnabled(ByVal bln As Boolean)
-        Me.SettingTargetBox.Enabled = bln
+    Private Sub SetControlsEnabled(ByVal enable As Boolean)
+        Me.SettingTargetBox.Enabled = enable
         ' There are only ten variable rows, so with more than ten inputs this group keeps whatever
         ' enabled state it already had.
         If Me._inputVariableCount <= 10 Then
-            Me.SettingVariableGroupBox.Enabled = bln
+            Me.SettingVariableGroupBox.Enabled = enable
         End If
-        Me.ModelSelectionBox.Enabled = bln
-        Me.GAParameterGroupBox.Enabled = bln
-        Me.GasAutoOpenResultFileCheckBox.Enabled = bln
-        Me.ResultFileOutputButton.Enabled = bln
-        Me.GaSearchEndButton.Enabled = bln
+        Me.ModelSelectionBox.Enabled = enable
+        Me.GAParameterGroupBox.Enabled = enable
+        Me.GasAutoOpenResultFileCheckBox.Enabled = enable
+        Me.ResultFileOutputButton.Enabled = enable
+        Me.GaSearchEndButton.Enabled = enable
     End Sub
 
     ''' <summary>
@@ -29,7 +29,7 @@ Partial Public Class frmMain
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
     ''' <remarks></remarks>
-    Private Sub OnFullRangeSelected(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ValueRadioButton.CheckedChanged
+    Private Sub ValueRadioButton_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ValueRadioButton.CheckedChanged
         TargetDataFileSelectionButton.Enabled = False
 
         SettingTargetValueGroupBox.Enabled = True
@@ -43,13 +43,13 @@ Partial Public Class frmMain
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
     ''' <remarks></remarks>
-    Private Sub OnReducedRangeSelected(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CurveRadioButton.CheckedChanged
+    Private Sub CurveRadioButton_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CurveRadioButton.CheckedChanged
         TargetDataFileSelectionButton.Enabled = True
 
         SettingTargetValueGroupBox.Enabled = False
 
-        ' Reduced range offers one axis fewer than full range. For example, with 5 inputs, rows 1
-        ' to 4 can become editable and row 5 is disabled.
+        ' A curve target offers one axis fewer than a value target. For example, with 5 inputs,
+        ' rows 1 to 4 can become editable and row 5 is disabled.
         UpdateParameterInputs(Me._inputVariableCount - 1)
     End Sub
 
@@ -154,7 +154,7 @@ Partial Public Class frmMain
         End If
     End Sub
 
-    Private Sub OnRefreshClicked(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ResultFileOutputButton.Click
+    Private Sub ResultFileOutputButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ResultFileOutputButton.Click
         OpenResultFile()
     End Sub
 
@@ -183,14 +183,14 @@ Partial Public Class frmMain
         Me.PredictModelFilePathTextBox.SelectionStart = Me.PredictModelFilePathTextBox.Text.Length
 
         Dim predictModelFileRead As New PredictModelFileRead
-        Dim strOutputNumber As Integer
+        Dim outputCount As Integer
         ' Bounds (10, 2) give indexes 0 to 10 by 0 to 2, so rows 1 to 10 can be addressed as
         ' UpdateParameterInputs expects.
         Dim strVariableRanges(10, 2) As String
-        predictModelFileRead.GetTrainingDataVariableRanges(Me.PredictModelFilePath, Me._inputVariableCount, strOutputNumber, strVariableRanges)
+        predictModelFileRead.GetTrainingDataVariableRanges(Me.PredictModelFilePath, Me._inputVariableCount, outputCount, strVariableRanges)
         Me.ApplyVariableRanges(strVariableRanges)
-        ' A TargetSettingMode of "0" selects the same reduced axis count as the reduced-range
-        ' radio button.
+        ' A TargetSettingMode of "0" selects the same reduced axis count as the curve radio
+        ' button.
         If Me.TargetSettingMode = "0" Then
             Me.UpdateParameterInputs(Me._inputVariableCount - 1)
         Else
@@ -398,7 +398,7 @@ Partial Public Class frmMain
         Dim strFile As String = ""
         Dim strSavePath As String = ""
         Dim konpon As Double
-        Dim mtp As Double
+        Dim mergeDist As Double
 
         If System.IO.File.Exists(TxtSpatialGraphFilepath.Text) = False Then
             MsgBox("SpatialGraphファイルを指定して下さい。", MsgBoxStyle.Critical, "エラー")
@@ -417,8 +417,8 @@ Partial Public Class frmMain
             Exit Sub
         End If
 
-        ' Double.Parse at the mtp assignment throws on text it cannot read, so the numeric check
-        ' has to come first.
+        ' Double.Parse at the mergeDist assignment throws on text it cannot read, so the numeric
+        ' check has to come first.
         If AppHelpers.IsNumeric(TxtMergeDist.Text) = False Then
             MsgBox("分岐点結合距離は数値を入力してください。", MsgBoxStyle.Critical, "エラー")
             Exit Sub
@@ -439,11 +439,11 @@ Partial Public Class frmMain
         StatusMessageLabel.Text = "分岐点解析実行"
 
         Dim objSgMesh As New clsSGAmiraMesh
-        konpon = Double.Parse(CStr(0))
-        mtp = Double.Parse(TxtMergeDist.Text)
+        konpon = 0
+        mergeDist = Double.Parse(TxtMergeDist.Text)
         ' If setSpatialGraph returns False, the method exits and the status label keeps showing
         ' the running message.
-        If objSgMesh.setSpatialGraph(strFile, konpon, mtp, False) = False Then
+        If objSgMesh.setSpatialGraph(strFile, konpon, mergeDist, False) = False Then
             Exit Sub
         End If
 
@@ -523,12 +523,12 @@ Partial Public Class frmMain
     ''' <summary>
     ''' AllClasses2d3d.csvに分岐点数を付加してAllClasses2d3d.branch.csvに出力する
     ''' </summary>
-    ''' <param name="fileName"></param>
+    ''' <param name="resultDirectory"></param>
     ''' <param name="branchDensity"></param>
     ''' <param name="Low">開始分岐点(例：3)</param>
     ''' <param name="High">上限分岐点(例：6)</param>
     ''' <remarks></remarks>
-    Private Sub WriteBranchCountCsv(ByVal fileName As String, branchDensity As Dictionary(Of Integer, Integer), ByVal Low As Integer,
+    Private Sub WriteBranchCountCsv(ByVal resultDirectory As String, branchDensity As Dictionary(Of Integer, Integer), ByVal Low As Integer,
                                     ByVal High As Integer)
 
         '分岐点データ追記
@@ -538,11 +538,11 @@ Partial Public Class frmMain
             Dim num As Integer = CInt(Microsoft.VisualBasic.Right(System.IO.Path.GetFileNameWithoutExtension(TxtSpatialGraphFilepath.Text), 1))
 
             '既存ファイルから行を取得し、末尾に追記
-            fs = New System.IO.StreamReader(System.IO.Path.Combine(fileName, "AllClasses2d3d.csv"),
+            fs = New System.IO.StreamReader(System.IO.Path.Combine(resultDirectory, "AllClasses2d3d.csv"),
                                            System.Text.Encoding.GetEncoding("shift_jis"))
             ' The first line is the header. The branch column titles are appended to it.
             Dim line As String = fs.ReadLine()
-            Dim fsOutFile As New System.IO.StreamWriter(System.IO.Path.Combine(fileName, "AllClasses2d3d.branch.csv"), False, System.Text.Encoding.GetEncoding("shift_jis"))
+            Dim fsOutFile As New System.IO.StreamWriter(System.IO.Path.Combine(resultDirectory, "AllClasses2d3d.branch.csv"), False, System.Text.Encoding.GetEncoding("shift_jis"))
             Dim titleString As String = ""   'ヘッダー
             Dim dataString As String = ""   'ヘッダーの値
 
